@@ -1,0 +1,54 @@
+Partial Class DeadReckonForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tabBesteck_2 As TabPage
+    Friend WithEvents tabBesteck_1 As TabPage
+    Friend WithEvents mtxtBreiteStart_1 As ccLatBox
+    Friend WithEvents tabPassage As TabPage
+    Friend WithEvents tabTreff As TabPage
+    Friend WithEvents mtxtLaengeStart_1 As ccLonBox
+    Friend WithEvents lblBreiteStart_1 As Label
+    Friend WithEvents lblLängeStart_1 As Label
+    Friend WithEvents btnCalc_1 As Button
+    Friend WithEvents btnGoOn_1 As Button
+    Friend WithEvents lblBreiteZ_1 As Label
+    Friend WithEvents lblLängeZ_1 As Label
+    Friend WithEvents grpOptions_1 As ccGroupBox
+    Friend WithEvents rbtSOG_TTG_1 As RadioButton
+    Friend WithEvents rbtDOG_1 As RadioButton
+    Friend WithEvents lblFahrtdauer_1 As Label
+    Friend WithEvents lblAnkunft_1 As Label
+    Friend WithEvents lblStartzeit_1 As Label
+    Friend WithEvents lblFahrt_1 As Label
+    Friend WithEvents lblDist_1 As Label
+    Friend WithEvents mtxtFahrtdauer_1 As ccTimeSpanBox
+    Friend WithEvents mtxtStartzeit_1 As ccTimeSpanBox
+    Friend WithEvents mtxtDist_1 As ccNumBox
+    Friend WithEvents mtxtFahrt_1 As ccNumBox
+    Friend WithEvents lblKurs_1 As Label
+    Friend WithEvents mtxtKurs_1 As ccNumBox
+    Friend WithEvents lblPhiS_1 As Label
+    Friend WithEvents lblLambdaS_1 As Label
+    Friend WithEvents lblE_1 As Label
+    Friend WithEvents lblLambdaZ_1 As Label
+    Friend WithEvents lblPhiZ_1 As Label
+    Friend WithEvents lblF_1 As Label
+    Friend WithEvents lblD_1 As Label
+    Friend WithEvents lblK_1 As Label
+    Friend WithEvents mtxtLaengeZiel_2 As ccLonBox
+    Friend WithEvents mtxtBreiteZiel_2 As ccLatBox
+    Friend WithEvents lblLambdaZ_2 As Label
+    Friend WithEvents lblPhiZ_2 As Label
+    Friend WithEvents lblLambdaS_2 As Label
+    Friend WithEvents lblPhiS_2 As Label
+    Friend WithEvents lblBreiteZ_2 As Label
+    Friend WithEvents lblLaengeZ_2 As Label
+    Friend WithEvents lblBreiteS_2 As Label
+    Friend WithEvents lblLaengeS_2 As Label
+    Friend WithEvents mtxtLaengeStart_2 As ccLonBox
+    Friend WithEvents mtxtBreiteStart_2 As ccLatBox
+    Friend WithEvents grpOptions_2 As ccGroupBox
+    Friend WithEvents rbtWithSpeed_2 As RadioButton
+    Friend WithEvents rbtWithoutSpeed_2 As RadioButton
+    Friend WithEvents lblE_2 As Label
+End Class

@@ -1,0 +1,57 @@
+Partial Class DeadReckonForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mtxtLaengeZiel_4 As ccLonBox
+    Friend WithEvents mtxtBreiteZiel_4 As ccLatBox
+    Friend WithEvents lblLambdaZ_4 As Label
+    Friend WithEvents lblPhiZ_4 As Label
+    Friend WithEvents lblLambdaS_4 As Label
+    Friend WithEvents lblPhiS_4 As Label
+    Friend WithEvents lblBreiteZ_4 As Label
+    Friend WithEvents lblLaenge_4 As Label
+    Friend WithEvents lblBreiteS_4 As Label
+    Friend WithEvents lblLaengeS_4 As Label
+    Friend WithEvents mtxtLaengeStart_4 As ccLonBox
+    Friend WithEvents mtxtBreiteStart_4 As ccLatBox
+    Friend WithEvents lblA_3 As Label
+    Friend WithEvents btnGoOn_3 As Button
+    Friend WithEvents grpOptions3_2 As ccGroupBox
+    Friend WithEvents rbtPort_3 As RadioButton
+    Friend WithEvents rbtStarboard_3 As RadioButton
+    Friend WithEvents lblKZ_4 As Label
+    Friend WithEvents mtxtKursZiel_4 As ccNumBox
+    Friend WithEvents lblKursZ_4 As Label
+    Friend WithEvents lblFZ_4 As Label
+    Friend WithEvents lblFahrtZ_4 As Label
+    Friend WithEvents mtxtFahrtZiel_4 As ccNumBox
+    Friend WithEvents lblETA_1 As ccLabel
+    Friend WithEvents lblETA_2 As ccLabel
+    Friend WithEvents lblDueG_2 As ccLabel
+    Friend WithEvents lblKueG_2 As ccLabel
+    Friend WithEvents lblETA_3 As ccLabel
+    Friend WithEvents lblDueG_3 As ccLabel
+    Friend WithEvents lblKueG_3 As ccLabel
+    Friend WithEvents lblETA_4 As ccLabel
+    Friend WithEvents lblDueG_4 As ccLabel
+    Friend WithEvents lblKueG_4 As ccLabel
+    Friend WithEvents lblLaengeZiel_1 As ccLabel
+    Friend WithEvents lblBreiteZiel_1 As ccLabel
+    Friend WithEvents mtxtAbstand_3 As ccNumBox
+    Friend WithEvents grpStart_1 As ccGroupBox
+    Friend WithEvents grpData_1 As ccGroupBox
+    Friend WithEvents grpStart_2 As ccGroupBox
+    Friend WithEvents grpZiel_2 As ccGroupBox
+    Friend WithEvents grpData_2 As ccGroupBox
+    Friend WithEvents grpStart_3 As ccGroupBox
+    Friend WithEvents grpZiel_3 As ccGroupBox
+    Friend WithEvents grpData_3 As ccGroupBox
+    Friend WithEvents grpZiel_4 As ccGroupBox
+    Friend WithEvents grpStart_4 As ccGroupBox
+    Friend WithEvents TabControl As ccTabControl
+    Friend WithEvents grpResult_1 As ccGroupBox
+    Friend WithEvents grpResult_3 As ccGroupBox
+    Friend WithEvents grpResult_2 As ccGroupBox
+    Friend WithEvents grpResult_4 As ccGroupBox
+    Friend WithEvents btnOsm_1 As Button
+    Friend WithEvents btnOsm_2 As Button
+End Class

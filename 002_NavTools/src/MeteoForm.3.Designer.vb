@@ -1,0 +1,51 @@
+Partial Class MeteoForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mtxtAirPress_3 As ccNumBox
+    Friend WithEvents lblDewPoint_3 As ccLabel
+    Friend WithEvents lblLuftdruck_3 As Label
+    Friend WithEvents lblRelHumidity_3 As ccLabel
+    Friend WithEvents lblRelFeuchte_3 As Label
+    Friend WithEvents mtxtRelHum_3 As ccNumBox
+    Friend WithEvents rbtObsPsychro_3 As RadioButton
+    Friend WithEvents rbtObsHygro_3 As RadioButton
+    Friend WithEvents chkIce_3 As CheckBox
+    Friend WithEvents mtxtWetTemp_3 As ccNumBox
+    Friend WithEvents mtxtDryTemp_3 As ccNumBox
+    Friend WithEvents lblResultAbsFeuchte_3 As Label
+    Friend WithEvents lblAbsHumidity_3 As ccLabel
+    Friend WithEvents lblFrostPoint_3 As ccLabel
+    Friend WithEvents lblFrost_3 As Label
+    Friend WithEvents Panel_3 As Panel
+    Friend WithEvents rbtIce_3 As RadioButton
+    Friend WithEvents rbtWater_3 As RadioButton
+    Friend WithEvents tabHoehenwind As TabPage
+    Friend WithEvents lblGeoWind_2 As ccLabel
+    Friend WithEvents mtxtHorIsoDistance_2 As ccNumBox
+    Friend WithEvents mtxtDeltaP_2 As ccNumBox
+    Friend WithEvents mtxtPhi_2 As ccNumBox
+    Friend WithEvents lblAbstand_2 As Label
+    Friend WithEvents lblDruck_2 As Label
+    Friend WithEvents lblBreite_2 As Label
+    Friend WithEvents lblWindGeo_2 As Label
+    Friend WithEvents btnCalc_2 As Button
+    Friend WithEvents lblGrndWind_2 As ccLabel
+    Friend WithEvents lblWindGrnd_2 As Label
+    Friend WithEvents lblGradWind_2 As ccLabel
+    Friend WithEvents lblWindGrad_2 As Label
+    Friend WithEvents mtxtIsoRadius_2 As ccNumBox
+    Friend WithEvents lblRadius_2 As Label
+    Friend WithEvents Panel_2 As Panel
+    Friend WithEvents rbtSuper_2 As RadioButton
+    Friend WithEvents rbtSub_2 As RadioButton
+    Friend WithEvents rbtInfinite_2 As RadioButton
+    Friend WithEvents rbtBebaut_2 As RadioButton
+    Friend WithEvents rbtSee_2 As RadioButton
+    Friend WithEvents rbtKueste_2 As RadioButton
+    Friend WithEvents rbtLabil_2 As RadioButton
+    Friend WithEvents rbtStabil_2 As RadioButton
+    Friend WithEvents rbtNeutral_2 As RadioButton
+    Friend WithEvents lblInfo_2 As Label
+    Friend WithEvents TabControl As ccTabControl
+    Friend WithEvents grpOberflaeche_1 As ccGroupBox
+End Class

@@ -1,0 +1,184 @@
+Imports System.ComponentModel
+Imports System.Drawing.Drawing2D
+
+<DesignerCategory("")>
+Public Class ccComboBox
+    Inherits ComboBox
+
+#Region "Properties"
+
+    Private m_TextAlignment As StringAlignment
+    Private m_ItemRegularBackColor As Color
+    Private m_ItemAlternateBackColor As Color
+
+    <Browsable(True)>
+    <Category("Darstellung")>
+    <Description("Reguläre Hintergrundfarbe")>
+    <DefaultValue("SystemColors.Window")>
+    Public Property ItemRegularBackColor() As Color
+        Get
+            Return m_ItemRegularBackColor
+        End Get
+        Set
+            m_ItemRegularBackColor = value
+        End Set
+    End Property
+
+    <Browsable(True)>
+    <Category("Darstellung")>
+    <Description("Alternierede Hintergrundfarbe")>
+    <DefaultValue("SystemColors.Window")>
+    Public Property ItemAlternateBackColor() As Color
+        Get
+            Return m_ItemAlternateBackColor
+        End Get
+        Set
+            m_ItemAlternateBackColor = value
+        End Set
+    End Property
+
+    <Browsable(True)>
+    <Category("Darstellung")>
+    <Description("Textausrichtung")>
+    <DefaultValue("StringAlignment.Near")>
+    Public Property TextAlignment() As StringAlignment
+        Get
+            Return m_TextAlignment
+        End Get
+        Set
+            m_TextAlignment = value
+        End Set
+    End Property
+
+    <Browsable(False)>
+    Public ReadOnly Property IsInputError As Boolean
+        Get
+            ' True when the control is enabled and nothing is chosen, i.e. SelectedIndex is -1.
+            Return Me.Enabled And Me.SelectedIndex < 0
+        End Get
+    End Property
+
+#End Region
+
+
+#Region "Allgemein"
+
+    ' Constructors for the various variation of this control.
+    Public Sub New()
+        MyBase.New()
+        Me.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        Me.AutoCompleteSource = AutoCompleteSource.ListItems
+        ' DropDownList with OwnerDrawFixed makes OnDrawItem paint both the list rows and the
+        ' closed box.
+        Me.DropDownStyle = ComboBoxStyle.DropDownList
+        Me.IntegralHeight = False
+        Me.DrawMode = DrawMode.OwnerDrawFixed
+        ' Both row colours start as BackColor, so rows only alternate once one of them is changed.
+        Me.ItemAlternateBackColor = Me.BackColor
+        Me.ItemRegularBackColor = Me.BackColor
+        Me.m_TextAlignment = StringAlignment.Near
+    End Sub
+
+    Public Sub New(ByVal TextAlignment As StringAlignment)
+        MyBase.New()
+        Me.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        Me.AutoCompleteSource = AutoCompleteSource.ListItems
+        Me.DropDownStyle = ComboBoxStyle.DropDownList
+        Me.IntegralHeight = False
+        Me.DrawMode = DrawMode.OwnerDrawFixed
+        Me.ItemAlternateBackColor = Me.BackColor
+        Me.ItemRegularBackColor = Me.BackColor
+        Me.m_TextAlignment = TextAlignment
+    End Sub
+
+    Protected Overrides Sub OnDrawItem(ByVal e As System.Windows.Forms.DrawItemEventArgs)
+        MyBase.OnDrawItem(e)
+
+        Dim rh As RectangleF
+
+        ' Index is -1 when there is no item to draw, and nothing is painted then.
+        If (Not e.Index < 0) Then
+            Using g As Graphics = e.Graphics
+
+                ' Get the caption from ListBox, but may get 
+                ' any properties using Reflection.
+                Dim strCaption As String = GetItemText(Items(e.Index))
+
+                ' Get Sizes & draw bounds.
+                Dim fSelected As Boolean = e.State.HasFlag(DrawItemState.Selected)
+                Using myStringFormat As New StringFormat(StringFormat.GenericTypographic)
+                    myStringFormat.Alignment = Me.m_TextAlignment
+                    myStringFormat.Trimming = StringTrimming.EllipsisCharacter
+
+                    Dim TextWidth As Integer
+                    Dim b As Rectangle
+
+                    g.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
+                    b = e.Bounds
+                    ' The caption width as laid out within the row, rounded up to whole pixels.
+                    TextWidth = CInt(Math.Ceiling(g.MeasureString(strCaption, Me.Font, b.Size, myStringFormat).Width))
+
+                    Select Case Me.m_TextAlignment
+                        Case System.Drawing.StringAlignment.Center
+                            ' Centres the text. For a row 100 wide and text 40 wide, X moves by
+                            ' 30.
+                            b.X = b.X + (b.Size.Width - TextWidth) \ 2
+                        Case System.Drawing.StringAlignment.Far
+                            ' Right-aligns with a 3-pixel margin, clamped at 0 for text wider than
+                            ' the row. For width 100 and text 40, X is 57.
+                            b.X = b.Size.Width - TextWidth - 3
+                            If b.X < 0 Then b.X = 0
+                        Case Else
+                            b.X = b.X + 3
+                    End Select
+                    ' Narrowing to the text width makes the selection highlight cover the caption
+                    ' rather than the whole row.
+                    b.Width = TextWidth
+                    rh = b
+
+                    If Me.Enabled Then
+
+                        ' Draw Background for Control & Item 
+                        If Me.DroppedDown Then
+                            ' Only the open list alternates. Even indexes use the regular colour
+                            ' and odd ones the alternate; the closed box uses BackColor.
+                            If e.Index Mod 2 = 0 Then
+                                g.FillRectangle(New SolidBrush(Me.m_ItemRegularBackColor), e.Bounds)
+                            Else
+                                g.FillRectangle(New SolidBrush(Me.m_ItemAlternateBackColor), e.Bounds)
+                            End If
+                        Else
+                            g.FillRectangle(New SolidBrush(Me.BackColor), e.Bounds)
+                        End If
+
+                        ' Draw Item & its selected Color 
+                        If fSelected Then
+                            ' The highlight reaches 2 pixels past the text on each side, kept
+                            ' within the row's left edge and width.
+                            Dim rc As New RectangleF(rh.X - 2, rh.Y, rh.Width + 4, rh.Height)
+                            If rc.X < 0 Then rc.X = 0
+                            If rc.Width > e.Bounds.Width Then rc.Width = e.Bounds.Width
+                            g.FillRectangle(New SolidBrush(SystemColors.Highlight), rc)
+                            g.DrawString(strCaption, Me.Font, New SolidBrush(SystemColors.HighlightText), rh, myStringFormat)
+                        Else
+                            g.DrawString(strCaption, Me.Font, New SolidBrush(Me.ForeColor), rh, myStringFormat)
+                        End If
+                    Else
+                        ' Draw Background for Control & Item 
+                        g.FillRectangle(New SolidBrush(SystemColors.Control), e.Bounds)
+                        g.DrawString(strCaption, Me.Font, New SolidBrush(SystemColors.GrayText), rh, myStringFormat)
+                    End If
+                End Using
+            End Using
+        End If
+    End Sub
+
+    Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
+        If e.KeyCode = Keys.Enter Then
+            ' Enter moves focus to the next control, as Tab would.
+            SendKeys.Send("{TAB}")
+        End If
+    End Sub
+#End Region
+
+End Class
