@@ -24,6 +24,11 @@ Friend NotInheritable Class NativeMethods
         DWLP_DLGPROC = &H4
     End Enum
 
+    Friend Enum WindowStyles As Integer
+        WS_VSCROLL = &H200000
+        WS_HSCROLL = &H100000
+    End Enum
+
     ''' <summary>
     ''' WinForms sends a control its own notifications as WM_REFLECT added to the message, so a
     ''' reflected notify arrives as &amp;H2000 + &amp;H4E = &amp;H204E.

@@ -156,6 +156,11 @@ Public NotInheritable Class AppConstants
         End Get
     End Property
     ''' <summary>
+    ''' Nearest distance of a child window to the client's corner, and the step of the cascade.
+    ''' </summary>
+    Public Const MainWindowCascadeOffest As Integer = 6
+    Public Const ChildWindowCascadeOffest As Integer = 20
+    ''' <summary>
     ''' Read once at type initialisation; the ListOf… properties reuse these strings.
     ''' </summary>
     Public Shared ReadOnly Aries As String = My.Resources.Resources.Aries

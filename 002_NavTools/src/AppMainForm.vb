@@ -236,6 +236,12 @@ Public NotInheritable Class AppMainForm
 
         If (Not String.IsNullOrEmpty(My.GlobalVariables.UpdatePath)) Then
             Me.Visible = False
+#If NETFRAMEWORK Then
+            If (MessageBox.Show(Me, My.Resources.InfoUpdate & vbCrLf & vbCrLf & My.Resources.UpdateQuestion1 + " " + My.GlobalVariables.UpdateDate.ToString(CultureManager.ShortDatePattern) + " " + My.Resources.UpdateQuestion2,
+                                My.Application.Info.AssemblyName, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes) Then
+                Process.Start(My.GlobalVariables.UpdatePath)
+            End If
+#Else
             Dim TaskDialogPage As New TaskDialogPage With {
                 .Icon = TaskDialogIcon.Information,
                 .Caption = My.Application.Info.AssemblyName,
@@ -250,6 +256,7 @@ Public NotInheritable Class AppMainForm
             If (TaskDialog.ShowDialog(Me, TaskDialogPage, TaskDialogStartupLocation.CenterOwner) = TaskDialogButton.Yes) Then
                 Process.Start(My.GlobalVariables.UpdatePath)
             End If
+#End If
         End If
     End Sub
 

@@ -44,4 +44,18 @@ Module DateTimeExtensions
         Return newTime
     End Function
 
+    ''' <summary>
+    ''' Rounded to the minute: a time of day as hh:mm within 24 hours, a duration as h:mm with all
+    ''' its hours.
+    ''' </summary>
+    <Runtime.CompilerServices.Extension>
+    Public Function ToStringHoursMinutes(Time As TimeSpan, IsTimeOfDay As Boolean) As String
+        Dim Minutes As Long = CLng(Math.Round(Time.TotalMinutes, MidpointRounding.AwayFromZero))
+        If IsTimeOfDay Then
+            Minutes = ((Minutes Mod 1440) + 1440) Mod 1440
+            Return (Minutes \ 60).ToString("00") & ":" & (Minutes Mod 60).ToString("00")
+        End If
+        Return If(Minutes < 0, "-", "") & (Math.Abs(Minutes) \ 60).ToString() & ":" & (Math.Abs(Minutes) Mod 60).ToString("00")
+    End Function
+
 End Module

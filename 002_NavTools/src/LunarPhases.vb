@@ -57,7 +57,7 @@ Public Class LunarPhases
         Dim lowerBound = adt.ET
         ' ET is in Julian centuries, and the search steps one week at a time.
         Dim upperBound = lowerBound + 7.0 / 36525.0 ' 7 days in Julian centuries
-        For rnd = 0 To 13
+        For rnd As Integer = 0 To 13
             For phase As AppConstants.LunarPhases = AppConstants.LunarPhases.NewMoon To AppConstants.LunarPhases.LastQuarter
                 m_LunarPhase = phase
                 Dim lowerBnd = LunarPhaseFunction(lowerBound)

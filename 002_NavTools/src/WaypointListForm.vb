@@ -582,7 +582,7 @@ Public Class WaypointListForm
                                     itemFound = True
                                 End If
                             Case Else
-                                If item.Text.ToLower.Contains(m_WaypointSearchForm.WaypointName.ToLower, StringComparison.CurrentCultureIgnoreCase) OrElse
+                                If item.Text.ToLower.IndexOf(m_WaypointSearchForm.WaypointName.ToLower, StringComparison.CurrentCultureIgnoreCase) >= 0 OrElse
                                     item.Text.Similarity(m_WaypointSearchForm.WaypointName, False) >= 0.7 Then
                                     itemFound = True
                                 End If

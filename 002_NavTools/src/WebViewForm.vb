@@ -350,7 +350,7 @@ Public Class WebViewForm
         End Try
 
         Await m_WebView.EnsureCoreWebView2Async(WebViewEnvironment)
-        m_WebView.Source = New Uri(Path.Combine(Path.GetDirectoryName(Environment.ProcessPath), "WebResources\navtools.min.html"))
+        m_WebView.Source = New Uri(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "WebResources\navtools.min.html"))
     End Sub
 
     ''' <summary>
@@ -452,7 +452,7 @@ Public Class WebViewForm
     End Sub
 
     Private Shared Sub TransferRoute(Route As String)
-        Dim RouteParts() As String = Route.Split(","c, StringSplitOptions.None)
+        Dim RouteParts() As String = Route.Split({","c}, StringSplitOptions.None)
         Dim WpList As New WaypointList
         Dim WpID As Integer
         Dim OldPos As Position = Nothing
@@ -491,7 +491,7 @@ Public Class WebViewForm
     End Sub
 
     Private Sub TransferModify(Modify As String)
-        Dim ModifyOsm() As String = Modify.Split(","c, StringSplitOptions.None)
+        Dim ModifyOsm() As String = Modify.Split({","c}, StringSplitOptions.None)
 
         ' Data must be exactly four comma-separated fields: marker name, clicked ID, latitude,
         ' longitude. Any other count, or an ID or position that fails to parse, is dropped.

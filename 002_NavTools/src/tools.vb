@@ -67,7 +67,7 @@ Public Class Manoeuver
                             End If
                         End If
                     Else
-                        Result = If(M1.ComplianceWithColreg = RadarTarget.ComplianceWithColreg.COLREG_COMPLIANT, -1, 1)
+                        Result = If(M1.ComplianceWithColreg = RadarTarget.ComplianceWithColreg.OK, -1, 1)
                     End If
                     Return Result
                 End If

@@ -18,6 +18,7 @@ Namespace My
 
 #Region "Methods"
 
+#If NET6_0_OR_GREATER Then
 		''' <summary>
 		''' Defines the application default mode like high dots per inch ...
 		''' </summary>
@@ -26,6 +27,7 @@ Namespace My
 			e.HighDpiMode = HighDpiMode.DpiUnaware ' must be set here, setting with the Visual Studio Designer is not working correctly!
 
 		End Sub
+#End If
 
 		''' <summary>
 		''' This occurs before the application starts
