@@ -106,7 +106,10 @@ Partial Public Class MdiBaseForm
     Sub New()
         DoubleBuffered = True
         AllowDrop = True
-        m_MdiClient = New MdiClient
+        ' The form creates its own MdiClient as an MDI container (Mono does not make a form one
+        ' when an MdiClient is added to it).
+        IsMdiContainer = True
+        m_MdiClient = Controls.OfType(Of MdiClient)().First()
 
         ' >> Remove the border of the MdiClient control.
         Dim MethodInfoSetStyle As MethodInfo
@@ -119,12 +122,10 @@ Partial Public Class MdiBaseForm
         MethodInfoSetStyle.Invoke(m_MdiClient, {ControlStyles.UserPaint, True})
         MethodInfoSetStyle.Invoke(m_MdiClient, {ControlStyles.DoubleBuffer, True})
         MethodInfoSetStyle = Nothing
-        ' Reading Handle inside RemoveAllBorders creates the MdiClient window here, before it is
-        ' added to the form.
+        ' Reading Handle inside RemoveAllBorders creates the MdiClient window here.
         RemoveAllBorders(m_MdiClient)
 
         AutoScaleMode = AutoScaleMode.Font
-        Controls.Add(m_MdiClient)
         ' Assigned through the property, not the field, so m_ColorSet is built. Paint reads
         ' m_ColorSet.Item3 whenever ClientText is set, even for Standard.
         ClientColorScheme = ColorScheme.Standard
@@ -135,7 +136,8 @@ Partial Public Class MdiBaseForm
     Sub New(ClientText As String, Optional ColorScheme As ColorScheme = ColorScheme.Standard)
         DoubleBuffered = True
 
-        m_MdiClient = New MdiClient
+        IsMdiContainer = True
+        m_MdiClient = Controls.OfType(Of MdiClient)().First()
 
         ' >> Remove the border of the MdiClient control.
         Dim MethodInfoSetStyle As MethodInfo
@@ -148,7 +150,6 @@ Partial Public Class MdiBaseForm
         RemoveAllBorders(m_MdiClient)
 
         AutoScaleMode = AutoScaleMode.Font
-        Controls.Add(m_MdiClient)
 
         ' The scheme is set before ClientText so the colour set exists before the first repaint
         ' that draws text.

@@ -64,7 +64,7 @@ Namespace My
 			My.Application.MainForm = AppMainForm
 
 			'Set harmonic constituents file path
-			Dim HarConsPath As String = System.Windows.Forms.Application.StartupPath & "HarCons"
+			Dim HarConsPath As String = IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "HarCons")
 
 			If IO.File.Exists(HarConsPath) Then
 
