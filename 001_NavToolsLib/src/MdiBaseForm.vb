@@ -122,8 +122,6 @@ Partial Public Class MdiBaseForm
         MethodInfoSetStyle.Invoke(m_MdiClient, {ControlStyles.UserPaint, True})
         MethodInfoSetStyle.Invoke(m_MdiClient, {ControlStyles.DoubleBuffer, True})
         MethodInfoSetStyle = Nothing
-        ' Reading Handle inside RemoveAllBorders creates the MdiClient window here.
-        RemoveAllBorders(m_MdiClient)
 
         AutoScaleMode = AutoScaleMode.Font
         ' Assigned through the property, not the field, so m_ColorSet is built. Paint reads
@@ -147,7 +145,6 @@ Partial Public Class MdiBaseForm
         MethodInfoSetStyle.Invoke(m_MdiClient, {ControlStyles.UserPaint, True})
         MethodInfoSetStyle.Invoke(m_MdiClient, {ControlStyles.DoubleBuffer, True})
         MethodInfoSetStyle = Nothing
-        RemoveAllBorders(m_MdiClient)
 
         AutoScaleMode = AutoScaleMode.Font
 
@@ -167,6 +164,8 @@ Partial Public Class MdiBaseForm
         If m_MdiClientWrapper IsNot Nothing Then
             RemoveHandler m_MdiClientWrapper.WrapperScroll, AddressOf WrapperScrollHandler
         End If
+        ' The MdiClient window is created here, after the form's own, as Mono needs it.
+        RemoveAllBorders(m_MdiClient)
         m_MdiClientWrapper = New MdiClientWrapper
         ' Subclassing the MdiClient window lets WndProc see WM_HSCROLL and WM_VSCROLL, which
         ' MdiClient does not expose as events.

@@ -125,7 +125,8 @@ Public NotInheritable Class AppMainForm
         m_OverlayForm = New OverlayForm()
         m_OverlayForm.Show()
 
-        Me.Visible = True
+        ' Shown once OnLoad has returned: Mono cannot show a form from inside its own Load.
+        BeginInvoke(Sub() Me.Visible = True)
 
         If (String.IsNullOrEmpty(My.GlobalVariables.Settings.DefaultPath) OrElse Not IO.Directory.Exists(My.GlobalVariables.Settings.DefaultPath)) Then
             My.GlobalVariables.Settings.DefaultPath = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
