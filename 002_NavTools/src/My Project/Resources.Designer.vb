@@ -49,7 +49,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to _until.
+        '''   Looks up a localized string similar to to.
         ''' </summary>
         Public ReadOnly Property _until() As String
             Get
@@ -58,7 +58,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to A4Missing.
+        '''   Looks up a localized string similar to The printer offers no A4 paper. The almanac cannot be printed..
         ''' </summary>
         Public ReadOnly Property A4Missing() As String
             Get
@@ -67,7 +67,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AB.
+        '''   Looks up a localized string similar to always bright (twilight all night).
         ''' </summary>
         Public ReadOnly Property AB() As String
             Get
@@ -76,7 +76,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ABA.
+        '''   Looks up a localized string similar to AB.
         ''' </summary>
         Public ReadOnly Property ABA() As String
             Get
@@ -85,7 +85,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AC.
+        '''   Looks up a localized string similar to Total corr.
         ''' </summary>
         Public ReadOnly Property AC() As String
             Get
@@ -94,7 +94,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Acronyms.
+        '''   Looks up a localized string similar to Abbreviations.
         ''' </summary>
         Public ReadOnly Property Acronyms() As String
             Get
@@ -103,7 +103,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AD.
+        '''   Looks up a localized string similar to always dark (no twilight).
         ''' </summary>
         Public ReadOnly Property AD() As String
             Get
@@ -112,7 +112,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ADA.
+        '''   Looks up a localized string similar to AD.
         ''' </summary>
         Public ReadOnly Property ADA() As String
             Get
@@ -121,7 +121,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AddAltCorr.
+        '''   Looks up a localized string similar to Additional correction of .
         ''' </summary>
         Public ReadOnly Property AddAltCorr() As String
             Get
@@ -130,7 +130,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Adj.
+        '''   Looks up a localized string similar to Corr.
         ''' </summary>
         Public ReadOnly Property Adj() As String
             Get
@@ -148,7 +148,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AllRegions.
+        '''   Looks up a localized string similar to All regions.
         ''' </summary>
         Public ReadOnly Property AllRegions() As String
             Get
@@ -157,7 +157,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AllTimesZT.
+        '''   Looks up a localized string similar to All times in ZT.
         ''' </summary>
         Public ReadOnly Property AllTimesZT() As String
             Get
@@ -184,7 +184,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AnyTimeZT.
+        '''   Looks up a localized string similar to All times ZT = UT # h.
         ''' </summary>
         Public ReadOnly Property AnyTimeZT() As String
             Get
@@ -193,7 +193,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to appr.
+        '''   Looks up a localized string similar to approx..
         ''' </summary>
         Public ReadOnly Property appr() As String
             Get
@@ -211,7 +211,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AppStop.
+        '''   Looks up a localized string similar to NavTools will now close..
         ''' </summary>
         Public ReadOnly Property AppStop() As String
             Get
@@ -229,7 +229,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AriesHeadline.
+        '''   Looks up a localized string similar to ARIES.
         ''' </summary>
         Public ReadOnly Property AriesHeadline() As String
             Get
@@ -238,7 +238,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AriesHeadlineSmall.
+        '''   Looks up a localized string similar to Aries.
         ''' </summary>
         Public ReadOnly Property AriesHeadlineSmall() As String
             Get
@@ -262,7 +262,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AstroTwL.
+        '''   Looks up a localized string similar to Astronomical twilight.
         ''' </summary>
         Public ReadOnly Property AstroTwL() As String
             Get
@@ -280,7 +280,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AV.
+        '''   Looks up a localized string similar to always visible (circumpolar).
         ''' </summary>
         Public ReadOnly Property AV() As String
             Get
@@ -289,7 +289,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AVA.
+        '''   Looks up a localized string similar to AV.
         ''' </summary>
         Public ReadOnly Property AVA() As String
             Get
@@ -298,7 +298,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to AverageCurrent.
+        '''   Looks up a localized string similar to Average current: .
         ''' </summary>
         Public ReadOnly Property AverageCurrent() As String
             Get
@@ -352,7 +352,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Bearing.
+        '''   Looks up a localized string similar to bearing.
         ''' </summary>
         Public ReadOnly Property Bearing() As String
             Get
@@ -370,7 +370,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Brightness.
+        '''   Looks up a localized string similar to Magnitude.
         ''' </summary>
         Public ReadOnly Property Brightness() As String
             Get
@@ -388,7 +388,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to CelBody.
+        '''   Looks up a localized string similar to Body.
         ''' </summary>
         Public ReadOnly Property CelBody() As String
             Get
@@ -397,7 +397,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to CivilTwL.
+        '''   Looks up a localized string similar to Civil twilight.
         ''' </summary>
         Public ReadOnly Property CivilTwL() As String
             Get
@@ -406,7 +406,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to CM.
+        '''   Looks up a localized string similar to Cardinal mark.
         ''' </summary>
         Public ReadOnly Property CM() As String
             Get
@@ -448,7 +448,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to CorrMoon.
+        '''   Looks up a localized string similar to Moon altitude correction.
         ''' </summary>
         Public ReadOnly Property CorrMoon() As String
             Get
@@ -466,7 +466,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to CrossBearing.
+        '''   Looks up a localized string similar to Cross bearing.
         ''' </summary>
         Public ReadOnly Property CrossBearing() As String
             Get
@@ -484,7 +484,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to CurrentCalc.
+        '''   Looks up a localized string similar to Current calculation.
         ''' </summary>
         Public ReadOnly Property CurrentCalc() As String
             Get
@@ -493,7 +493,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to CurrentPlot.
+        '''   Looks up a localized string similar to Current vectors.
         ''' </summary>
         Public ReadOnly Property CurrentPlot() As String
             Get
@@ -502,7 +502,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to CurrentTriangle.
+        '''   Looks up a localized string similar to Current triangle.
         ''' </summary>
         Public ReadOnly Property CurrentTriangle() As String
             Get
@@ -511,7 +511,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to CurrentVec.
+        '''   Looks up a localized string similar to Current.
         ''' </summary>
         Public ReadOnly Property CurrentVec() As String
             Get
@@ -520,7 +520,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to DataSource.
+        '''   Looks up a localized string similar to Source: .
         ''' </summary>
         Public ReadOnly Property DataSource() As String
             Get
@@ -529,7 +529,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to DayAfterSymb.
+        '''   Looks up a localized string similar to ».
         ''' </summary>
         Public ReadOnly Property DayAfterSymb() As String
             Get
@@ -538,7 +538,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to DayBeforeSymb.
+        '''   Looks up a localized string similar to «.
         ''' </summary>
         Public ReadOnly Property DayBeforeSymb() As String
             Get
@@ -574,7 +574,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to DisclaimerNA.
+        '''   Looks up a localized string similar to Computed by NavTools. Check the values against an official nautical almanac before relying on them..
         ''' </summary>
         Public ReadOnly Property DisclaimerNA() As String
             Get
@@ -583,7 +583,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to DoF.
+        '''   Looks up a localized string similar to Duration of fall.
         ''' </summary>
         Public ReadOnly Property DoF() As String
             Get
@@ -601,7 +601,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to DoR.
+        '''   Looks up a localized string similar to Duration of rise.
         ''' </summary>
         Public ReadOnly Property DoR() As String
             Get
@@ -610,7 +610,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Down.
+        '''   Looks up a localized string similar to Set.
         ''' </summary>
         Public ReadOnly Property Down() As String
             Get
@@ -637,7 +637,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to EclipticHor.
+        '''   Looks up a localized string similar to Ecliptic to horizon.
         ''' </summary>
         Public ReadOnly Property EclipticHor() As String
             Get
@@ -646,7 +646,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ErrorEccAnom.
+        '''   Looks up a localized string similar to The orbit calculation (Kepler's equation) did not converge. The planet position is not valid..
         ''' </summary>
         Public ReadOnly Property ErrorEccAnom() As String
             Get
@@ -655,7 +655,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ErrorNoConstSpeed.
+        '''   Looks up a localized string similar to The target's speed is not constant..
         ''' </summary>
         Public ReadOnly Property ErrorNoConstSpeed() As String
             Get
@@ -664,7 +664,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ErrorNotCoherent.
+        '''   Looks up a localized string similar to The plotted positions do not fit together..
         ''' </summary>
         Public ReadOnly Property ErrorNotCoherent() As String
             Get
@@ -673,7 +673,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ErrorNotStraightLine.
+        '''   Looks up a localized string similar to The plotted positions do not lie on a straight line..
         ''' </summary>
         Public ReadOnly Property ErrorNotStraightLine() As String
             Get
@@ -688,7 +688,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ES.
+        '''   Looks up a localized string similar to Ebb stand.
         ''' </summary>
         Public ReadOnly Property ES() As String
             Get
@@ -706,7 +706,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to EventFD.
+        '''   Looks up a localized string similar to event on the following day.
         ''' </summary>
         Public ReadOnly Property EventFD() As String
             Get
@@ -715,7 +715,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to EventPD.
+        '''   Looks up a localized string similar to event on the previous day.
         ''' </summary>
         Public ReadOnly Property EventPD() As String
             Get
@@ -733,7 +733,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Follower.
+        '''   Looks up a localized string similar to No relative motion: the target keeps own course and speed..
         ''' </summary>
         Public ReadOnly Property Follower() As String
             Get
@@ -754,7 +754,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to FoT.
+        '''   Looks up a localized string similar to Fall of tide.
         ''' </summary>
         Public ReadOnly Property FoT() As String
             Get
@@ -772,7 +772,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to FS.
+        '''   Looks up a localized string similar to Flood stand.
         ''' </summary>
         Public ReadOnly Property FS() As String
             Get
@@ -781,7 +781,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to GCS.
+        '''   Looks up a localized string similar to Great circle sailing.
         ''' </summary>
         Public ReadOnly Property GCS() As String
             Get
@@ -790,7 +790,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Geodata.
+        '''   Looks up a localized string similar to geodata.
         ''' </summary>
         Public ReadOnly Property Geodata() As String
             Get
@@ -799,7 +799,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to GeodataZip.
+        '''   Looks up a localized string similar to geodata, zipped.
         ''' </summary>
         Public ReadOnly Property GeodataZip() As String
             Get
@@ -817,7 +817,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to GroundVec.
+        '''   Looks up a localized string similar to Course and speed over ground: .
         ''' </summary>
         Public ReadOnly Property GroundVec() As String
             Get
@@ -835,7 +835,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to HarConsFileMissing.
+        '''   Looks up a localized string similar to The file of harmonic constants was not found. Tide predictions are not available..
         ''' </summary>
         Public ReadOnly Property HarConsFileMissing() As String
             Get
@@ -844,7 +844,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to HE.
+        '''   Looks up a localized string similar to HE (m).
         ''' </summary>
         Public ReadOnly Property HE() As String
             Get
@@ -853,7 +853,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to HeightOfEye.
+        '''   Looks up a localized string similar to Height of eye (m).
         ''' </summary>
         Public ReadOnly Property HeightOfEye() As String
             Get
@@ -862,7 +862,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to HelpFileName.
+        '''   Looks up a localized string similar to /NavTools.chm.
         ''' </summary>
         Public ReadOnly Property HelpFileName() As String
             Get
@@ -871,7 +871,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to HistCPA.
+        '''   Looks up a localized string similar to The CPA has already passed..
         ''' </summary>
         Public ReadOnly Property HistCPA() As String
             Get
@@ -880,7 +880,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to HorAngle.
+        '''   Looks up a localized string similar to Horizontal angle.
         ''' </summary>
         Public ReadOnly Property HorAngle() As String
             Get
@@ -889,7 +889,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to HorParall.
+        '''   Looks up a localized string similar to Horizontal parallax (HP).
         ''' </summary>
         Public ReadOnly Property HorParall() As String
             Get
@@ -898,7 +898,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Hour.
+        '''   Looks up a localized string similar to hour.
         ''' </summary>
         Public ReadOnly Property Hour() As String
             Get
@@ -916,7 +916,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to hr.
+        '''   Looks up a localized string similar to h.
         ''' </summary>
         Public ReadOnly Property hr() As String
             Get
@@ -934,7 +934,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to IDM.
+        '''   Looks up a localized string similar to Isolated danger mark.
         ''' </summary>
         Public ReadOnly Property IDM() As String
             Get
@@ -943,7 +943,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ImageSource.
+        '''   Looks up a localized string similar to World map image: public domain.
         ''' </summary>
         Public ReadOnly Property ImageSource() As String
             Get
@@ -952,7 +952,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Increment.
+        '''   Looks up a localized string similar to Incr..
         ''' </summary>
         Public ReadOnly Property Increment() As String
             Get
@@ -961,7 +961,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to InfoNextInstance.
+        '''   Looks up a localized string similar to NavTools is already running..
         ''' </summary>
         Public ReadOnly Property InfoNextInstance() As String
             Get
@@ -970,7 +970,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to InfoUpdate.
+        '''   Looks up a localized string similar to A new version of NavTools is available..
         ''' </summary>
         Public ReadOnly Property InfoUpdate() As String
             Get
@@ -1033,7 +1033,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to LatLimitNotAccount.
+        '''   Looks up a localized string similar to The limiting latitude was not used: the great circle does not reach it..
         ''' </summary>
         Public ReadOnly Property LatLimitNotAccount() As String
             Get
@@ -1042,7 +1042,16 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to LicenseFileName.
+        '''   Looks up a localized string similar to NavTools is provided as is, without warranty of any kind..
+        ''' </summary>
+        Public ReadOnly Property License() As String
+            Get
+                Return ResourceManager.GetString("License", resourceCulture)
+            End Get
+        End Property
+
+        ''' <summary>
+        '''   Looks up a localized string similar to License.
         ''' </summary>
         Public ReadOnly Property LicenseFileName() As String
             Get
@@ -1060,7 +1069,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to LM.
+        '''   Looks up a localized string similar to Lateral mark.
         ''' </summary>
         Public ReadOnly Property LM() As String
             Get
@@ -1120,7 +1129,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to MarkRoute.
+        '''   Looks up a localized string similar to Show route.
         ''' </summary>
         Public ReadOnly Property MarkRoute() As String
             Get
@@ -1138,7 +1147,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Meter.
+        '''   Looks up a localized string similar to m.
         ''' </summary>
         Public ReadOnly Property Meter() As String
             Get
@@ -1147,7 +1156,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to MidChannel.
+        '''   Looks up a localized string similar to Safe water mark.
         ''' </summary>
         Public ReadOnly Property MidChannel() As String
             Get
@@ -1174,7 +1183,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to MoonDiam.
+        '''   Looks up a localized string similar to Moon diameter.
         ''' </summary>
         Public ReadOnly Property MoonDiam() As String
             Get
@@ -1183,7 +1192,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to MoonHeadline.
+        '''   Looks up a localized string similar to MOON.
         ''' </summary>
         Public ReadOnly Property MoonHeadline() As String
             Get
@@ -1192,7 +1201,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to MoonLL.
+        '''   Looks up a localized string similar to Moon LL.
         ''' </summary>
         Public ReadOnly Property MoonLL() As String
             Get
@@ -1201,7 +1210,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to MoonLowerLimb.
+        '''   Looks up a localized string similar to , Moon lower limb.
         ''' </summary>
         Public ReadOnly Property MoonLowerLimb() As String
             Get
@@ -1210,7 +1219,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to MoonRemark.
+        '''   Looks up a localized string similar to Upper limb: subtract the Moon's diameter from the correction..
         ''' </summary>
         Public ReadOnly Property MoonRemark() As String
             Get
@@ -1219,7 +1228,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to MoonUL.
+        '''   Looks up a localized string similar to Moon UL.
         ''' </summary>
         Public ReadOnly Property MoonUL() As String
             Get
@@ -1237,7 +1246,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to MP.
+        '''   Looks up a localized string similar to Mer. pass..
         ''' </summary>
         Public ReadOnly Property MP() As String
             Get
@@ -1264,7 +1273,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to NauticTwL.
+        '''   Looks up a localized string similar to Nautical twilight.
         ''' </summary>
         Public ReadOnly Property NauticTwL() As String
             Get
@@ -1273,7 +1282,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to NavLight.
+        '''   Looks up a localized string similar to Navigation light.
         ''' </summary>
         Public ReadOnly Property NavLight() As String
             Get
@@ -1315,7 +1324,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to NoHit.
+        '''   Looks up a localized string similar to No match found.
         ''' </summary>
         Public ReadOnly Property NoHit() As String
             Get
@@ -1324,7 +1333,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to NoOrInexactSolution.
+        '''   Looks up a localized string similar to No solution or an inexact one..
         ''' </summary>
         Public ReadOnly Property NoOrInexactSolution() As String
             Get
@@ -1333,7 +1342,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to NoSolution.
+        '''   Looks up a localized string similar to No solution. Please check the input..
         ''' </summary>
         Public ReadOnly Property NoSolution() As String
             Get
@@ -1342,7 +1351,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to NotSaved.
+        '''   Looks up a localized string similar to not saved.
         ''' </summary>
         Public ReadOnly Property NotSaved() As String
             Get
@@ -1351,7 +1360,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Number.
+        '''   Looks up a localized string similar to No. .
         ''' </summary>
         Public ReadOnly Property Number() As String
             Get
@@ -1360,7 +1369,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to NV.
+        '''   Looks up a localized string similar to never visible (always below the horizon).
         ''' </summary>
         Public ReadOnly Property NV() As String
             Get
@@ -1369,7 +1378,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to NVA.
+        '''   Looks up a localized string similar to NV.
         ''' </summary>
         Public ReadOnly Property NVA() As String
             Get
@@ -1396,7 +1405,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Object1.
+        '''   Looks up a localized string similar to 1st object.
         ''' </summary>
         Public ReadOnly Property Object1() As String
             Get
@@ -1405,7 +1414,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Object2.
+        '''   Looks up a localized string similar to 2nd object.
         ''' </summary>
         Public ReadOnly Property Object2() As String
             Get
@@ -1414,7 +1423,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Object3.
+        '''   Looks up a localized string similar to 3rd object.
         ''' </summary>
         Public ReadOnly Property Object3() As String
             Get
@@ -1423,7 +1432,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ObsAlt.
+        '''   Looks up a localized string similar to Obs. alt..
         ''' </summary>
         Public ReadOnly Property ObsAlt() As String
             Get
@@ -1432,7 +1441,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ObservedAltitude.
+        '''   Looks up a localized string similar to observed altitude.
         ''' </summary>
         Public ReadOnly Property ObservedAltitude() As String
             Get
@@ -1441,7 +1450,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ofNA.
+        '''   Looks up a localized string similar to in the Nautical Almanac.
         ''' </summary>
         Public ReadOnly Property ofNA() As String
             Get
@@ -1450,7 +1459,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to onon.
+        '''   Looks up a localized string similar to to.
         ''' </summary>
         Public ReadOnly Property onon() As String
             Get
@@ -1459,7 +1468,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OrigAndDestIdentical.
+        '''   Looks up a localized string similar to Departure and destination are identical..
         ''' </summary>
         Public ReadOnly Property OrigAndDestIdentical() As String
             Get
@@ -1468,7 +1477,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OrigAndPassIdentical.
+        '''   Looks up a localized string similar to Departure and the object to pass are identical..
         ''' </summary>
         Public ReadOnly Property OrigAndPassIdentical() As String
             Get
@@ -1477,7 +1486,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Origin.
+        '''   Looks up a localized string similar to Departure.
         ''' </summary>
         Public ReadOnly Property Origin() As String
             Get
@@ -1486,7 +1495,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmAttribution.
+        '''   Looks up a localized string similar to © OpenStreetMap contributors.
         ''' </summary>
         Public ReadOnly Property OsmAttribution() As String
             Get
@@ -1495,7 +1504,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmButtonBing.
+        '''   Looks up a localized string similar to Bing aerial view.
         ''' </summary>
         Public ReadOnly Property OsmButtonBing() As String
             Get
@@ -1504,7 +1513,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmButtonFindGeolocation.
+        '''   Looks up a localized string similar to Find a place.
         ''' </summary>
         Public ReadOnly Property OsmButtonFindGeolocation() As String
             Get
@@ -1513,7 +1522,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmButtonMarineTraffic.
+        '''   Looks up a localized string similar to Show ship traffic (MarineTraffic).
         ''' </summary>
         Public ReadOnly Property OsmButtonMarineTraffic() As String
             Get
@@ -1522,7 +1531,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmButtonMarker.
+        '''   Looks up a localized string similar to Set a marker.
         ''' </summary>
         Public ReadOnly Property OsmButtonMarker() As String
             Get
@@ -1531,7 +1540,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmButtonSolar.
+        '''   Looks up a localized string similar to Show day, twilight and night.
         ''' </summary>
         Public ReadOnly Property OsmButtonSolar() As String
             Get
@@ -1540,7 +1549,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmCreateRoute.
+        '''   Looks up a localized string similar to Create a route.
         ''' </summary>
         Public ReadOnly Property OsmCreateRoute() As String
             Get
@@ -1549,7 +1558,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmInputEnterGeolocation.
+        '''   Looks up a localized string similar to Enter a place name.
         ''' </summary>
         Public ReadOnly Property OsmInputEnterGeolocation() As String
             Get
@@ -1558,7 +1567,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmModify.
+        '''   Looks up a localized string similar to Modify the route.
         ''' </summary>
         Public ReadOnly Property OsmModify() As String
             Get
@@ -1567,7 +1576,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmOnlineError.
+        '''   Looks up a localized string similar to Map not available: no connection to the map server.
         ''' </summary>
         Public ReadOnly Property OsmOnlineError() As String
             Get
@@ -1576,7 +1585,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmUnload.
+        '''   Looks up a localized string similar to Closing the map.
         ''' </summary>
         Public ReadOnly Property OsmUnload() As String
             Get
@@ -1585,7 +1594,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmZoomIn.
+        '''   Looks up a localized string similar to Zoom in.
         ''' </summary>
         Public ReadOnly Property OsmZoomIn() As String
             Get
@@ -1594,7 +1603,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OsmZoomOut.
+        '''   Looks up a localized string similar to Zoom out.
         ''' </summary>
         Public ReadOnly Property OsmZoomOut() As String
             Get
@@ -1603,7 +1612,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OtherWaypoint.
+        '''   Looks up a localized string similar to Other waypoint.
         ''' </summary>
         Public ReadOnly Property OtherWaypoint() As String
             Get
@@ -1612,7 +1621,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Overflow.
+        '''   Looks up a localized string similar to The result is too large. Please check the angle and the distance..
         ''' </summary>
         Public ReadOnly Property Overflow() As String
             Get
@@ -1621,7 +1630,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to OwnSpeedTooSmall.
+        '''   Looks up a localized string similar to Own speed is too low to reach the other vessel..
         ''' </summary>
         Public ReadOnly Property OwnSpeedTooSmall() As String
             Get
@@ -1630,7 +1639,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Passage.
+        '''   Looks up a localized string similar to Passing.
         ''' </summary>
         Public ReadOnly Property Passage() As String
             Get
@@ -1639,7 +1648,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to PassPoint.
+        '''   Looks up a localized string similar to Object to pass.
         ''' </summary>
         Public ReadOnly Property PassPoint() As String
             Get
@@ -1648,7 +1657,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to PassTooLarge.
+        '''   Looks up a localized string similar to The passing distance is larger than the distance to the object..
         ''' </summary>
         Public ReadOnly Property PassTooLarge() As String
             Get
@@ -1663,7 +1672,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Ph.
+        '''   Looks up a localized string similar to Phase.
         ''' </summary>
         Public ReadOnly Property Ph() As String
             Get
@@ -1681,7 +1690,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Planet.
+        '''   Looks up a localized string similar to Planets.
         ''' </summary>
         Public ReadOnly Property Planet() As String
             Get
@@ -1690,7 +1699,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Planets.
+        '''   Looks up a localized string similar to planets.
         ''' </summary>
         Public ReadOnly Property Planets() As String
             Get
@@ -1708,7 +1717,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Port.
+        '''   Looks up a localized string similar to port.
         ''' </summary>
         Public ReadOnly Property Port() As String
             Get
@@ -1717,7 +1726,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to PositionsIdentical.
+        '''   Looks up a localized string similar to The two positions are identical..
         ''' </summary>
         Public ReadOnly Property PositionsIdentical() As String
             Get
@@ -1726,7 +1735,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to PrintJobRunning.
+        '''   Looks up a localized string similar to A print job is still running. Please wait until it has finished..
         ''' </summary>
         Public ReadOnly Property PrintJobRunning() As String
             Get
@@ -1735,7 +1744,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to PrintPreview.
+        '''   Looks up a localized string similar to Print preview.
         ''' </summary>
         Public ReadOnly Property PrintPreview() As String
             Get
@@ -1744,7 +1753,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to PrintPreviewError.
+        '''   Looks up a localized string similar to The print preview cannot be shown. Is a printer installed?.
         ''' </summary>
         Public ReadOnly Property PrintPreviewError() As String
             Get
@@ -1753,7 +1762,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to QuestionFinish.
+        '''   Looks up a localized string similar to Do you want to quit NavTools?.
         ''' </summary>
         Public ReadOnly Property QuestionFinish() As String
             Get
@@ -1771,7 +1780,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to RadarTarget.
+        '''   Looks up a localized string similar to Target.
         ''' </summary>
         Public ReadOnly Property RadarTarget() As String
             Get
@@ -1780,7 +1789,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to RaRB.
+        '''   Looks up a localized string similar to RB.
         ''' </summary>
         Public ReadOnly Property RaRB() As String
             Get
@@ -1807,7 +1816,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to RemoveBearing_1.
+        '''   Looks up a localized string similar to Remove the.
         ''' </summary>
         Public ReadOnly Property RemoveBearing_1() As String
             Get
@@ -1816,7 +1825,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to RemoveBearing_2.
+        '''   Looks up a localized string similar to bearing?.
         ''' </summary>
         Public ReadOnly Property RemoveBearing_2() As String
             Get
@@ -1825,7 +1834,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to RemoveTarget.
+        '''   Looks up a localized string similar to Remove target _?.
         ''' </summary>
         Public ReadOnly Property RemoveTarget() As String
             Get
@@ -1843,7 +1852,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to RightClick.
+        '''   Looks up a localized string similar to Position copied to the clipboard.
         ''' </summary>
         Public ReadOnly Property RightClick() As String
             Get
@@ -1861,7 +1870,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to RoT.
+        '''   Looks up a localized string similar to Rise of tide.
         ''' </summary>
         Public ReadOnly Property RoT() As String
             Get
@@ -1870,7 +1879,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to RoutePoint.
+        '''   Looks up a localized string similar to Route point.
         ''' </summary>
         Public ReadOnly Property RoutePoint() As String
             Get
@@ -1879,7 +1888,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Rule19b.
+        '''   Looks up a localized string similar to Rule 19(b): safe speed in restricted visibility.
         ''' </summary>
         Public ReadOnly Property Rule19b() As String
             Get
@@ -1888,7 +1897,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Rule19d.
+        '''   Looks up a localized string similar to Rule 19(d): avoid turning to port or towards a vessel abeam.
         ''' </summary>
         Public ReadOnly Property Rule19d() As String
             Get
@@ -1897,7 +1906,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Rule8d.
+        '''   Looks up a localized string similar to Rule 8(d): pass at a safe distance.
         ''' </summary>
         Public ReadOnly Property Rule8d() As String
             Get
@@ -1933,7 +1942,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ScreenWarning.
+        '''   Looks up a localized string similar to The screen is too small for NavTools..
         ''' </summary>
         Public ReadOnly Property ScreenWarning() As String
             Get
@@ -1969,7 +1978,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SearchResult.
+        '''   Looks up a localized string similar to match.
         ''' </summary>
         Public ReadOnly Property SearchResult() As String
             Get
@@ -1978,7 +1987,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SearchResults.
+        '''   Looks up a localized string similar to matches.
         ''' </summary>
         Public ReadOnly Property SearchResults() As String
             Get
@@ -1987,7 +1996,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to sec.
+        '''   Looks up a localized string similar to s.
         ''' </summary>
         Public ReadOnly Property sec() As String
             Get
@@ -1996,7 +2005,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SelectDefaultFolder.
+        '''   Looks up a localized string similar to Select the default folder for waypoint files.
         ''' </summary>
         Public ReadOnly Property SelectDefaultFolder() As String
             Get
@@ -2005,7 +2014,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SeriousError.
+        '''   Looks up a localized string similar to A serious error has occurred..
         ''' </summary>
         Public ReadOnly Property SeriousError() As String
             Get
@@ -2023,7 +2032,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SM.
+        '''   Looks up a localized string similar to Special mark.
         ''' </summary>
         Public ReadOnly Property SM() As String
             Get
@@ -2041,7 +2050,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Starboard.
+        '''   Looks up a localized string similar to starboard.
         ''' </summary>
         Public ReadOnly Property Starboard() As String
             Get
@@ -2050,7 +2059,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to StarChart.
+        '''   Looks up a localized string similar to Star chart.
         ''' </summary>
         Public ReadOnly Property StarChart() As String
             Get
@@ -2059,7 +2068,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to StarName.
+        '''   Looks up a localized string similar to Star.
         ''' </summary>
         Public ReadOnly Property StarName() As String
             Get
@@ -2068,7 +2077,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to StarNamesList.
+        '''   Looks up a localized string similar to Navigational stars.
         ''' </summary>
         Public ReadOnly Property StarNamesList() As String
             Get
@@ -2077,7 +2086,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to StarPlanet.
+        '''   Looks up a localized string similar to , stars and planets.
         ''' </summary>
         Public ReadOnly Property StarPlanet() As String
             Get
@@ -2086,7 +2095,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to StarsHeadline.
+        '''   Looks up a localized string similar to STARS.
         ''' </summary>
         Public ReadOnly Property StarsHeadline() As String
             Get
@@ -2095,7 +2104,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to StartAnimation.
+        '''   Looks up a localized string similar to Animate.
         ''' </summary>
         Public ReadOnly Property StartAnimation() As String
             Get
@@ -2104,7 +2113,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to StDev.
+        '''   Looks up a localized string similar to Std. dev..
         ''' </summary>
         Public ReadOnly Property StDev() As String
             Get
@@ -2113,7 +2122,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to StopAnimation.
+        '''   Looks up a localized string similar to Stop.
         ''' </summary>
         Public ReadOnly Property StopAnimation() As String
             Get
@@ -2122,7 +2131,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to straight.
+        '''   Looks up a localized string similar to dead.
         ''' </summary>
         Public ReadOnly Property straight() As String
             Get
@@ -2131,7 +2140,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SubtitleNA.
+        '''   Looks up a localized string similar to Sun, Moon, Aries, planets and stars.
         ''' </summary>
         Public ReadOnly Property SubtitleNA() As String
             Get
@@ -2149,7 +2158,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SunHeadline.
+        '''   Looks up a localized string similar to SUN.
         ''' </summary>
         Public ReadOnly Property SunHeadline() As String
             Get
@@ -2158,7 +2167,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SunLL.
+        '''   Looks up a localized string similar to Sun LL.
         ''' </summary>
         Public ReadOnly Property SunLL() As String
             Get
@@ -2167,7 +2176,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SunLowerLimb.
+        '''   Looks up a localized string similar to , Sun lower limb.
         ''' </summary>
         Public ReadOnly Property SunLowerLimb() As String
             Get
@@ -2176,7 +2185,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SunUL.
+        '''   Looks up a localized string similar to Sun UL.
         ''' </summary>
         Public ReadOnly Property SunUL() As String
             Get
@@ -2185,7 +2194,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to SunUpperLimb.
+        '''   Looks up a localized string similar to , Sun upper limb.
         ''' </summary>
         Public ReadOnly Property SunUpperLimb() As String
             Get
@@ -2203,7 +2212,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TargetCenter.
+        '''   Looks up a localized string similar to Centre object.
         ''' </summary>
         Public ReadOnly Property TargetCenter() As String
             Get
@@ -2212,7 +2221,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TargetLeft.
+        '''   Looks up a localized string similar to Left object.
         ''' </summary>
         Public ReadOnly Property TargetLeft() As String
             Get
@@ -2221,7 +2230,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TargetRight.
+        '''   Looks up a localized string similar to Right object.
         ''' </summary>
         Public ReadOnly Property TargetRight() As String
             Get
@@ -2257,7 +2266,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TD.
+        '''   Looks up a localized string similar to Time zone.
         ''' </summary>
         Public ReadOnly Property TD() As String
             Get
@@ -2266,7 +2275,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TextFileEmpty.
+        '''   Looks up a localized string similar to The text could not be loaded..
         ''' </summary>
         Public ReadOnly Property TextFileEmpty() As String
             Get
@@ -2275,7 +2284,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TidalDatum.
+        '''   Looks up a localized string similar to Datum: .
         ''' </summary>
         Public ReadOnly Property TidalDatum() As String
             Get
@@ -2284,7 +2293,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_AAF.
+        '''   Looks up a localized string similar to Atlantic, Africa.
         ''' </summary>
         Public ReadOnly Property Tides_AAF() As String
             Get
@@ -2293,7 +2302,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_AEU.
+        '''   Looks up a localized string similar to Atlantic, Europe.
         ''' </summary>
         Public ReadOnly Property Tides_AEU() As String
             Get
@@ -2302,7 +2311,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_AIS.
+        '''   Looks up a localized string similar to Atlantic islands.
         ''' </summary>
         Public ReadOnly Property Tides_AIS() As String
             Get
@@ -2311,7 +2320,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_ANA.
+        '''   Looks up a localized string similar to Atlantic, North America.
         ''' </summary>
         Public ReadOnly Property Tides_ANA() As String
             Get
@@ -2320,7 +2329,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_ANT.
+        '''   Looks up a localized string similar to Antarctica.
         ''' </summary>
         Public ReadOnly Property Tides_ANT() As String
             Get
@@ -2329,7 +2338,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_ASA.
+        '''   Looks up a localized string similar to Atlantic, South America.
         ''' </summary>
         Public ReadOnly Property Tides_ASA() As String
             Get
@@ -2338,7 +2347,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_CAR.
+        '''   Looks up a localized string similar to Caribbean Sea.
         ''' </summary>
         Public ReadOnly Property Tides_CAR() As String
             Get
@@ -2347,7 +2356,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_GIA.
+        '''   Looks up a localized string similar to Greenland, Iceland and Arctic.
         ''' </summary>
         Public ReadOnly Property Tides_GIA() As String
             Get
@@ -2356,7 +2365,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_GOM.
+        '''   Looks up a localized string similar to Gulf of Mexico.
         ''' </summary>
         Public ReadOnly Property Tides_GOM() As String
             Get
@@ -2365,7 +2374,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_IOC.
+        '''   Looks up a localized string similar to Indian Ocean.
         ''' </summary>
         Public ReadOnly Property Tides_IOC() As String
             Get
@@ -2374,7 +2383,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_MED.
+        '''   Looks up a localized string similar to Mediterranean Sea.
         ''' </summary>
         Public ReadOnly Property Tides_MED() As String
             Get
@@ -2383,7 +2392,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_PAO.
+        '''   Looks up a localized string similar to Pacific, Australia and Oceania.
         ''' </summary>
         Public ReadOnly Property Tides_PAO() As String
             Get
@@ -2392,7 +2401,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_PAS.
+        '''   Looks up a localized string similar to Pacific, Asia.
         ''' </summary>
         Public ReadOnly Property Tides_PAS() As String
             Get
@@ -2401,7 +2410,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_PCA.
+        '''   Looks up a localized string similar to Pacific, Central America.
         ''' </summary>
         Public ReadOnly Property Tides_PCA() As String
             Get
@@ -2410,7 +2419,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_PNA.
+        '''   Looks up a localized string similar to Pacific, North America.
         ''' </summary>
         Public ReadOnly Property Tides_PNA() As String
             Get
@@ -2419,7 +2428,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to Tides_PSA.
+        '''   Looks up a localized string similar to Pacific, South America.
         ''' </summary>
         Public ReadOnly Property Tides_PSA() As String
             Get
@@ -2428,7 +2437,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TitleNA.
+        '''   Looks up a localized string similar to Nautical Almanac.
         ''' </summary>
         Public ReadOnly Property TitleNA() As String
             Get
@@ -2437,7 +2446,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TOfIncr.
+        '''   Looks up a localized string similar to Increments and corrections.
         ''' </summary>
         Public ReadOnly Property TOfIncr() As String
             Get
@@ -2446,7 +2455,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipATT.
+        '''   Looks up a localized string similar to Use these times and heights for the rule of twelfths.
         ''' </summary>
         Public ReadOnly Property ToolTipATT() As String
             Get
@@ -2455,7 +2464,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipConstPosLine.
+        '''   Looks up a localized string similar to Circle of position.
         ''' </summary>
         Public ReadOnly Property ToolTipConstPosLine() As String
             Get
@@ -2464,7 +2473,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipConstPosLine_1.
+        '''   Looks up a localized string similar to The ship lies on a circle through both objects..
         ''' </summary>
         Public ReadOnly Property ToolTipConstPosLine_1() As String
             Get
@@ -2473,7 +2482,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipConstPosLine_2.
+        '''   Looks up a localized string similar to Angle over 90°: the centre of the circle lies beyond the line between the objects..
         ''' </summary>
         Public ReadOnly Property ToolTipConstPosLine_2() As String
             Get
@@ -2482,7 +2491,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipConstPosLine_3.
+        '''   Looks up a localized string similar to Angle under 90°: the centre of the circle lies on the ship's side of the line between the objects..
         ''' </summary>
         Public ReadOnly Property ToolTipConstPosLine_3() As String
             Get
@@ -2491,7 +2500,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipDistToFix.
+        '''   Looks up a localized string similar to Distance to the fix.
         ''' </summary>
         Public ReadOnly Property ToolTipDistToFix() As String
             Get
@@ -2500,7 +2509,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipIC.
+        '''   Looks up a localized string similar to Read the sextant on and off the arc. The index correction is half their difference..
         ''' </summary>
         Public ReadOnly Property ToolTipIC() As String
             Get
@@ -2509,7 +2518,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipOsm.
+        '''   Looks up a localized string similar to Enter a position to set a marker on the map.
         ''' </summary>
         Public ReadOnly Property ToolTipOsm() As String
             Get
@@ -2518,7 +2527,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipPred.
+        '''   Looks up a localized string similar to Predicted from harmonic constants. Weather and local effects can change times and heights; check official tide tables..
         ''' </summary>
         Public ReadOnly Property ToolTipPred() As String
             Get
@@ -2527,7 +2536,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipRadarAcronyms.
+        '''   Looks up a localized string similar to CPA = closest point of approach.
         ''' </summary>
         Public ReadOnly Property ToolTipRadarAcronyms() As String
             Get
@@ -2536,7 +2545,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipRefrError.
+        '''   Looks up a localized string similar to Terrestrial refraction varies. At long distances the result may be a little off..
         ''' </summary>
         Public ReadOnly Property ToolTipRefrError() As String
             Get
@@ -2545,7 +2554,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipRemark.
+        '''   Looks up a localized string similar to Note.
         ''' </summary>
         Public ReadOnly Property ToolTipRemark() As String
             Get
@@ -2554,7 +2563,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipRendezvous.
+        '''   Looks up a localized string similar to Rendezvous position.
         ''' </summary>
         Public ReadOnly Property ToolTipRendezvous() As String
             Get
@@ -2563,7 +2572,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipRoT.
+        '''   Looks up a localized string similar to The rule of twelfths assumes a regular semi-diurnal tide. The results are approximate..
         ''' </summary>
         Public ReadOnly Property ToolTipRoT() As String
             Get
@@ -2572,7 +2581,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipShowOsm.
+        '''   Looks up a localized string similar to Show on the map.
         ''' </summary>
         Public ReadOnly Property ToolTipShowOsm() As String
             Get
@@ -2581,7 +2590,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipTransit.
+        '''   Looks up a localized string similar to Passing position.
         ''' </summary>
         Public ReadOnly Property ToolTipTransit() As String
             Get
@@ -2590,7 +2599,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipTransit1.
+        '''   Looks up a localized string similar to Enter the DR position at noon. Without a sextant altitude only the meridian passage is predicted..
         ''' </summary>
         Public ReadOnly Property ToolTipTransit1() As String
             Get
@@ -2599,7 +2608,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipTransit2.
+        '''   Looks up a localized string similar to Take the sun's highest altitude. The noon latitude turns magenta above 0.5° and red above 1° off the DR latitude..
         ''' </summary>
         Public ReadOnly Property ToolTipTransit2() As String
             Get
@@ -2608,7 +2617,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ToolTipVariation.
+        '''   Looks up a localized string similar to Computed from a global magnetic model. Local anomalies are not included; check the chart..
         ''' </summary>
         Public ReadOnly Property ToolTipVariation() As String
             Get
@@ -2626,7 +2635,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TotalAltCorr.
+        '''   Looks up a localized string similar to Total correction of .
         ''' </summary>
         Public ReadOnly Property TotalAltCorr() As String
             Get
@@ -2635,7 +2644,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to toto.
+        '''   Looks up a localized string similar to to.
         ''' </summary>
         Public ReadOnly Property toto() As String
             Get
@@ -2653,7 +2662,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to TravelTime.
+        '''   Looks up a localized string similar to Travel time.
         ''' </summary>
         Public ReadOnly Property TravelTime() As String
             Get
@@ -2671,7 +2680,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to UpdateQuestion1.
+        '''   Looks up a localized string similar to Do you want to download the version of.
         ''' </summary>
         Public ReadOnly Property UpdateQuestion1() As String
             Get
@@ -2680,7 +2689,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to UpdateQuestion2.
+        '''   Looks up a localized string similar to now?.
         ''' </summary>
         Public ReadOnly Property UpdateQuestion2() As String
             Get
@@ -2734,7 +2743,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to VertAngle.
+        '''   Looks up a localized string similar to Vertical angle.
         ''' </summary>
         Public ReadOnly Property VertAngle() As String
             Get
@@ -2764,7 +2773,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaterVec.
+        '''   Looks up a localized string similar to Course and speed through water: .
         ''' </summary>
         Public ReadOnly Property WaterVec() As String
             Get
@@ -2782,7 +2791,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointAppend.
+        '''   Looks up a localized string similar to Append waypoint file.
         ''' </summary>
         Public ReadOnly Property WaypointAppend() As String
             Get
@@ -2791,7 +2800,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointDelete.
+        '''   Looks up a localized string similar to Delete file.
         ''' </summary>
         Public ReadOnly Property WaypointDelete() As String
             Get
@@ -2800,7 +2809,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointDeleteError.
+        '''   Looks up a localized string similar to The file could not be deleted:.
         ''' </summary>
         Public ReadOnly Property WaypointDeleteError() As String
             Get
@@ -2809,7 +2818,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointEdit.
+        '''   Looks up a localized string similar to Edit waypoint.
         ''' </summary>
         Public ReadOnly Property WaypointEdit() As String
             Get
@@ -2818,7 +2827,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointEmptyFile.
+        '''   Looks up a localized string similar to The file holds no waypoints..
         ''' </summary>
         Public ReadOnly Property WaypointEmptyFile() As String
             Get
@@ -2827,7 +2836,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointFile.
+        '''   Looks up a localized string similar to Waypoint file.
         ''' </summary>
         Public ReadOnly Property WaypointFile() As String
             Get
@@ -2836,7 +2845,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointInsert.
+        '''   Looks up a localized string similar to Insert waypoint.
         ''' </summary>
         Public ReadOnly Property WaypointInsert() As String
             Get
@@ -2845,7 +2854,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointInsertError.
+        '''   Looks up a localized string similar to This waypoint is already in the list..
         ''' </summary>
         Public ReadOnly Property WaypointInsertError() As String
             Get
@@ -2854,7 +2863,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointNewFile.
+        '''   Looks up a localized string similar to New waypoint list.
         ''' </summary>
         Public ReadOnly Property WaypointNewFile() As String
             Get
@@ -2863,7 +2872,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointOpen.
+        '''   Looks up a localized string similar to Open waypoint file.
         ''' </summary>
         Public ReadOnly Property WaypointOpen() As String
             Get
@@ -2872,7 +2881,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointOpenError.
+        '''   Looks up a localized string similar to This file is already open in another waypoint list:.
         ''' </summary>
         Public ReadOnly Property WaypointOpenError() As String
             Get
@@ -2881,7 +2890,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointQuestionDelete.
+        '''   Looks up a localized string similar to Delete waypoint "_"?.
         ''' </summary>
         Public ReadOnly Property WaypointQuestionDelete() As String
             Get
@@ -2890,7 +2899,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointQuestionRenum.
+        '''   Looks up a localized string similar to Renumber the waypoints named "WP ..." in list order?.
         ''' </summary>
         Public ReadOnly Property WaypointQuestionRenum() As String
             Get
@@ -2899,7 +2908,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointQuestionSave.
+        '''   Looks up a localized string similar to The waypoint list has changed. Save it now?.
         ''' </summary>
         Public ReadOnly Property WaypointQuestionSave() As String
             Get
@@ -2908,7 +2917,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointReadError.
+        '''   Looks up a localized string similar to The waypoint file could not be read:.
         ''' </summary>
         Public ReadOnly Property WaypointReadError() As String
             Get
@@ -2926,7 +2935,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointSave.
+        '''   Looks up a localized string similar to Save waypoint file.
         ''' </summary>
         Public ReadOnly Property WaypointSave() As String
             Get
@@ -2935,7 +2944,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointSelect.
+        '''   Looks up a localized string similar to Please select a waypoint first..
         ''' </summary>
         Public ReadOnly Property WaypointSelect() As String
             Get
@@ -2944,7 +2953,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WaypointWriteError.
+        '''   Looks up a localized string similar to The waypoint file could not be saved:.
         ''' </summary>
         Public ReadOnly Property WaypointWriteError() As String
             Get
@@ -2959,7 +2968,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to WGS84.
+        '''   Looks up a localized string similar to WGS 84 ellipsoid.
         ''' </summary>
         Public ReadOnly Property WGS84() As String
             Get
@@ -3016,7 +3025,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        '''   Looks up a localized string similar to ZipCorruptedFile.
+        '''   Looks up a localized string similar to The zipped file is damaged or holds no KML file..
         ''' </summary>
         Public ReadOnly Property ZipCorruptedFile() As String
             Get
