@@ -323,10 +323,10 @@ Public Class ccListView
         If Enabled = True Then
             If e.ItemIndex Mod 2 = 0 Then
                 e.Graphics.FillRectangle(New SolidBrush(m_ItemRegularBackColor), e.Bounds)
-                e.Item.BackColor = m_ItemRegularBackColor
+                If e.Item.BackColor <> m_ItemRegularBackColor Then e.Item.BackColor = m_ItemRegularBackColor
             Else
                 e.Graphics.FillRectangle(New SolidBrush(m_ItemAlternateBackColor), e.Bounds)
-                e.Item.BackColor = m_ItemAlternateBackColor
+                If e.Item.BackColor <> m_ItemAlternateBackColor Then e.Item.BackColor = m_ItemAlternateBackColor
             End If
         Else
             e.Graphics.FillRectangle(SystemBrushes.Control, e.Bounds)

@@ -581,7 +581,7 @@ Partial Public Class DeadReckonForm
         'no intersection
         If Abs(gamma) > 1 Then Return Tuple.Create(2, New Track)
         Dim delta As Double = Asin(gamma)
-        Dim TrackCOG As Double = trackNavigational.COG + delta
+        Dim TrackCOG As Double = (trackNavigational.COG + delta + 2 * PI) Mod (2 * PI)
 
         'Calculation of SOG
         Dim TrackSOG As Double

@@ -32,9 +32,9 @@ Partial Public Class DeadReckonForm
     ''' ReadOnly fixes the list reference after construction. The contents may still change, so a
     ''' list is emptied by clearing it, not by assigning a new one.
     ''' </summary>
-    Private ReadOnly m_ListOfTracks_1 As List(Of Track)
-    Private ReadOnly m_ListOfTracks_2 As List(Of Track)
-    Private ReadOnly m_ListOfTracks_Transit As List(Of Track)
+    Private ReadOnly m_ListOfTracks_1 As New List(Of Track)
+    Private ReadOnly m_ListOfTracks_2 As New List(Of Track)
+    Private ReadOnly m_ListOfTracks_Transit As New List(Of Track)
 
     ''' <summary>
     ''' There is one flag per numbered set. Boolean fields start False, so every set counts as
