@@ -115,9 +115,7 @@ Public Class Variation
         m_Str = String.Format("{0}° {1:00}´ {2}", Minutes \ 60, Minutes Mod 60, If(m_RadValue >= 0, My.Resources.E, My.Resources.W))
 
         If Year < m_Epochs(0) OrElse Year >= m_Epochs(Last) + SecularYears Then
-            ' TODO shared resource
-            m_Hinweis = String.Format("The date lies outside the years of the magnetic model ({0} to {1}). The variation is extrapolated and may be inaccurate.",
-                                      m_Epochs(0), m_Epochs(Last) + SecularYears - 1)
+            m_Hinweis = String.Format(My.Resources.VariationOutsideModel, m_Epochs(0), m_Epochs(Last) + SecularYears - 1)
         End If
     End Sub
 

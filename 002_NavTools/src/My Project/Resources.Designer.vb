@@ -2725,6 +2725,15 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
+        '''   Looks up a localized string similar to The date lies outside the years of the magnetic model ({0} to {1}). The variation is extrapolated and may be inaccurate..
+        ''' </summary>
+        Public ReadOnly Property VariationOutsideModel() As String
+            Get
+                Return ResourceManager.GetString("VariationOutsideModel", resourceCulture)
+            End Get
+        End Property
+
+        ''' <summary>
         '''   Looks up a localized string similar to Venus.
         ''' </summary>
         Public ReadOnly Property Venus() As String
