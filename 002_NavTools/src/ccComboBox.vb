@@ -98,7 +98,8 @@ Public Class ccComboBox
 
         ' Index is -1 when there is no item to draw, and nothing is painted then.
         If (Not e.Index < 0) Then
-            Using g As Graphics = e.Graphics
+            ' The Graphics belongs to the caller, which keeps drawing with it, so it is not disposed.
+            Dim g As Graphics = e.Graphics
 
                 ' Get the caption from ListBox, but may get 
                 ' any properties using Reflection.
@@ -169,7 +170,6 @@ Public Class ccComboBox
                         g.DrawString(strCaption, Me.Font, New SolidBrush(SystemColors.GrayText), rh, myStringFormat)
                     End If
                 End Using
-            End Using
         End If
     End Sub
 
