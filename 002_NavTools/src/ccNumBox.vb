@@ -691,7 +691,7 @@ Public Class ccNumBox
             ' Shifting stops at the last pre-decimal position or when the next position already
             ' holds a digit; the range is then checked again below.
             If NewSelStart >= m_MaskStartIndex + m_SignLength + m_PreDecimalDigits - 1 OrElse
-                    Not NewString(NewSelStart + 1) = m_PromptChar Then Exit While
+                    Not NewString(NewSelStart - m_MaskStartIndex + 1) = m_PromptChar Then Exit While
 
             ' Fehlermarkierung im Bereich vor dem Dezimalpunkt wandern lassen
             ' Bereich vor dem Dezimaltrennzeichen ohne Kommakorrektur nach rechts
