@@ -14,8 +14,10 @@ Public Module MathUtils
     Public Const ToDegree As Double = RAD2DEG
 
     ''' <summary>
-    ''' The fractional part, always in 0..1 (also for negative values).
+    ''' The fractional part, always in 0..1 (also for negative values). Not inlined: Mono 6.8's JIT
+    ''' aborts on Math.Floor inlined into the long lunar series of EclCoord.
     ''' </summary>
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
     Public Function Frac(Value As Double) As Double
         Return Value - Math.Floor(Value)
     End Function
