@@ -9,7 +9,7 @@ Public Module IntegerExtensions
     <Extension>
     Public Function ToOrdinal(Number As Integer) As String
         If Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName <> "en" Then Return Number & "."
-        Select Case If(Math.Abs(Number) Mod 100 \ 10 = 1, 0, Math.Abs(Number) Mod 10)
+        Select Case If((Math.Abs(Number) Mod 100) \ 10 = 1, 0, Math.Abs(Number) Mod 10)
             Case 1 : Return Number & "st"
             Case 2 : Return Number & "nd"
             Case 3 : Return Number & "rd"

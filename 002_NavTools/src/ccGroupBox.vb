@@ -5,7 +5,7 @@ Public Class ccGroupBox
    Inherits System.Windows.Forms.GroupBox
 
    Private m_BorderColor As Color
-   Private m_Text As String
+   Private m_Text As String = String.Empty
    Private m_TextColor As Color
 
    Public Sub New()
