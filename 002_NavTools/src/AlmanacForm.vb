@@ -174,9 +174,9 @@ Public Class AlmanacForm
 			Exit Sub
 		End If
 
-		' Check if A4 is defined
+		' Check if A4 is defined (Mono reports a CUPS printer's A4 by name, with Kind Custom)
 		Dim oA4 = From pz As PaperSize In m_PrintDocument.PrinterSettings.PaperSizes.OfType(Of PaperSize)()
-				Where pz.Kind = PaperKind.A4
+				Where pz.Kind = PaperKind.A4 OrElse pz.PaperName = "A4"
 
 		' Printing needs an A4 paper size on the chosen printer, and the first match is used.
 		' Without one an error box appears and nothing is printed.
@@ -257,7 +257,8 @@ Public Class AlmanacForm
 	''' <param name="sender">The calling object</param>
 	''' <param name="e">Additional event information</param>
 	Private Sub OnPrintPage(sender As Object, e As PrintPageEventArgs) Handles m_PrintDocument.PrintPage
-		Using grfx As Graphics = e.Graphics
+		' The page's Graphics belongs to the print controller, which ends the page with it: not disposed.
+		Dim grfx As Graphics = e.Graphics
 			' Get text height from font. All the simple strings can use the same.
 			m_TextHeight_14 = m_FontBold_14.GetHeight(grfx)
 			' The heights depend on the page's Graphics, so they are measured again for every
@@ -353,7 +354,6 @@ Public Class AlmanacForm
 				' Last page; nothing follows the form.
 				e.HasMorePages = False
 			End If
-		End Using
 	End Sub
 
 	<Diagnostics.DebuggerStepThrough()>
@@ -405,7 +405,6 @@ Public Class AlmanacForm
 			GraphicsMark.DrawImage(My.Resources.NavTools, New Rectangle(0, 0, My.Resources.NavTools.Width, My.Resources.NavTools.Height), 0, 0, My.Resources.NavTools.Width, My.Resources.NavTools.Height, GraphicsUnit.Pixel)
 		End Using
 
-		Using Graphics
 			Dim HeightProductName As Single = m_FontBold_30.GetHeight(Graphics)
 			Dim HeightPresentsFont As Single = m_FontRegular_10.GetHeight(Graphics)
 			Dim HeightPresentsExpert As Single = m_FontRegular_12.GetHeight(Graphics)
@@ -443,7 +442,6 @@ Public Class AlmanacForm
 			RectString.Height = HeightPresentsFont * 9
 			sf.FormatFlags = StringFormatFlags.LineLimit Or StringFormatFlags.NoClip
 			Graphics.DrawString(My.Resources.DisclaimerNA, m_FontRegular_10, Brushes.Black, RectString, sf)
-		End Using
 	End Sub
 #End Region
 
@@ -455,7 +453,6 @@ Public Class AlmanacForm
 	''' <param name="PrintArea">Drawing area</param>
 	''' <remarks></remarks>
 	Private Sub DrawDailyPage(Graphics As Graphics, PrintArea As RectangleF)
-		Using Graphics
 			Dim RectCell As New RectangleF(PrintArea.X, PrintArea.Y, PrintArea.Width, PrintArea.Height)
 			Dim sf As New StringFormat With {
 							.FormatFlags = StringFormatFlags.NoWrap,
@@ -517,7 +514,6 @@ Public Class AlmanacForm
 				DrawPlanet(Graphics, RectBorder, cPlanet)
 				RectBorder.X += RectBorder.Width
 			Next
-		End Using
 
 		' Prepare next page
 		m_PrintDate = m_PrintDate.AddDays(1)

@@ -337,14 +337,14 @@ Public Class RiseTransitDownForm
             With lvwEvents
                 .BeginUpdate()
                 ' An item's height can only be read from an existing item, so one blank row is
-                ' added and removed again inside BeginUpdate/EndUpdate.
+                ' added and removed again; Mono lays the row out only after EndUpdate.
                 .Items.Add("")
+                .EndUpdate()
                 itemheight = lvwEvents.Items(0).Bounds.Height
                 .Items.Clear()
-                .EndUpdate()
             End With
         End If
-        realListView = (lvwEvents.ClientSize.Height \ itemheight * itemheight + 4 + lvwEvents.Height) - _
+        realListView = ((lvwEvents.ClientSize.Height \ itemheight) * itemheight + 4 + lvwEvents.Height) - _
                 lvwEvents.ClientSize.Height
         lvwEvents.Size = New Size(realform, realListView)
         ClientSize = New Size(lvwEvents.Width + m_ClientFrameWidth, lvwEvents.Height + m_ClientFrameHeight)
