@@ -345,7 +345,9 @@ Public Class WebViewForm
             WebViewEnvironment = Await CoreWebView2Environment.CreateAsync(Nothing, Path.Combine(Path.GetTempPath(), "NavTools"), Options)
         Catch ex As Exception
             ' If the environment cannot be created, the browser stays uninitialized. Every drawing
-            ' method then returns early because CoreWebView2 is Nothing.
+            ' method then returns early because CoreWebView2 is Nothing. The empty control is
+            ' hidden, since its painting needs the browser's window.
+            m_WebView.Visible = False
             Exit Sub
         End Try
 
