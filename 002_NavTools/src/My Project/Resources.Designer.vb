@@ -2383,11 +2383,29 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
+        '''   Looks up a localized string similar to Lowest astronomical tide.
+        ''' </summary>
+        Public ReadOnly Property Tides_LAT() As String
+            Get
+                Return ResourceManager.GetString("Tides_LAT", resourceCulture)
+            End Get
+        End Property
+
+        ''' <summary>
         '''   Looks up a localized string similar to Mediterranean Sea.
         ''' </summary>
         Public ReadOnly Property Tides_MED() As String
             Get
                 Return ResourceManager.GetString("Tides_MED", resourceCulture)
+            End Get
+        End Property
+
+        ''' <summary>
+        '''   Looks up a localized string similar to Mean sea level.
+        ''' </summary>
+        Public ReadOnly Property Tides_MSL() As String
+            Get
+                Return ResourceManager.GetString("Tides_MSL", resourceCulture)
             End Get
         End Property
 
