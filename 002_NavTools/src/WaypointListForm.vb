@@ -259,7 +259,7 @@ Public Class WaypointListForm
             With New QuestionForm(AppMainForm, closePt, My.Resources.Waypoints, My.Resources.WaypointQuestionSave, True)
                 AddHandler .DialogResultValueChanged,
                     Sub(s, de)
-                        If de.DialogRes = DialogResult.Yes Then
+                        If de.DialogRes = DialogResult.OK Then
                             btnSave_Click(s, e)
                         End If
                         ' The flag is set whatever the answer and whatever the save result, so the
@@ -302,7 +302,7 @@ Public Class WaypointListForm
             With New QuestionForm(AppMainForm, openPt, My.Resources.Waypoints, My.Resources.WaypointQuestionSave, True)
                 AddHandler .DialogResultValueChanged,
                     Sub(s, de)
-                        If de.DialogRes = DialogResult.Yes Then
+                        If de.DialogRes = DialogResult.OK Then
                             btnSave_Click(sender, e)
                         End If
                         .Close()
@@ -494,7 +494,7 @@ Public Class WaypointListForm
                                 Me.Location.Y + Me.Height \ 2)
         With New QuestionForm(AppMainForm, openPt, My.Resources.Waypoints, My.Resources.WaypointQuestionRenum, True)
             AddHandler .DialogResultValueChanged, Sub(s, de)
-                                                      If de.DialogRes = DialogResult.Yes Then
+                                                      If de.DialogRes = DialogResult.OK Then
                                                           Dim cnt As Integer = 0
                                                           With m_Waypoints
                                                               For i = 0 To .Count - 1
@@ -775,7 +775,7 @@ Public Class WaypointListForm
         errWnd.Show()
         AddHandler errWnd.DialogResultValueChanged,
                         Sub(s, de)
-                            If de.DialogRes = DialogResult.Yes Then
+                            If de.DialogRes = DialogResult.OK Then
                                 ' The index is read when the answer arrives, not when the question
                                 ' was asked.
                                 Dim delName As String = m_Waypoints(lvwWaypoints.SelectedIndices.Item(0)).Name

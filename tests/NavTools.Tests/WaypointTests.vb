@@ -1,0 +1,66 @@
+Imports System.IO
+
+''' <summary>
+''' Waypoint files in the four formats, and the list window renumbering and sorting them.
+''' </summary>
+Public Class WaypointTests
+
+    Private Const Deg As Double = Math.PI / 180
+
+    Private Shared Function List(ParamArray Names() As String) As WaypointList
+        Dim Result As New WaypointList
+        For i = 0 To Names.Length - 1
+            Result.Add(New Waypoint(Names(i), CType(i + 1, Waypoint.TypeOfWaypoint), New Position((54 + i / 7) * Deg, (-7.5 + i) * Deg), "Remark " & i))
+        Next
+        Return Result
+    End Function
+
+    Private Shared Function TempFile(Extension As String) As String
+        Return Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & Extension)
+    End Function
+
+    <Fact>
+    Public Sub FilesKeepNamesAndPositionsInAllFourFormats()
+        Dim Saved = List("Helgoland", "Cuxhaven")
+        For Each Extension In {".ntwpt", ".gpx", ".kml", ".kmz"}
+            Dim FileName = TempFile(Extension)
+            Assert.True(Saved.XmlSerialize(FileName))
+            Dim Loaded = WaypointList.XmlDeserialize(FileName)
+            File.Delete(FileName)
+            Assert.Equal(Saved.Count, Loaded.Count)
+            For i = 0 To Saved.Count - 1
+                Assert.Equal(Saved(i).Name, Loaded(i).Name)
+                Assert.Equal(Saved(i).Position.Lat, Loaded(i).Position.Lat, 9)
+                Assert.Equal(Saved(i).Position.Lon, Loaded(i).Position.Lon, 9)
+                ' GPX and KML carry no waypoint type: those come back as other waypoints.
+                Assert.Equal(If(Extension = ".ntwpt", Saved(i).Type, Waypoint.TypeOfWaypoint.OtherWaypoint), Loaded(i).Type)
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ListWindowRenumbersAndSorts()
+        Dim WP = NavTools.My.Resources.WP
+        Dim FileName = TempFile(".ntwpt")
+        List(WP & " 7", "Helgoland", WP & "#3", WP & " 12345678").XmlSerialize(FileName)
+        Using Main = CurrentTests.ProgramMainWindow()
+            Main.Show()
+            ' As the main window opens a dropped file.
+            Dim f As New WaypointListForm(FileName) With {.MdiParent = Main}
+            f.Show()
+            Dim Lvw = CType(f.Controls("lvwWaypoints"), ListView)
+            ' Only "WP" names shorter than ten characters are numbered, in list order.
+            CType(f.Controls("btnRenum"), Button).PerformClick()
+            CType(Main.MdiChildren.OfType(Of QuestionForm)().Single().Controls.Find("btnOK", True)(0), Button).PerformClick()
+            Assert.Equal({WP & " 001", "Helgoland", WP & " 002", WP & " 12345678"}, Lvw.Items.Cast(Of ListViewItem).Select(Function(Item) Item.Text))
+            ' A click on the Name column sorts ascending, a second click turns the order round.
+            Dim ColumnClick = GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            ColumnClick.Invoke(Lvw, {New ColumnClickEventArgs(WaypointList.SortBy.Name)})
+            Assert.Equal({"Helgoland", WP & " 001", WP & " 002", WP & " 12345678"}, Lvw.Items.Cast(Of ListViewItem).Select(Function(Item) Item.Text))
+            ColumnClick.Invoke(Lvw, {New ColumnClickEventArgs(WaypointList.SortBy.Name)})
+            Assert.Equal(WP & " 12345678", Lvw.Items(0).Text)
+        End Using
+        File.Delete(FileName)
+    End Sub
+
+End Class
