@@ -170,7 +170,7 @@ Public Class RouteListForm
             Dim Location As New Point(Me.Location.X + Me.Width \ 2, Me.Location.Y + Me.Height \ 2)
             Dim frmQuestion As New QuestionForm(AppMainForm, Location, My.Resources.Waypoints, My.Resources.WaypointQuestionSave, True)
             AddHandler frmQuestion.DialogResultValueChanged, New ModalBaseForm.DialogResultValueChangedEventHandler(Sub(s, de)
-                                                                                                                        If de.DialogRes = DialogResult.Yes Then btnSave_Click(s, e)
+                                                                                                                        If de.DialogRes = DialogResult.OK Then btnSave_Click(s, e)
                                                                                                                         m_XmlFileIsSaved = True
                                                                                                                         Close()
                                                                                                                     End Sub)
