@@ -496,8 +496,8 @@ Public Class CrossBearingForm
                 m_DistanceStr(obs) = track.DOGStr
                 ' Lines extend both ways, so their intersection can lie behind a landmark. A
                 ' course from the fix that differs from the observed bearing by more than 0.2 rad
-                ' (about 11.5°) rejects the solution.
-                If Math.Abs(track.COG - m_Bearing(obs)) > 0.2 Then
+                ' (about 11.5°) either way round 000° rejects the solution.
+                If Math.Abs(Math.IEEERemainder(track.COG - m_Bearing(obs), 2 * Math.PI)) > 0.2 Then
                     Return False
                 End If
             Next obs

@@ -227,8 +227,8 @@ Public Class KmlTrack
     <XmlIgnore>
     Public ReadOnly Property Points As List(Of KmlPosition)
         Get
-            ' Only line feeds and tabs separate points. Spaces between tuples do not split them.
-            Dim CoordinatesList = m_Coordinates.Split({ControlChars.Lf, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
+            ' Any white space separates points; an empty separator list splits on all of it.
+            Dim CoordinatesList = m_Coordinates.Split(New Char() {}, StringSplitOptions.RemoveEmptyEntries)
             Dim PointList As New List(Of KmlPosition)
             For idx = 0 To CoordinatesList.Length - 1
                 ' Each entry goes through the KmlPosition setter, so a non-numeric part becomes 0

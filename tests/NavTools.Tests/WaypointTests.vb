@@ -63,4 +63,16 @@ Public Class WaypointTests
         File.Delete(FileName)
     End Sub
 
+    <Fact>
+    Public Sub KmlLineGivesOneWaypointForEachTupleWhateverWhiteSpaceSeparatesThem()
+        Dim FileName = TempFile(".kml")
+        File.WriteAllText(FileName, "<kml xmlns=""http://www.opengis.net/kml/2.2""><Document>" &
+            "<Placemark><name>A</name><LineString><coordinates>8.0,54.0,0 8.5,54.5,0</coordinates></LineString></Placemark>" &
+            "<Placemark><name>B</name><LineString><coordinates>" & vbLf & "    9.0,55.0,0" & vbLf & "    9.5,55.5,0" & vbLf & "  </coordinates></LineString></Placemark>" &
+            "</Document></kml>")
+        Dim Loaded = WaypointList.XmlDeserialize(FileName)
+        File.Delete(FileName)
+        Assert.Equal({54.0, 54.5, 55.0, 55.5}, Loaded.Select(Function(Wpt) Math.Round(Wpt.Position.Lat / Deg, 6)))
+    End Sub
+
 End Class
