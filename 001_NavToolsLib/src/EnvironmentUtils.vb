@@ -150,6 +150,9 @@ Public NotInheritable Class EnvironmentUtils
     ''' <remarks></remarks>
     Private Const VER_PRODUCT_TYPE As UInteger = &H80 ' 128
 
+    ''' <summary> True when the program runs under Mono rather than the .NET Framework. </summary>
+    Public Shared ReadOnly IsMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+
     ''' <summary>
     ''' Gets information whether the operating system is at least Windows XP. The test does not check whether
     ''' the operation system is a server or workstation operating system.

@@ -513,9 +513,11 @@ Public NotInheritable Class AppMainForm
             Dim NewNum As Integer = CInt(e.ClickedItem.Name.Substring(1, e.ClickedItem.Name.Length - 1))
             Dim selection As Form = m_WindowList(NewNum)
             If (selection.WindowState = FormWindowState.Minimized) Then ' restore window
+                ' Under Mono a minimized child's Bounds, not its RestoreBounds, hold the normal size.
+                Dim NormalBounds = If(EnvironmentUtils.IsMono, selection.Bounds, selection.RestoreBounds)
                 selection.Tag = Nothing
                 selection.WindowState = FormWindowState.Normal
-                selection.Bounds = selection.RestoreBounds
+                selection.Bounds = NormalBounds
                 selection.Visible = True
                 With MinimizedChildStrip
                     If (.Items.Count > 1) Then
@@ -703,9 +705,11 @@ Public NotInheritable Class AppMainForm
         RemoveHandler tsb.Click, AddressOf TsbClickHandler
         RemoveHandler tsb.MouseEnter, AddressOf TsbMouseEnter
         RemoveHandler tsb.MouseLeave, AddressOf TsbMouseLeave
-        window.Bounds = window.RestoreBounds
+        ' Under Mono a minimized child's Bounds, not its RestoreBounds, hold the normal size.
+        Dim NormalBounds = If(EnvironmentUtils.IsMono, window.Bounds, window.RestoreBounds)
         window.Tag = Nothing
         window.WindowState = FormWindowState.Normal
+        window.Bounds = NormalBounds
         window.Visible = True
         With MinimizedChildStrip
             If (.Items.Count > 1) Then

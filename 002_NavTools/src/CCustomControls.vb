@@ -18,6 +18,7 @@ Public Class ccTextOne
     Public Sub New()
         MyBase.New()
         ContextMenuStrip = New ContextMenuStrip()
+        ContextMenu = Nothing
     End Sub
 #Region "Event overrides"
     Protected Overrides Sub OnGotFocus(ByVal e As System.EventArgs)
@@ -60,6 +61,7 @@ Public Class ccTextMulti
     Public Sub New()
         MyBase.New()
         ContextMenuStrip = New ContextMenuStrip()
+        ContextMenu = Nothing
         Multiline = True
     End Sub
 #Region "Private methods"

@@ -39,15 +39,19 @@ Public Class CalculatorForm
         Me.Location = New Point(Me.Location.X + 12, Me.Location.Y + 12)
     End Sub
 
-    Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
+    ''' <summary>
+    ''' Takes the keys before a menu's mnemonic can: under Mono a main-menu letter wins over
+    ''' KeyPress.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogChar(charCode As Char) As Boolean
         Dim Key As ccButtonTagEvent = Nothing
 
-        If m_Keys.TryGetValue(e.KeyChar, Key) Then
+        If m_Keys.TryGetValue(charCode, Key) Then
             Key.PerformClick()
-            e.Handled = True
+            Return True
         End If
-        MyBase.OnKeyPress(e)
-    End Sub
+        Return MyBase.ProcessDialogChar(charCode)
+    End Function
 
     Private Sub Key_TagChanged(sender As Object, e As ccButtonTagEvent.TagEventArgs) Handles _
           btn0.TagChanged, btn1.TagChanged, btn2.TagChanged, btn3.TagChanged, btn4.TagChanged,

@@ -50,7 +50,12 @@ Public NotInheritable Class GraphicUtils
                     Finally
                         ' Runs even after a failed save, so both warnings can appear.
                         Try
-                            Process.Start(New ProcessStartInfo With {.FileName = file, .UseShellExecute = True})
+                            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                                Process.Start(New ProcessStartInfo With {.FileName = file, .UseShellExecute = True})
+                            Else
+                                ' Elsewhere the desktop's opener shows it, found through PATH.
+                                Process.Start(New ProcessStartInfo("xdg-open", $"""{file}""") With {.UseShellExecute = False})
+                            End If
                         Catch ex As Exception
                             Dim tmpInfoForm As New InfoForm(AppMainForm, New Point, "NavTools", "Screenshot kann nicht angezeigt werden.", True, InfoForm.IconType.WarnIcon)
                             tmpInfoForm.Show()
@@ -71,8 +76,27 @@ Public NotInheritable Class GraphicUtils
         Dim path As New GraphicsPath
 
         path.AddLine(PointStart, PointEnd)
-        path.Widen(New Pen(Color.Black, LineWidening))
-        Return New Region(path)
+        Return GetRegion(path, LineWidening)
+    End Function
+
+    ''' <summary>
+    ''' Returns the band Width wide around the lines of Path: one quadrilateral for each segment of
+    ''' the flattened path, all turning the same way, so that the winding fill joins them. This
+    ''' takes the place of GraphicsPath.Widen, which libgdiplus does not implement.
+    ''' </summary>
+    Public Shared Function GetRegion(Path As GraphicsPath, Width As Single) As Region
+        Dim Band As New GraphicsPath(FillMode.Winding)
+        Dim Flat = CType(Path.Clone(), GraphicsPath)
+        Flat.Flatten()
+        Dim Points = Flat.PathPoints, Types = Flat.PathTypes
+        For i = 1 To Points.Length - 1
+            Dim Dx = Points(i).X - Points(i - 1).X, Dy = Points(i).Y - Points(i - 1).Y
+            Dim Length = Math.Sqrt(Dx * Dx + Dy * Dy)
+            If (Types(i) And PathPointType.PathTypeMask) = PathPointType.Start OrElse Length = 0 Then Continue For
+            Dim Normal As New SizeF(CSng(-Dy / Length * Width / 2), CSng(Dx / Length * Width / 2))
+            Band.AddPolygon({Points(i - 1) + Normal, Points(i) + Normal, Points(i) - Normal, Points(i - 1) - Normal})
+        Next
+        Return New Region(Band)
     End Function
 
 End Class

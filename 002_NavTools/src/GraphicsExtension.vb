@@ -325,10 +325,9 @@ Module GraphicsExtension
 
         Next i
 
-        ' A 12-unit pen widens each arm into a 12-unit band, 6 on each side of its line. The
+        ' Each arm becomes a 12-unit band, 6 on each side of its line. The
         ' returned Region is new and is the caller's to dispose.
-        Path.Widen(New Pen(Color.Black, 12.0))
-        Return New Region(Path)
+        Return GraphicUtils.GetRegion(Path, 12.0)
 
     End Function
 End Module

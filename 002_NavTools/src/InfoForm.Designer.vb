@@ -39,7 +39,6 @@ Partial Class InfoForm
         Me.btnOK.Font = New Font("Segoe UI", 9.75!)
         Me.btnOK.Location = New Point(3, 30)
         Me.btnOK.Name = "btnOK"
-        Me.btnOK.Padding = New Padding(3)
         Me.btnOK.Size = New Size(90, 30)
         Me.btnOK.TabIndex = 0
         Me.btnOK.Text = "OK"

@@ -216,9 +216,8 @@ Partial Public Class TideForm
       End Using
 
       Graphics = Nothing
-      ' Widening by a 4 px pen gives the band the mouse handler hit-tests.
-      Path.Widen(New Pen(Color.Black, 4))
-      m_CurveRegion = New Region(Path)
+      ' The 4 px band around the curve is what the mouse handler hit-tests.
+      m_CurveRegion = GraphicUtils.GetRegion(Path, 4)
 
    End Sub
 

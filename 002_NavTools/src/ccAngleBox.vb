@@ -63,6 +63,7 @@ Public Class ccAngleBox
         ' An empty menu and disabled shortcuts keep clipboard edits out, so the text only changes
         ' through the key handling below.
         ContextMenuStrip = New ContextMenuStrip
+        ContextMenu = Nothing
         Multiline = False
         ShortcutsEnabled = False
 

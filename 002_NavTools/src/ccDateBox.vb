@@ -77,6 +77,7 @@ Public Class ccDateBox
       ' An empty menu replaces the default edit menu. Together with ShortcutsEnabled = False, this
       ' means no free text can be pasted in.
       ContextMenuStrip = New ContextMenuStrip
+      ContextMenu = Nothing
       Multiline = False
       ShortcutsEnabled = False
       m_ErrorProv.SetIconAlignment(Me, ErrorIconAlignment.MiddleRight)

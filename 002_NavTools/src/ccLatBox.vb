@@ -175,6 +175,7 @@ Public Class ccLatBox
         ' An empty menu replaces the default TextBox menu. With shortcuts disabled, copy and paste
         ' go only through the cmsPosition items handled in PreProcessMessage.
         Me.ContextMenuStrip = New ContextMenuStrip
+        Me.ContextMenu = Nothing
         Me.Multiline = False
         Me.ShortcutsEnabled = False
     End Sub

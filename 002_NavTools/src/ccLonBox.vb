@@ -133,6 +133,7 @@ Public Class ccLonBox
         MyBase.New()
 
         MyBase.ContextMenuStrip = New ContextMenuStrip
+        MyBase.ContextMenu = Nothing
         MyBase.Multiline = False
         ' Native Ctrl+C/Ctrl+V are off, so every edit goes through PreProcessMessage.
         MyBase.ShortcutsEnabled = False

@@ -55,6 +55,8 @@ Public Class ccMoonSymbol
                     Dim fm As StringFormat = New StringFormat(StringFormat.GenericTypographic)
                     fm.Alignment = StringAlignment.Center
                     fm.Trimming = StringTrimming.None
+                    ' Without LineLimit, as libgdiplus draws no glyph whose line it finds too tall.
+                    fm.FormatFlags = fm.FormatFlags And Not StringFormatFlags.LineLimit
                     fm.LineAlignment = StringAlignment.Center
                     Dim lc As Color
                     If Me.Enabled Then

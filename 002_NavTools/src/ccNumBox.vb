@@ -69,6 +69,7 @@ Public Class ccNumBox
         ' An empty menu replaces the TextBox edit menu; the Ctrl+C and Ctrl+V handling looks for a
         ' cmsIndexCorr set here instead.
         ContextMenuStrip = New ContextMenuStrip
+        ContextMenu = Nothing
 
         Multiline = False
         ' Built-in shortcuts are off, so they cannot edit the text around the key handling.

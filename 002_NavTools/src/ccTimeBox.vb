@@ -132,6 +132,7 @@ Public Class ccTimeBox
         ' An empty context menu and disabled shortcuts keep cut and paste away. The text then
         ' changes only through the key handling below.
         ContextMenuStrip = New ContextMenuStrip
+        ContextMenu = Nothing
 
         Multiline = False
         ShortcutsEnabled = False

@@ -29,6 +29,7 @@ Public Class ccTimeSpanBox : Inherits TextBox
         ' The empty menu and disabled shortcuts keep cut and paste away, so text enters only
         ' through the key handling.
         ContextMenuStrip = New ContextMenuStrip
+        ContextMenu = Nothing
         Multiline = False ' for better binding support
         ShortcutsEnabled = False
         ' Allocates the prompt flag array that every handler uses.

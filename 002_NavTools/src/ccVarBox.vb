@@ -21,10 +21,11 @@ Public Class ccVarBox
         m_MaxValue = 180.0R
         m_PromptChar = "_"c
         m_VarDeg = Nothing
-        ' An empty menu replaces the built-in TextBox menu, and ShortcutsEnabled = False
+        ' An empty menu replaces the built-in TextBox menu (Mono's sits in ContextMenu), and ShortcutsEnabled = False
         ' disables its own clipboard shortcuts. Copy and paste only run through
         ' PreProcessMessage.
         Me.ContextMenuStrip = New System.Windows.Forms.ContextMenuStrip
+        Me.ContextMenu = Nothing
         MyBase.Multiline = False
         MyBase.ShortcutsEnabled = False
     End Sub

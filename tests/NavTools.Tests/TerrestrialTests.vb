@@ -48,45 +48,43 @@ Public Class TerrestrialTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Opens Cross bearing, enters each mark as latitude and longitude in degrees and its bearing,
+    ''' and returns the fix it shows.
+    ''' </summary>
+    Private Shared Function CrossBearingFix(Main As AppMainForm, ParamArray Marks()() As Double) As String
+        Dim Cross = OpenJob(Main, "miKreuzpeilung")
+        For i = 2 To Marks.Length
+            Find(Of Button)(Cross, "btnAdd").PerformClick()
+        Next
+        Dim Groups = Cross.Controls.OfType(Of GroupBox)().Where(Function(g) g.Controls.ContainsKey("mtxtPeilung")).OrderBy(Function(g) g.Left).ToArray()
+        For i = 0 To Marks.Length - 1
+            Find(Of ccLatBox)(Groups(i), "mtxtBreite").Lat = Marks(i)(0) * Deg
+            Find(Of ccLonBox)(Groups(i), "mtxtLaenge").Lon = Marks(i)(1) * Deg
+            Find(Of ccNumBox)(Groups(i), "mtxtPeilung").Number = Marks(i)(2)
+        Next
+        Find(Of Button)(Cross, "btnCalc").PerformClick()
+        Return Find(Of Control)(Cross, "lblFix").Text
+    End Function
+
     <Fact>
     Public Sub CrossBearingOfTwoMarksMeetsAtTheFix()
         Using Main As New AppMainForm()
-            Dim Cross = OpenJob(Main, "miKreuzpeilung")
-            Find(Of Button)(Cross, "btnAdd").PerformClick()
             ' A mark 10´ north of 54°N 10°E bears 000°, a mark on the same parallel 20´ east bears
             ' 090°: the two lines meet at 54°N 10°E.
-            Dim Marks = {({54 + 10 / 60, 10, 0}), ({54, 10 + 20 / 60, 90})}
-            Dim Groups = Cross.Controls.OfType(Of GroupBox)().Where(Function(g) g.Controls.ContainsKey("mtxtPeilung")).OrderBy(Function(g) g.Left).ToArray()
-            For i = 0 To 1
-                Find(Of ccLatBox)(Groups(i), "mtxtBreite").Lat = Marks(i)(0) * Deg
-                Find(Of ccLonBox)(Groups(i), "mtxtLaenge").Lon = Marks(i)(1) * Deg
-                Find(Of ccNumBox)(Groups(i), "mtxtPeilung").Number = Marks(i)(2)
-            Next
-            Find(Of Button)(Cross, "btnCalc").PerformClick()
-            Dim Fix As New Position(54 * Deg, 10 * Deg)
-            Assert.Contains(Fix.LatStr, Find(Of Control)(Cross, "lblFix").Text)
-            Assert.Contains(Fix.LonStr, Find(Of Control)(Cross, "lblFix").Text)
+            Dim Fix = CrossBearingFix(Main, {54 + 10 / 60, 10, 0}, {54, 10 + 20 / 60, 90})
+            Assert.Contains(New Position(54 * Deg, 10 * Deg).LatStr, Fix)
+            Assert.Contains(New Position(54 * Deg, 10 * Deg).LonStr, Fix)
         End Using
     End Sub
 
     <Fact>
     Public Sub CrossBearingNearNorthTakesTheSmallerAngleAcross000()
         Using Main As New AppMainForm()
-            Dim Cross = OpenJob(Main, "miKreuzpeilung")
-            Find(Of Button)(Cross, "btnAdd").PerformClick()
-            Find(Of Button)(Cross, "btnAdd").PerformClick()
             ' The first mark is seen at 359.8° and bears 001.0° from the fix 54°20.0´N 010°09.7´E.
-            Dim Marks = {({54.5, 10 + 10 / 60, 359.8}), ({54 + 25 / 60, 10 + 25 / 60, 60.3}), ({54 + 10 / 60, 10 + 5 / 60, 194.0})}
-            Dim Groups = Cross.Controls.OfType(Of GroupBox)().Where(Function(g) g.Controls.ContainsKey("mtxtPeilung")).OrderBy(Function(g) g.Left).ToArray()
-            For i = 0 To 2
-                Find(Of ccLatBox)(Groups(i), "mtxtBreite").Lat = Marks(i)(0) * Deg
-                Find(Of ccLonBox)(Groups(i), "mtxtLaenge").Lon = Marks(i)(1) * Deg
-                Find(Of ccNumBox)(Groups(i), "mtxtPeilung").Number = Marks(i)(2)
-            Next
-            Find(Of Button)(Cross, "btnCalc").PerformClick()
-            Dim Fix As New Position((54 + 20 / 60) * Deg, (10 + 9.7 / 60) * Deg)
-            Assert.Contains(Fix.LatStr, Find(Of Control)(Cross, "lblFix").Text)
-            Assert.Contains(Fix.LonStr, Find(Of Control)(Cross, "lblFix").Text)
+            Dim Fix = CrossBearingFix(Main, {54.5, 10 + 10 / 60, 359.8}, {54 + 25 / 60, 10 + 25 / 60, 60.3}, {54 + 10 / 60, 10 + 5 / 60, 194.0})
+            Assert.Contains(New Position((54 + 20 / 60) * Deg, 0).LatStr, Fix)
+            Assert.Contains(New Position(0, (10 + 9.7 / 60) * Deg).LonStr, Fix)
         End Using
     End Sub
 
