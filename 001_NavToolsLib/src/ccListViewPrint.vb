@@ -403,7 +403,8 @@ Public Class ccListViewPrint : Inherits ccListView
         ' Last column
         Dim lastColumn As Integer
 
-        Using g As Graphics = e.Graphics
+        ' The page's Graphics belongs to the print controller, which ends the page with it: not disposed.
+        Dim g As Graphics = e.Graphics
 
             ' als Voreinstellung die Startzeile/StartSpalte abspeichern
             If Me.m_PrintPreProcessing Then
@@ -588,8 +589,6 @@ Public Class ccListViewPrint : Inherits ccListView
             ' pending. A page that printed no rows from row 0 and split no columns stops the job.
             e.HasMorePages = Not doneColumns AndAlso ((Me.m_StartRow > 0 AndAlso Me.m_StartRow < Me.m_MaxItemToPrint) OrElse
                                       Me.m_StartCol > 0)
-
-        End Using
 
     End Sub
 

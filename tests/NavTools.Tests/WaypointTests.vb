@@ -1,7 +1,8 @@
 Imports System.IO
 
 ''' <summary>
-''' Waypoint files in the four formats, and the list window renumbering and sorting them.
+''' Waypoint files in the four formats, the list window renumbering and sorting them, and the list
+''' printing.
 ''' </summary>
 Public Class WaypointTests
 
@@ -61,6 +62,19 @@ Public Class WaypointTests
             Assert.Equal(WP & " 12345678", Lvw.Items(0).Text)
         End Using
         File.Delete(FileName)
+    End Sub
+
+    <Fact>
+    Public Sub ListPrintingLeavesThePageGraphicsToThePrintController()
+        Using Lvw As New NavToolsLib.ccListViewPrint("Waypoints"), Page As New Bitmap(827, 1169), PageGraphics = Graphics.FromImage(Page)
+            Lvw.Columns.Add("Name", 100)
+            Lvw.Items.Add("Helgoland")
+            Dim Flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            Lvw.GetType().GetMethod("OnBeginPrint", Flags).Invoke(Lvw, {Nothing, New Printing.PrintEventArgs()})
+            Lvw.GetType().GetMethod("OnPrintPage", Flags).Invoke(Lvw, {Nothing, New Printing.PrintPageEventArgs(PageGraphics, New Rectangle(100, 100, 627, 969), New Rectangle(0, 0, 827, 1169), New Printing.PageSettings())})
+            ' The controller ends the page with this Graphics: a disposed one throws here.
+            PageGraphics.Clear(Color.White)
+        End Using
     End Sub
 
 End Class
