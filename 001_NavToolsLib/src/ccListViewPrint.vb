@@ -385,6 +385,7 @@ Public Class ccListViewPrint : Inherits ccListView
     ''' <param name="sender"> Sender. </param>
     ''' <param name="e"> <see cref="Printing.PrintPageEventArgs"/> instance containing the event data. </param>
     Private Sub OnPrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles m_PrintDocument.PrintPage
+        If PrintUtils.PrintOnBitmap(sender, e, AddressOf Me.OnPrintPage) Then Exit Sub
 
         ' Abbruchkriterium
         If Me.m_MaxItemToPrint = 0 OrElse Me.m_StartRow >= Me.m_MaxItemToPrint Then

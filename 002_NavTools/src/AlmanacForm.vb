@@ -257,6 +257,7 @@ Public Class AlmanacForm
 	''' <param name="sender">The calling object</param>
 	''' <param name="e">Additional event information</param>
 	Private Sub OnPrintPage(sender As Object, e As PrintPageEventArgs) Handles m_PrintDocument.PrintPage
+		If PrintUtils.PrintOnBitmap(sender, e, AddressOf OnPrintPage) Then Exit Sub
 		' The page's Graphics belongs to the print controller, which ends the page with it: not disposed.
 		Dim grfx As Graphics = e.Graphics
 			' Get text height from font. All the simple strings can use the same.

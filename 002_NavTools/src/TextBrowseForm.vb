@@ -279,6 +279,7 @@ Public Class TextBrowseForm
 
     Private Sub PrintDocument_PrintPage(sender As Object, e As PrintPageEventArgs) _
     Handles m_PrintDocument.PrintPage
+        If PrintUtils.PrintOnBitmap(sender, e, AddressOf PrintDocument_PrintPage) Then Exit Sub
 
         Dim r As RectangleF = e.MarginBounds
 
