@@ -193,6 +193,8 @@ Public Class TextBrowseForm
                     m_PageNumber = 1
                     m_MaxPageNumber = m_TotalPages
                 End If
+                ' Mono's preview leaves its own print controller on the document, which would swallow this print.
+                If PrintUtils.IsMono Then m_PrintDocument.PrintController = New StandardPrintController()
                 m_PrintDocument.Print()
             End If
         End With
