@@ -351,7 +351,7 @@ Public Class AlmanacForm
 				' with its aspect ratio kept. German culture gets the German form; every other
 				' culture gets the English one.
 				Dim hw As Single = Math.Min(PrintArea.Height / FormIntercept.Height, PrintArea.Width / FormIntercept.Width)
-				grfx.DrawImage(FormIntercept, New RectangleF(PrintArea.X + (PrintArea.Width - FormIntercept.Width) / 2, PrintArea.Y, FormIntercept.Width * hw, FormIntercept.Height * hw))
+				grfx.DrawImage(FormIntercept, New RectangleF(PrintArea.X + (PrintArea.Width - FormIntercept.Width * hw) / 2, PrintArea.Y, FormIntercept.Width * hw, FormIntercept.Height * hw))
 				' Last page; nothing follows the form.
 				e.HasMorePages = False
 			End If
