@@ -257,6 +257,7 @@ Public Class AlmanacForm
 	''' <param name="sender">The calling object</param>
 	''' <param name="e">Additional event information</param>
 	Private Sub OnPrintPage(sender As Object, e As PrintPageEventArgs) Handles m_PrintDocument.PrintPage
+		If PrintUtils.PrintOnBitmap(sender, e, AddressOf OnPrintPage) Then Exit Sub
 		' The page's Graphics belongs to the print controller, which ends the page with it: not disposed.
 		Dim grfx As Graphics = e.Graphics
 			' Get text height from font. All the simple strings can use the same.
@@ -350,7 +351,7 @@ Public Class AlmanacForm
 				' with its aspect ratio kept. German culture gets the German form; every other
 				' culture gets the English one.
 				Dim hw As Single = Math.Min(PrintArea.Height / FormIntercept.Height, PrintArea.Width / FormIntercept.Width)
-				grfx.DrawImage(FormIntercept, New RectangleF(PrintArea.X + (PrintArea.Width - FormIntercept.Width) / 2, PrintArea.Y, FormIntercept.Width * hw, FormIntercept.Height * hw))
+				grfx.DrawImage(FormIntercept, New RectangleF(PrintArea.X + (PrintArea.Width - FormIntercept.Width * hw) / 2, PrintArea.Y, FormIntercept.Width * hw, FormIntercept.Height * hw))
 				' Last page; nothing follows the form.
 				e.HasMorePages = False
 			End If

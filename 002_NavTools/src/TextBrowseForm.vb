@@ -193,6 +193,8 @@ Public Class TextBrowseForm
                     m_PageNumber = 1
                     m_MaxPageNumber = m_TotalPages
                 End If
+                ' Mono's preview leaves its own print controller on the document, which would swallow this print.
+                If EnvironmentUtils.IsMono Then m_PrintDocument.PrintController = New StandardPrintController()
                 m_PrintDocument.Print()
             End If
         End With
@@ -279,6 +281,7 @@ Public Class TextBrowseForm
 
     Private Sub PrintDocument_PrintPage(sender As Object, e As PrintPageEventArgs) _
     Handles m_PrintDocument.PrintPage
+        If PrintUtils.PrintOnBitmap(sender, e, AddressOf PrintDocument_PrintPage) Then Exit Sub
 
         Dim r As RectangleF = e.MarginBounds
 
