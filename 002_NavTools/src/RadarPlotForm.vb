@@ -20,13 +20,6 @@ Public Class RadarPlotForm
     Private ReadOnly m_Ranges As Double() = {0.75, 1.5, 3.0, 6.0, 12.0, 24.0}
     Private ReadOnly m_Rings As Double() = {0.25, 0.25, 0.5, 1.0, 2.0, 4.0}
 
-    Private m_PlotRatio As Double
-    Private m_OldWidth, m_OldHeight, m_HorFrame, m_VerFrame As Integer
-
-    Private m_IsMaximized As Boolean
-    Private m_OldSize As Size
-    Private m_OldLocation As Point
-
     Public Sub New(ByVal Master As RadarForm, ByVal ListOfRadarTargets As List(Of RadarTarget))
 
         ' This call is required by the designer.
@@ -35,7 +28,7 @@ Public Class RadarPlotForm
         ' Add any initialization after the InitializeComponent() call.
         m_Master = Master
         m_ListOfRadarTargets = ListOfRadarTargets
-        SetInitialFormSize()
+        SetInitialFormSize(Master)
     End Sub
 
     ''' <summary>
@@ -53,23 +46,6 @@ Public Class RadarPlotForm
     Protected Overrides Sub OnLoad(e As System.EventArgs)
 
         MyBase.OnLoad(e)
-        m_OldWidth = Me.ClientRectangle.Width
-        m_OldHeight = Me.ClientRectangle.Height
-        ' SetInitialFormSize makes the client area square, so this ratio is 1.0 in practice.
-        m_PlotRatio = CDbl(m_OldWidth) / CDbl(m_OldHeight)
-
-        Dim FormLocation As Point = New Point
-        ' The plot is placed 12 px to the right of the master; if that would pass the working-area
-        ' width, it is shifted 12 px right and down over the master instead.
-        If m_Master.Location.X + m_Master.Width + 12 + Me.Width > Screen.FromControl(m_Master).WorkingArea.Width Then
-            FormLocation.X = m_Master.Location.X + 12
-            FormLocation.Y = m_Master.Location.Y + 12
-        Else
-            FormLocation.X = m_Master.Location.X + m_Master.Width + 12
-            FormLocation.Y = m_Master.Location.Y
-        End If
-        Me.Location = FormLocation
-
         ' The first range is the smallest scale that holds every first and present position.
         Dim MaxDistance As Double = 0
         For Each Target In PlottableTargets()
@@ -84,51 +60,6 @@ Public Class RadarPlotForm
         trkZoom.Value = If(RangeIndex < 0, trkZoom.Maximum, RangeIndex)
 
         m_Master.RadarPlotFormLoaded = True
-    End Sub
-
-    Protected Overrides Sub OnMove(e As EventArgs)
-        MyBase.OnMove(e)
-        Me.Invalidate()
-    End Sub
-
-    Protected Overrides Sub OnResize(e As EventArgs)
-        MyBase.OnResize(e)
-        Me.Invalidate()
-    End Sub
-
-    Protected Overrides Sub OnResizeEnd(e As EventArgs)
-        MyBase.OnResizeEnd(e)
-        '|| Adapt Form size to aspect ratio after resizing
-        If m_PlotRatio Then
-            Dim NewWidth As Integer = Me.ClientRectangle.Width
-            Dim NewHeight As Integer = Me.ClientRectangle.Height
-            Dim NewDiff As Double = NewWidth / NewHeight
-            ' The edge the user dragged is kept, and the other edge is adjusted.
-            If NewDiff > m_PlotRatio Then
-                If NewHeight < m_OldHeight Then
-                    Me.Width = m_PlotRatio * NewHeight + m_HorFrame
-                Else
-                    Me.Height = 1 / m_PlotRatio * NewWidth + m_VerFrame
-                End If
-            ElseIf NewDiff < m_PlotRatio Then
-                If NewWidth < m_OldWidth Then
-                    Me.Height = 1 / m_PlotRatio * NewWidth + m_VerFrame
-                Else
-                    Me.Width = m_PlotRatio * NewHeight + m_HorFrame
-                End If
-            End If
-            ' Clamp to the display, then re-derive the other side from the ratio.
-            If Me.Width > AppMainForm.DisplaySize.Width Then
-                Me.Width = AppMainForm.DisplaySize.Width
-                Me.Height = 1 / m_PlotRatio * Me.ClientRectangle.Width + m_VerFrame
-            End If
-            If Me.Height > AppMainForm.DisplaySize.Height Then
-                Me.Height = AppMainForm.DisplaySize.Height
-                Me.Width = m_PlotRatio * Me.ClientRectangle.Height + m_HorFrame
-            End If
-            m_OldWidth = Me.ClientRectangle.Width
-            m_OldHeight = Me.ClientRectangle.Height
-        End If
     End Sub
 
     Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
@@ -244,50 +175,6 @@ Public Class RadarPlotForm
         End If
         m_Tooltip.ToolTipTitle = String.Empty
         m_Tooltip.Show(Message, Me, e.X + 11, e.Y + 21, 5000)
-    End Sub
-
-    <System.Diagnostics.DebuggerStepThrough()>
-    Protected Overrides Sub DefWndProc(ByRef m As Message)
-        '|| Fullscreen: double left click on the title
-        Const WM_NCLBUTTONDBLCLK As Integer = &HA3
-        If m.Msg = WM_NCLBUTTONDBLCLK Then
-            If m_IsMaximized Then
-                'restore back to original size and location
-                Me.FormBorderStyle = FormBorderStyle.SizableToolWindow
-                SizeGrip.Show()
-                Me.Size = m_OldSize
-                Me.Location = m_OldLocation
-                m_IsMaximized = False
-            Else
-                'Save original size and location
-                m_OldSize = Me.Size
-                m_OldLocation = Me.Location
-                ' The plot is square, so the smaller side of the display decides its size.
-                Dim Side As Integer = Math.Min(AppMainForm.DisplaySize.Width - m_HorFrame, AppMainForm.DisplaySize.Height - m_VerFrame)
-                Me.Size = New Size(Side + m_HorFrame, Side + m_VerFrame)
-                Me.Location = New Point((AppMainForm.DisplaySize.Width - Me.Width) \ 2, (AppMainForm.DisplaySize.Height - Me.Height) \ 2)
-                m_OldWidth = Me.ClientRectangle.Width
-                m_OldHeight = Me.ClientRectangle.Height
-                ' A fixed border blocks resizing while full screen; the grip is hidden to match.
-                Me.FormBorderStyle = FormBorderStyle.FixedToolWindow
-                SizeGrip.Hide()
-                m_IsMaximized = True
-            End If
-            Exit Sub
-        End If
-        MyBase.DefWndProc(m)
-
-    End Sub
-
-    Private Sub SetInitialFormSize()
-        ' Frame thickness is measured before any resize; it converts client sizes to outer sizes.
-        m_HorFrame = Me.Width - Me.ClientRectangle.Width
-        m_VerFrame = Me.Height - Me.ClientRectangle.Height
-        Me.Height = m_Master.Height
-        ' Client width equals client height, so the plot area is square and as tall as the master.
-        Me.Width = Me.Height - m_VerFrame + m_HorFrame
-        ' StrokeScale is measured against this minimum, which gives 0.5 at the initial size.
-        Me.MinimumSize = Me.Size
     End Sub
 
     ''' <summary>
