@@ -56,7 +56,7 @@ Partial Public Class MdiBaseForm
     End Property
 
     <Browsable(True)>
-    <DefaultValue("ColorScheme.Silver")>
+    <DefaultValue(GetType(ColorScheme), "Silver")>
     <Category("MDI-Client")>
     Public Property ClientColorScheme As ColorScheme
         Get
@@ -66,7 +66,9 @@ Partial Public Class MdiBaseForm
             m_ClientColorScheme = Value
             ' The colour set is rebuilt on every assignment so Paint always draws with the current
             ' scheme, including the text brush in Item3.
+            Dim oldColorSet As Tuple(Of Color, Color, SolidBrush) = m_ColorSet
             m_ColorSet = GetColorset()
+            If oldColorSet IsNot Nothing Then oldColorSet.Item3.Dispose()
             m_MdiClient.Invalidate()
         End Set
     End Property
@@ -133,6 +135,7 @@ Partial Public Class MdiBaseForm
     ''' </summary>
     Sub New(ClientText As String, Optional ColorScheme As ColorScheme = ColorScheme.Standard)
         DoubleBuffered = True
+        AllowDrop = True
 
         IsMdiContainer = True
         m_MdiClient = Controls.OfType(Of MdiClient)().First()
@@ -198,13 +201,16 @@ Partial Public Class MdiBaseForm
             ' A null or empty caption draws nothing. Otherwise the text is centred both ways on
             ' one line, in the form's font family at 40 points.
             If Not String.IsNullOrEmpty(m_ClientText) Then
-                Dim txtFormat As New StringFormat() With {
+                Using txtFormat As New StringFormat() With {
                 .FormatFlags = StringFormatFlags.NoWrap,
                 .Alignment = StringAlignment.Center,
                 .LineAlignment = StringAlignment.Center
             }
-                g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAliasGridFit
-                g.DrawString(m_ClientText, New Font(Font.FontFamily, 40.0F), m_ColorSet.Item3, m_MdiClient.ClientRectangle, txtFormat)
+                    Using txtFont As New Font(Font.FontFamily, 40.0F)
+                        g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAliasGridFit
+                        g.DrawString(m_ClientText, txtFont, m_ColorSet.Item3, m_MdiClient.ClientRectangle, txtFormat)
+                    End Using
+                End Using
             End If
         End If
     End Sub
