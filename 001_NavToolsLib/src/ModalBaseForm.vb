@@ -87,10 +87,11 @@ Public Class ModalBaseForm
     Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
         MyBase.OnFormClosing(e)
         ' Closing by the user is cancelled until DialogResultValue holds something other than
-        ' None. Every other close re-enables the parent.
+        ' None. Every other close that is not cancelled re-enables the parent, except when the
+        ' parent itself is closing, as the parent may still cancel that.
         If e.CloseReason = CloseReason.UserClosing AndAlso m_DialogResult = DialogResult.None Then
             e.Cancel = True
-        Else
+        ElseIf Not e.Cancel AndAlso e.CloseReason <> CloseReason.MdiFormClosing Then
             ChangeStateOfControlsAndChilds(True)
             NativeMethods.EnableCloseButton(m_MdiParent)
         End If
@@ -112,12 +113,12 @@ Public Class ModalBaseForm
     ''' through DialogResultValueChanged.
     ''' </summary>
     Public Shadows Function ShowDialog() As DialogResult
-        MyBase.Show()
+        Show()
         Return Nothing
     End Function
 
     Public Shadows Function ShowDialog(OwnerWindow As IWin32Window) As DialogResult
-        MyBase.Show()
+        Show()
         Return Nothing
     End Function
 
