@@ -40,8 +40,14 @@ Public Class PageCountPrintController
             Dim oldPrintController As PrintController = Document.PrintController
             Dim printController As New PageCountPrintController
             Document.PrintController = printController
-            Document.Print()
-            Document.PrintController = oldPrintController
+            Try
+                Document.Print()
+            Finally
+                Document.PrintController = oldPrintController
+                For Each pageInfo As PreviewPageInfo In printController.GetPreviewPageInfo()
+                    pageInfo.Image.Dispose()
+                Next
+            End Try
             Return printController.PageCount
         End If
     End Function
