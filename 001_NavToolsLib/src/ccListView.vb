@@ -93,7 +93,7 @@ Public Class ccListView
     End Sub
 
     'Eigenschaft 'Sorting' im Designer verstecken und vorgeben
-    <Browsable(True), DefaultValue("SortOrder.None")>
+    <Browsable(True), DefaultValue(GetType(SortOrder), "None")>
     Public Shadows Property Sorting As SortOrder
         Get
             ' The getter always reports None and the setter forces None on the base, so the base
@@ -119,7 +119,7 @@ Public Class ccListView
     End Property
 
     'Eigenschaft 'View' im Designer verstecken und vorgeben
-    <Browsable(True), DefaultValue("View.Details")>
+    <Browsable(True), DefaultValue(GetType(View), "Details")>
     Public Shadows Property View As View
         Get
             ' The getter always reports Details and the setter forces it, because headers and rows
@@ -134,7 +134,7 @@ Public Class ccListView
     'Hintergrundfarbe der Spaltenüberschrift
     <Browsable(True), Category("Darstellung")>
     <Description("Hintergrundfarbe der Spaltenüberschrift")>
-    <DefaultValue("SystemColors.Control")>
+    <DefaultValue(GetType(Color), "Control")>
     Public Property HeaderBackColor As Color
         Get
             Return m_HeaderBackColor
@@ -205,7 +205,7 @@ Public Class ccListView
     'Reguläre Hintergrundfarbe
     <Browsable(True), Category("Darstellung")>
     <Description("Reguläre Hintergrundfarbe")>
-    <DefaultValue("SystemColors.Window")>
+    <DefaultValue(GetType(Color), "Window")>
     Public Property ItemRegularBackColor As Color
         Get
             Return m_ItemRegularBackColor
@@ -218,7 +218,7 @@ Public Class ccListView
     'Alternierede Hintergrundfarbe
     <Browsable(True), Category("Darstellung")>
     <Description("Alternierede Hintergrundfarbe")>
-    <DefaultValue("SystemColors.Window")>
+    <DefaultValue(GetType(Color), "Window")>
     Public Property ItemAlternateBackColor As Color
         Get
             Return m_ItemAlternateBackColor
@@ -287,7 +287,9 @@ Public Class ccListView
         End If
 
         If Enabled = True Then
-            e.Graphics.FillRectangle(New SolidBrush(m_HeaderBackColor), e.Bounds)
+            Using _BackBrush As New SolidBrush(m_HeaderBackColor)
+                e.Graphics.FillRectangle(_BackBrush, e.Bounds)
+            End Using
 
             Dim _TextBounds As Rectangle = e.Bounds
 
@@ -305,11 +307,14 @@ Public Class ccListView
                 End If
             End If
 
-            e.Graphics.DrawString(e.Header.Text, m_HeaderFont, New SolidBrush(m_HeaderForeColor), _TextBounds, _StringFormat)
+            Using _ForeBrush As New SolidBrush(m_HeaderForeColor)
+                e.Graphics.DrawString(e.Header.Text, m_HeaderFont, _ForeBrush, _TextBounds, _StringFormat)
+            End Using
         Else
             e.Graphics.FillRectangle(SystemBrushes.Control, e.Bounds)
             e.Graphics.DrawString(e.Header.Text, m_HeaderFont, SystemBrushes.GrayText, e.Bounds, _StringFormat)
         End If
+        If m_StringFormat Is Nothing Then _StringFormat.Dispose()
     End Sub 'OnDrawColumnHeader
 
     'Darstellung der Listeneinträge
@@ -322,10 +327,14 @@ Public Class ccListView
         e.DrawDefault = True
         If Enabled = True Then
             If e.ItemIndex Mod 2 = 0 Then
-                e.Graphics.FillRectangle(New SolidBrush(m_ItemRegularBackColor), e.Bounds)
+                Using _RowBrush As New SolidBrush(m_ItemRegularBackColor)
+                    e.Graphics.FillRectangle(_RowBrush, e.Bounds)
+                End Using
                 If e.Item.BackColor <> m_ItemRegularBackColor Then e.Item.BackColor = m_ItemRegularBackColor
             Else
-                e.Graphics.FillRectangle(New SolidBrush(m_ItemAlternateBackColor), e.Bounds)
+                Using _RowBrush As New SolidBrush(m_ItemAlternateBackColor)
+                    e.Graphics.FillRectangle(_RowBrush, e.Bounds)
+                End Using
                 If e.Item.BackColor <> m_ItemAlternateBackColor Then e.Item.BackColor = m_ItemAlternateBackColor
             End If
         Else
@@ -494,6 +503,7 @@ Public Class ccListView
     End Sub 'OnDragOver
 
     Protected Overrides Sub OnDragLeave(e As EventArgs)
+        MyBase.OnDragLeave(e)
         m_TimerScroll.Enabled = False
         Invalidate()
     End Sub 'OnDragLeave
