@@ -12,10 +12,10 @@ Public Class ccListViewPrint : Inherits ccListView
     ''' <summary> Initializes a new instance of the <see cref="ccListViewPrint"/> class. </summary>
     Public Sub New()
         ' Page-Format beim Drucken setzen
-        Me.m_PageHeaderFont = Me.Font
-        ' All print fonts start as the control's font until the properties are set.
-        Me.m_PageFooterFont = Me.Font
-        Me.m_PageRowFont = Me.Font
+        Me.m_PageHeaderFont = New Font("Arial", 14.25F, FontStyle.Bold)
+        ' The print fonts start as their default values until the properties are set.
+        Me.m_PageFooterFont = New Font("Arial", 7.0F)
+        Me.m_PageRowFont = New Font("Arial", 9.0F)
     End Sub
 
     ''' <summary> Initializes a new instance of the <see cref="ccListViewPrint"/> class. </summary>
@@ -43,9 +43,9 @@ Public Class ccListViewPrint : Inherits ccListView
         Me.m_PrintFooter = True
 
         ' Page-Format beim Drucken setzen
-        Me.m_PageHeaderFont = Me.Font
-        Me.m_PageFooterFont = Me.Font
-        Me.m_PageRowFont = Me.Font
+        Me.m_PageHeaderFont = New Font("Arial", 14.25F, FontStyle.Bold)
+        Me.m_PageFooterFont = New Font("Arial", 7.0F)
+        Me.m_PageRowFont = New Font("Arial", 9.0F)
     End Sub
 
 #End Region
@@ -366,8 +366,8 @@ Public Class ccListViewPrint : Inherits ccListView
                 Else
                     ' The start row of page 2 is the number of rows page 1 held, and the bound
                     ' assumes every page holds that many. With 40 rows per page and pages up to 3,
-                    ' this gives 40 * 3 - 1 = 119.
-                    Me.m_MaxItemToPrint = Me.m_PageList(0, 2) * Me.m_MaxPageNumber - 1
+                    ' this gives 40 * 3 = 120, one past the last row printed.
+                    Me.m_MaxItemToPrint = Me.m_PageList(0, 2) * Me.m_MaxPageNumber
                 End If
                 Me.m_StartRow = Me.m_PageList(0, Me.m_MinPageNumber)
                 Me.m_StartCol = Me.m_PageList(1, Me.m_MinPageNumber)
@@ -532,6 +532,7 @@ Public Class ccListViewPrint : Inherits ccListView
                 Next col
                 ' Printposition Zeile verschieben
                 printPosY += printIncY
+                columnFont.Dispose()
             End Using
 
             ' Einzelne Zeilen drucken
@@ -552,9 +553,9 @@ Public Class ccListViewPrint : Inherits ccListView
                             If printPosX + printIncX <= pRectF.Right Then
                                 ' Gitterränder drucken, Speltentexte exportieren
                                 g.DrawRectangle(Pens.Black, printPosX, printPosY, printIncX, printIncY)
-                                ' Column 0 reads the item text. Every other printed column needs a
-                                ' matching subitem on each row.
-                                Dim text As String = If(col = 0, .Text, .SubItems(col).Text)
+                                ' Column 0 reads the item text. A column without a matching subitem
+                                ' prints empty.
+                                Dim text As String = If(col = 0, .Text, If(col < .SubItems.Count, .SubItems(col).Text, String.Empty))
                                 Me.m_ItemStringFormat.Alignment = Me.m_ColumnsAlign(col)
                                 Dim rectF As New RectangleF(printPosX + Me.m_SeparatorLineWidth + Me.m_Padding, printPosY, printIncX - 2 * (Me.m_Padding + Me.m_SeparatorLineWidth), printIncY)
                                 g.DrawString(text, Me.m_PageRowFont, Brushes.Black, rectF, Me.m_ItemStringFormat)
@@ -624,6 +625,8 @@ Public Class ccListViewPrint : Inherits ccListView
                 ' Any failure while setting up or showing the preview ends in this message, not an
                 ' exception.
                 MessageBox.Show(Me.m_ResourceManager.GetString("PrintPreviewError"), Me.Name, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Finally
+                .Dispose()
             End Try
         End With
     End Sub
@@ -670,7 +673,8 @@ Public Class ccListViewPrint : Inherits ccListView
                 End If
                 Me.m_PrintDocument.Print()
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Name, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
