@@ -198,7 +198,9 @@ Public NotInheritable Class AppMainForm
             If (m_ModalDialogForm Is Nothing) Then
                 m_ModalDialogForm = New QuestionForm(Me, New Point(), "NavTools", My.Resources.QuestionFinish, True)
                 If (TryCast(m_ModalDialogForm, ModalBaseForm).IsOtherModalChildOpen()) Then
+                    m_ModalDialogForm.Dispose()
                     m_ModalDialogForm = Nothing
+                    e.Cancel = True
                     Exit Sub
                 End If
                 AddHandler TryCast(m_ModalDialogForm, ModalBaseForm).DialogResultValueChanged,
