@@ -58,7 +58,7 @@ Public Class BestFitLine
                 m_Phi = Math.PI / 2
                 m_Slope = Double.PositiveInfinity
                 m_Intercept = Double.PositiveInfinity
-                m_D = StdX
+                m_D = -StdX
             Else
                 'Horizontal y = StdY
                 m_Phi = 0
