@@ -41,8 +41,8 @@ Public Class ccTextOne
 #End Region
 #Region "Private methods"
     Private Function CheckInputError() As Boolean
-        ' This is True when the box is enabled and holds non-blank text.
-        Return Me.Enabled And Not (String.IsNullOrWhiteSpace(Me.Text))
+        ' This is True when the box is enabled and holds only blank text.
+        Return Me.Enabled And String.IsNullOrWhiteSpace(Me.Text)
     End Function
 #End Region
 End Class
@@ -66,7 +66,7 @@ Public Class ccTextMulti
     End Sub
 #Region "Private methods"
     Private Function CheckInputError() As Boolean
-        Return Me.Enabled And Not (String.IsNullOrWhiteSpace(Me.Text))
+        Return Me.Enabled And String.IsNullOrWhiteSpace(Me.Text)
     End Function
 #End Region
 End Class
@@ -126,12 +126,16 @@ Public Class ccTabControl
         Else
             sBackgroundColor = SystemColors.Control
         End If
-        e.Graphics.FillRectangle(New SolidBrush(sBackgroundColor), e.Bounds)
+        Using brBack As New SolidBrush(sBackgroundColor)
+            e.Graphics.FillRectangle(brBack, e.Bounds)
+        End Using
         ' The text box starts 3 pixels lower so the caption sits visually centred in the tab.
         Dim rect As New Rectangle(e.Bounds.X, e.Bounds.Y + 3, e.Bounds.Width, e.Bounds.Height - 3)
         e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
         If m_IsEnabled Then
-            e.Graphics.DrawString(tP.Text, e.Font, New SolidBrush(tP.ForeColor), rect, m_StringFormat)
+            Using brFore As New SolidBrush(tP.ForeColor)
+                e.Graphics.DrawString(tP.Text, e.Font, brFore, rect, m_StringFormat)
+            End Using
         Else
             e.Graphics.DrawString(tP.Text, e.Font, SystemBrushes.GrayText, rect, m_StringFormat)
         End If
@@ -200,22 +204,28 @@ Public Class ccPanelRoundEdge
 #Region "Event overrides"
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         MyBase.OnPaint(e)
-        Dim gpContour As GraphicsPath = CreatePath(m_CornerRadius)
+        Using gpContour As GraphicsPath = CreatePath(m_CornerRadius)
         ' The border path is pulled in by 1 pixel on the right and bottom. A 1-pixel pen at X =
         ' Width or Y = Height would fall outside the client area and not be seen.
-        Dim gpBorder As GraphicsPath = CreatePath(m_CornerRadius, 1)
+        Using gpBorder As GraphicsPath = CreatePath(m_CornerRadius, 1)
         Dim g As Graphics = e.Graphics
         g.SmoothingMode = SmoothingMode.HighQuality
         g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         g.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
-        e.Graphics.FillPath(New SolidBrush(Me.BackColor), gpContour)
+        Using brBack As New SolidBrush(Me.BackColor)
+            e.Graphics.FillPath(brBack, gpContour)
+        End Using
         ' A border the same colour as the background, or Color.Empty, is not drawn.
         If m_BorderColor <> Me.BackColor AndAlso m_BorderColor <> Nothing Then
-            e.Graphics.DrawPath(New Pen(m_BorderColor), gpBorder)
+            Using pnBorder As New Pen(m_BorderColor)
+                e.Graphics.DrawPath(pnBorder, gpBorder)
+            End Using
             ' The window is clipped to the rounded outline only when a border is drawn. With no
             ' visible border colour, the square corners stay.
             MyBase.Region = New System.Drawing.Region(gpContour)
         End If
+        End Using
+        End Using
     End Sub
 #End Region
 #Region "Private methods"
@@ -301,7 +311,7 @@ Public Class ccSizeGrip
     End Property
     <Browsable(True),
     Category("Darstellung"),
-    DefaultValue(GetType(Color), "SystemColors.Control"),
+    DefaultValue(GetType(Color), "Control"),
     Description("Hintergrundfarbe des übergeordneten Control")>
     Public Property ParentBackColor As Color
         Get
@@ -328,8 +338,8 @@ Public Class ccSizeGrip
         If m.Msg = &H84 Then
             ' The low word of LParam holds the screen X of the mouse and the high word holds the
             ' screen Y. Both are turned into client coordinates before the hit test.
-            Dim iLParam As Integer = CInt(m.LParam.ToInt64 And &HFFFFL)
-            Dim iHParam As Integer = CInt((m.LParam.ToInt64 And &HFFFF0000L) >> 16)
+            Dim iLParam As Integer = CInt((m.LParam.ToInt64 << 48) >> 48)
+            Dim iHParam As Integer = CInt((m.LParam.ToInt64 << 32) >> 48)
             Dim pt As Point = Me.PointToClient(New Point(iLParam, iHParam))
             If pt.X >= Me.ClientSize.Width - 16 AndAlso
             pt.Y >= Me.ClientSize.Height - 16 Then
