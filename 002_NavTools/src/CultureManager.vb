@@ -430,6 +430,7 @@ Public NotInheritable Class CultureManager
                 Exit For
             End If
         Next
+        MyLabel.Dispose()
 
         If hasUnpoppedGlyph Then
             Return DateTimeFormatInfo.InvariantInfo.AbbreviatedDayNames
@@ -455,6 +456,7 @@ Public NotInheritable Class CultureManager
                 Exit For
             End If
         Next
+        MyLabel.Dispose()
 
         If hasUnpoppedGlyph Then
             Return DateTimeFormatInfo.InvariantInfo.DayNames
