@@ -293,12 +293,13 @@ Public Class CurrentForm
         Dim KdW As Double, FueG As Double
         Dim Term As Double = Math.Sin(StR - KueG) * StG / FdW
         Dim notControllable As Boolean = True
-        If Term >= -1 AndAlso Term <= 1 AndAlso Math.Abs(Term) > 0.0001 Then
+        If Term >= -1 AndAlso Term <= 1 Then
             KdW = KueG - Math.Asin(Term)
             ' Law of sines on the current triangle. Example: course 000°, current 090° at 3 kn,
             ' boat speed 5 kn gives Term = 0.6, heading = −36.87°, shown as 323.1°, and speed over
             ' ground = 3·sin(126.87°)/0.6 = 4.0 kn.
-            FueG = StG * Math.Sin(StR - KdW) / Term
+            FueG = If(Math.Abs(Term) > 0.0001, StG * Math.Sin(StR - KdW) / Term,
+                      FdW * Math.Cos(KdW - KueG) + StG * Math.Cos(StR - KueG))
             ' A negative speed over ground means the course line would be made good backwards, so
             ' it is rejected.
             If FueG >= 0 Then notControllable = False

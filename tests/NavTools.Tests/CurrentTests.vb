@@ -46,6 +46,22 @@ Public Class CurrentTests
     End Sub
 
     <Fact>
+    Public Sub CurrentAlongTheCourseAddsItsSpeed()
+        Using Main As New AppMainForm()
+            Dim f = TerrestrialTests.OpenJob(Main, "miStrom")
+            Ctl(f, "TabControl").SelectedIndex = 1
+            ' Course 000° at 5 kn through the water with a current 000° 2 kn: heading 000°, 7 kn.
+            Ctl(f, "mtxtKueG_2").Number = 0
+            Ctl(f, "mtxtFdW_2").Number = 5
+            Ctl(f, "mtxtStR_2").Number = 0
+            Ctl(f, "mtxtStG_2").Number = 2
+            Ctl(f, "btnCalc_2").PerformClick()
+            Assert.Equal((0.0).ToString("000.0° "), Ctl(f, "lblKdW_2").Text)
+            Assert.Equal((7.0).ToString("#,##0.0 kn "), Ctl(f, "lblFueG_2").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MeanOfSixHoursThenTheNextSixHours()
         Dim Culture = Threading.Thread.CurrentThread.CurrentUICulture
         Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-GB")
