@@ -115,6 +115,13 @@ Partial Public Class DeadReckonForm
         m_WebViewForm.Close()
     End Sub
 
+    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+        MyBase.OnFormClosed(e)
+        ' The hidden map window built by the closed handler is not needed any more.
+        RemoveHandler m_WebViewForm.FormClosed, AddressOf WebViewFormClosedHandler
+        m_WebViewForm.Dispose()
+    End Sub
+
     Private Sub tabControl_SelectedIndexChanged(sender As Object, e As EventArgs) _
     Handles TabControl.SelectedIndexChanged
         ' First changing the Tab, then updating the Feature(s)
