@@ -4,7 +4,7 @@ Imports System.Reflection
 Public Module EnumExtensions
     ''' <summary>
     ''' Returns the Description of the member's DisplayAttribute. If reading it throws, for
-    ''' example when the attribute is missing, the member name is returned instead.
+    ''' example when the attribute is missing, the member name (or the value's text form) is returned instead.
     ''' </summary>
     <Runtime.CompilerServices.Extension>
     Public Function GetLocalizedDescription(EnumValue As [Enum]) As String
@@ -14,7 +14,7 @@ Public Module EnumExtensions
 
             Return displayAttribute
         Catch
-            Return member.Name
+            Return If(member?.Name, EnumValue.ToString)
         End Try
     End Function
 End Module
