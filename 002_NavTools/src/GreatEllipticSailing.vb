@@ -144,7 +144,7 @@ Public Class GreatEllipticSailing
         Get
             ' A limit of 0 stands for no limit, so the equator itself cannot be set as a
             ' limit.
-            If m_LatLimit = 0.0 Then
+            If m_LatLimit = 0.0 OrElse Not m_CompositeSailing Then
                 Return Nothing
             Else
                 Return m_EntryPoint
@@ -154,7 +154,7 @@ Public Class GreatEllipticSailing
 
     Public ReadOnly Property ExitPoint() As Position
         Get
-            If m_LatLimit = 0.0 Then
+            If m_LatLimit = 0.0 OrElse Not m_CompositeSailing Then
                 Return Nothing
             Else
                 Return m_ExitPoint
@@ -454,10 +454,11 @@ Public Class GreatEllipticSailing
                     Else
                         If m_PosStart.Lat <> m_LatLimit Then
                             Dim TrackTemp As New Track(m_EntryPoint, m_ExitPoint, m_SOG, "", "")
+                            Dim EntryName As String = m_Route.Last.Name
                             m_Route.RemoveAt(m_Route.Count - 1)
                             ' Same replacement as above, keeping the name the nested route
                             ' gave the entry point.
-                            m_Route.Add(New Waypoint(m_Route.Last.Name, Waypoint.TypeOfWaypoint.RoutePoint, m_EntryPoint,
+                            m_Route.Add(New Waypoint(EntryName, Waypoint.TypeOfWaypoint.RoutePoint, m_EntryPoint,
                                                  TrackTemp.COG, TrackTemp.DOG, m_SOG, ""))
                             m_Distance += TrackTemp.DOG
                         End If
@@ -487,10 +488,12 @@ Public Class GreatEllipticSailing
                         ' 10, not 9.
                         LonFrom = CInt(Math.Floor(MathUtils.RoundApprox(m_PosStart.Lon * RAD2DEG, 3, MidpointRounding.AwayFromZero)))
                         LonTo = CInt(Math.Ceiling(MathUtils.RoundApprox(m_PosDest.Lon * RAD2DEG, 3, MidpointRounding.AwayFromZero)))
+                        If LonTo = -180 Then LonTo = 180
                         Step_LonInt = 1
                     Else
                         LonFrom = CInt(Math.Ceiling(MathUtils.RoundApprox(m_PosStart.Lon * RAD2DEG, 3, MidpointRounding.AwayFromZero)))
                         LonTo = CInt(Math.Floor(MathUtils.RoundApprox(m_PosDest.Lon * RAD2DEG, 3, MidpointRounding.AwayFromZero)))
+                        If LonTo = 180 Then LonTo = -180
                         Step_LonInt = -1
                     End If
 
@@ -659,7 +662,7 @@ Public Class GreatEllipticSailing
         Dim TimeRounded As TimeSpan = MyTimeSpan.RoundTimeSpan(RoundToOption.Minute)
         ' Beyond 99 days only days and hours are shown.
         If TimeRounded.Days > 99 Then
-            TimeRounded = m_TTG.RoundTimeSpan(RoundToOption.Hour)
+            TimeRounded = MyTimeSpan.RoundTimeSpan(RoundToOption.Hour)
             Return TimeRounded.ToString("d' d 'hh' h'")
         ElseIf TimeRounded.Days > 0 Then
             Return TimeRounded.ToString("d' d 'hh' h 'mm' m'")

@@ -43,4 +43,13 @@ Public Class SailingTests
         Assert.False(Ctl(f, "btnWorldMap").Enabled)
     End Sub
 
+    <Fact>
+    Public Sub RouteEastToTheAntimeridianEnds()
+        ' 180° counts as the whole degree -180 when the route steps east from 170° E.
+        NavTools.My.GlobalVariables.ReferenceSpheroid = New Spheroid(AppConstants.ReferenceSystem.WGS84)
+        Dim Sailing = Task.Run(Function() New GreatEllipticSailing(New Position(10 * Deg, 170 * Deg), New Position(20 * Deg, -Math.PI)))
+        Assert.True(Sailing.Wait(10000))
+        Assert.Equal(Math.PI, Math.Abs(Sailing.Result.Route.Last.Position.Lon), 6)
+    End Sub
+
 End Class
