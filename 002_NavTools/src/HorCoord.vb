@@ -247,8 +247,8 @@ Public Class HorCoord
     End Function
 
     ''' <summary>
-    ''' This uses the same carry as Height2Str. The tenth-rounded minutes are then shown with the
-    ''' whole-minute format.
+    ''' This uses the same carry as Height2Str. The minutes are rounded to whole minutes before
+    ''' the carry and shown with the whole-minute format.
     ''' </summary>
     Private Function Height2ShortStr() As String
         Dim hAbs As Double = Math.Abs(m_hCalc * RHO)
@@ -261,7 +261,6 @@ Public Class HorCoord
         End If
         hVor = CInt(Math.Truncate(hAbs))
         Dim hNach As Double = MathUtils.RoundApprox((hAbs - hVor) * 60.0,
-                                                    1,
                                                     MidpointRounding.AwayFromZero)
         If hNach = 60.0 Then
             hVor += 1
@@ -275,7 +274,7 @@ Public Class HorCoord
     End Function
 
     Private Function Az2Str() As String
-        Dim azVal As Double = MathUtils.RoundApprox(m_Az * RHO, 1, MidpointRounding.AwayFromZero)
+        Dim azVal As Double = MathUtils.RoundApprox(m_Az * RHO, 1, MidpointRounding.AwayFromZero) Mod 360.0
         Return String.Format("{0:000.0}°", azVal)
     End Function
 
