@@ -79,16 +79,17 @@ Public Class Humidity
     ''' <param name="Icing">True if the wet-bulb temperature is below freezing point and icing</param>
     ''' <param name="AirPressure">The air pressure (air gauge) in hPa</param>
     Public Sub New(DryTemp As Double, WetTemp As Double, Icing As Boolean, AirPressure As Double)
-        ' Ice formulas apply only when the dry bulb is below 0 °C and Icing is set. The same flag
-        ' also governs the wet-bulb terms.
+        ' Ice formulas apply only when the dry bulb is below 0 °C and Icing is set. The wet-bulb
+        ' terms use ice when the wet bulb is below 0 °C and Icing is set.
         Dim Ice As Boolean = False
+        Dim WetIce As Boolean = Icing AndAlso WetTemp < 0.0
         If DryTemp < 0.0 Then
             If Icing Then Ice = True
         End If
         Dim VPDT As Double = WaterVapourPressure(DryTemp, Ice)
         Dim EFDT As Double = EnhancementFactor(AirPressure, VPDT, DryTemp, Ice)
-        Dim VPWT As Double = WaterVapourPressure(WetTemp, Ice)
-        Dim EFWT As Double = EnhancementFactor(AirPressure, VPWT, WetTemp, Ice)
+        Dim VPWT As Double = WaterVapourPressure(WetTemp, WetIce)
+        Dim EFWT As Double = EnhancementFactor(AirPressure, VPWT, WetTemp, WetIce)
         Dim Gamma As Double = My.GlobalVariables.Settings.PsychrometricCoefficient *
                               10 ^ (-6) * (1.0 + 0.00115 * WetTemp)
         Dim VPDPNew As Double
