@@ -53,7 +53,7 @@ Public Class Illumination
             ' Phase of planet
             m_Phase = 0.5 * (1.0 + Math.Cos(PhaseAngle))
             ' Fix over the half moon
-            If Elongation < Math.PI / 2 Then m_Phase = 1 - m_Phase
+            If Name = Moon AndAlso Elongation < Math.PI / 2 Then m_Phase = 1 - m_Phase
             ' Position angle of the Sun
             m_PosAngleSun = Math.Atan2(Math.Sin(deltaRA),
                                        Math.Cos(Planet.Decl) * Math.Tan(SunCoord.Decl) -

@@ -96,4 +96,10 @@ Public Class CelestialTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub VenusBeyondTheSunIsNearlyFull()
+        ' At its superior conjunction on 4 June 2024 Venus turns its whole lit side to the Earth.
+        Assert.InRange(New Illumination(#6/4/2024#, AppConstants.Venus).Phase, 0.98, 1.0)
+    End Sub
+
 End Class
