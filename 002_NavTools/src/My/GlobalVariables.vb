@@ -104,7 +104,9 @@ Namespace My
             Get
                 ' Every read sends a fresh request and blocks until it finishes, so read this once
                 ' and keep the value. Any result other than Nothing counts as available.
-                Return MyApplication.CheckServerAvailability(New Uri("https://t1.openseamap.org")).Result IsNot Nothing
+                Using response = MyApplication.CheckServerAvailability(New Uri("https://t1.openseamap.org")).Result
+                    Return response IsNot Nothing
+                End Using
             End Get
         End Property
 
