@@ -140,7 +140,7 @@ Public Class PlanetStarEvent
                         End Select
                         ' The angular miss is converted to hours: 0.1 rad moves the estimate by
                         ' 0.38 h.
-                        DEltaTArray = ((Diff + PI) Mod (2 * PI) - PI) * m_SidFactor
+                        DEltaTArray = (Diff - 2 * PI * Floor((Diff + PI) / (2 * PI))) * m_SidFactor
 
                         KorrektHArray -= DEltaTArray
                         SArray += 1
@@ -300,8 +300,8 @@ Public Class PlanetStarEvent
     End Property
 
     ''' <summary>
-    ''' Hours are truncated and minutes rounded away from zero. 60 minutes carry into the hour and
-    ''' 24 wraps to 0. Example: 23.995 gives 00:00.
+    ''' Hours are rounded down and minutes rounded away from zero. 60 minutes carry into the hour,
+    ''' 24 wraps to 0 and negative hours wrap into the day. Example: 23.995 gives 00:00.
     ''' </summary>
     Private Shared Function DecToTimeStr(ByVal Hours As Double) As String
 
@@ -309,7 +309,7 @@ Public Class PlanetStarEvent
         Dim mm As Integer
 
         'Berechnung auf Minuten, Rundung, Rollover
-        hh = CInt(Fix(Hours))
+        hh = CInt(Floor(Hours))
         mm = CInt(MathUtils.RoundApprox((Hours - hh) * 60, MidpointRounding.AwayFromZero))
         If mm = 60 Then
             mm = 0
@@ -317,6 +317,7 @@ Public Class PlanetStarEvent
         End If
 
         If hh >= 24 Then hh -= 24
+        If hh < 0 Then hh += 24
 
         ' The separator comes from CultureManager, not from the number format.
         Return hh.ToString("00") & CultureManager.TimeSeparator & mm.ToString("00")
