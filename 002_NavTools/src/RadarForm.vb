@@ -487,6 +487,8 @@ Public Class RadarForm
         Controls.Remove(m_ListOfGroupBoxObs.Last())
         Controls.Remove(m_ListOfGroupBoxRes.Last())
 
+        m_ListOfGroupBoxObs.Last.Dispose()
+        m_ListOfGroupBoxRes.Last.Dispose()
         m_ListOfGroupBoxObs.Remove(m_ListOfGroupBoxObs.Last)
         m_ListOfGroupBoxRes.Remove(m_ListOfGroupBoxRes.Last)
 
