@@ -775,6 +775,7 @@ NothingMoreThanCPA:
             End If
         Else '  m_RelSpeed = 0 then
             m_ManoeuverError = ErrorCode.Follower
+            m_NewTCPA = TimeSpan.Zero
         End If
         ' Unlike TCPA, NewTCPA counts from the time of action.
         m_NewTCA = ManoeuverData.TimeOfAction + m_NewTCPA
@@ -783,6 +784,7 @@ NothingMoreThanCPA:
         Dim SinOfCourseToArrived As Double = Math.Sin(newRelCourseAngle - ManoeuverData.ChangeOfCourse)
         If Double.IsPositiveInfinity(newCointercept) OrElse SinOfCourseToArrived = 0 Then
             m_NewCrossingRange = Double.PositiveInfinity
+            m_NewCrossingTime = TimeSpan.Zero
             Exit Sub
         End If
         ' By the law of sines this is the distance along the new heading to where the new
@@ -853,8 +855,8 @@ NothingMoreThanCPA:
     Private Shared Function TimeSpan2Str(TS As TimeSpan) As String
         Dim ts_rounded As TimeSpan = DateTimeExtensions.RoundTimeSpan(TS, RoundToOption.Minute)
         ' Under one hour only minutes are shown, e.g. "42 min".
-        If ts_rounded.Hours > 0 Then
-            Return String.Format("{0:00}:{1:00} " & My.Resources.hr, ts_rounded.Hours, ts_rounded.Minutes)
+        If ts_rounded.Hours <> 0 Then
+            Return String.Format("{0:00}:{1:00} " & My.Resources.hr, ts_rounded.Hours, Math.Abs(ts_rounded.Minutes))
         End If
         Return String.Format("{0:0} " & My.Resources.min, ts_rounded.Minutes)
 
