@@ -80,6 +80,13 @@ Public Class ResectionForm
         m_WebViewForm.Close()
     End Sub
 
+    Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+        MyBase.OnFormClosed(e)
+        ' The hidden map window built by the closed handler is not needed any more.
+        RemoveHandler m_WebViewForm.FormClosed, AddressOf WebViewFormClosedHandler
+        m_WebViewForm.Dispose()
+    End Sub
+
 #End Region
 
 #Region "Cassini"
@@ -261,7 +268,7 @@ Public Class ResectionForm
     End Sub
 
     Private Sub lblFix_KeyDown(sender As Object, e As KeyEventArgs) Handles lblFix.KeyDown
-        If e.Control AndAlso e.KeyCode = Keys.C Then
+        If e.Control AndAlso e.KeyCode = Keys.C AndAlso lblFix.EnableCMS Then
             AppClipboard.Position(True) = New PositionMemory With {.Lat = m_Result.Item2.Lat,
                                                                    .Lon = m_Result.Item2.Lon}
         End If
@@ -308,7 +315,7 @@ Public Class ResectionForm
             {.MdiParent = My.Forms.AppMainForm,
              .MinimizeBox = False}
         AddHandler m_WebViewForm.FormClosed, AddressOf WebViewFormClosedHandler
-        btnOsm.Enabled = True
+        btnOsm.Enabled = lblFix.EnableCMS
     End Sub
 #End Region
 
