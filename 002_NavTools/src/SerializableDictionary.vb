@@ -94,6 +94,7 @@ Public Class SerializableDictionary(Of TKey, TValue)
                     End Using
                 End Using
             Catch ex As Exception
+                Throw
             End Try
         End Using
 
