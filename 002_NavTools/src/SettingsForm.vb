@@ -107,9 +107,11 @@ Public Class SettingsForm
             .DefaultPath = m_Path
             .ColorScheme = cbxFarben.SelectedIndex
             .AutoUpdate = chkAutoUpdate.Checked
-            ' Needs a selected language. If no item matched the saved name on load, none is
-            ' selected and reading Tag fails.
-            .DefaultLanguageName = DirectCast(cbxLanguages.SelectedItem, ccLanguages.ComboBoxItem).Tag
+            ' If no item matched the saved name on load, none is selected and the saved name is
+            ' kept.
+            If cbxLanguages.SelectedItem IsNot Nothing Then
+                .DefaultLanguageName = DirectCast(cbxLanguages.SelectedItem, ccLanguages.ComboBoxItem).Tag
+            End If
             .Save()
         End With
         ' RefSysChanged handlers run before ReferenceSpheroid is rebuilt, so they still see the

@@ -40,6 +40,25 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub SettingsKeepASavedLanguageThatNoItemMatches()
+        Dim Settings = NavTools.My.GlobalVariables.Settings
+        Dim Stored = Settings.DefaultLanguageName
+        Settings.DefaultLanguageName = "xx-XX"
+        Try
+            Using Main As New AppMainForm()
+                Main.Show()
+                Dim Form = OpenOther(Main, "miSettings")
+                TerrestrialTests.Find(Of Button)(Form, "btnOK").PerformClick()
+                Assert.True(Form.IsDisposed)
+                Assert.Equal("xx-XX", Settings.DefaultLanguageName)
+            End Using
+        Finally
+            Settings.DefaultLanguageName = Stored
+            Settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LicenceShowsTheTextThatLicenseFileNameNames()
         Using Main As New AppMainForm()
             Main.Show()
