@@ -44,7 +44,9 @@ Public Class SplashScreenForm
                 .FillRectangle(brush, ClientRectangle)
             End Using
 
-            .DrawImage(My.Resources.NavTools, (Width - My.Resources.NavTools.Width * m_ImageFactor) / 2, Height * 0.15F, My.Resources.NavTools.Width * m_ImageFactor, My.Resources.NavTools.Height * m_ImageFactor)
+            Using Logo As Bitmap = My.Resources.NavTools
+                .DrawImage(Logo, (Width - Logo.Width * m_ImageFactor) / 2, Height * 0.15F, Logo.Width * m_ImageFactor, Logo.Height * m_ImageFactor)
+            End Using
 
             Dim r As New Rectangle
             r.X = 3
@@ -53,18 +55,26 @@ Public Class SplashScreenForm
             r.Y = CInt(Height * 0.66)
             r.Height = 20
             r.Width = Width - 6
-            .DrawString(My.Application.Info.ProductName, New Font(Font.FontFamily, 14, FontStyle.Bold), SystemBrushes.Control, r, m_StringFormat)
+            Using titleFont As New Font(Font.FontFamily, 14, FontStyle.Bold)
+                .DrawString(My.Application.Info.ProductName, titleFont, SystemBrushes.Control, r, m_StringFormat)
+            End Using
 
             r = New Rectangle With {.X = r.X, .Y = r.Y + r.Height, .Height = 20, .Width = r.Width}
             ' Minor and build are padded to two digits, e.g. 2.03.07.
-            .DrawString(String.Format("{0}.{1:00}.{2:00}", My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build), New Font(Font.FontFamily, 10, FontStyle.Bold), SystemBrushes.Control, r, m_StringFormat)
+            Using versionFont As New Font(Font.FontFamily, 10, FontStyle.Bold)
+                .DrawString(String.Format("{0}.{1:00}.{2:00}", My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build), versionFont, SystemBrushes.Control, r, m_StringFormat)
+            End Using
 
             r = New Rectangle With {.X = r.X, .Y = r.Y + r.Height, .Height = 20, .Width = r.Width}
-            .DrawString(My.Application.Info.Copyright, New Font(Font.FontFamily, 7.5F, FontStyle.Bold), SystemBrushes.Control, r, m_StringFormat)
+            Using copyrightFont As New Font(Font.FontFamily, 7.5F, FontStyle.Bold)
+                .DrawString(My.Application.Info.Copyright, copyrightFont, SystemBrushes.Control, r, m_StringFormat)
+            End Using
 
             ' Shrunk by one pixel so the right and bottom edges stay inside the client area.
             Dim p As Rectangle = New Rectangle(ClientRectangle.X, ClientRectangle.Y, ClientRectangle.Width - 1, ClientRectangle.Height - 1)
-            .DrawRectangle(New Pen(Color.Black, 1.0F), p)
+            Using borderPen As New Pen(Color.Black, 1.0F)
+                .DrawRectangle(borderPen, p)
+            End Using
         End With
     End Sub
 
