@@ -26,13 +26,7 @@ Public Class StarEventsEqualityComparer
 
         ' Check whether StarEvents is null before return the hashcode
         Return If(SEvents Is Nothing, 0,
-                   SEvents.StarName.GetHashCode() Xor
-                   SEvents.TrueRise.GetHashCode() Xor
-                   SEvents.AppRise.GetHashCode() Xor
-                   SEvents.Transit.GetHashCode() Xor
-                   SEvents.TrueDown.GetHashCode() Xor
-                   SEvents.AppDown.GetHashCode() Xor
-                   SEvents.Mag.GetHashCode())
+                   SEvents.ToStringName(True).GetHashCode())
 
     End Function
 
