@@ -66,7 +66,7 @@ Public Class StarPlotForm
     Private m_OldLocation As Point
     Private m_StartDate As Date
 
-    Private ReadOnly m_AnimationLimit As Date = New Date(2050, 12, 31, 23, 59, 0)
+    Private ReadOnly m_AnimationLimit As Date = New Date(2049, 12, 31, 23, 59, 0)
     ''' <summary>
     ''' The interval is 40 ms and each tick advances 60 s of sky time, so 25 ticks give about 25 sky
     ''' minutes per real second.
@@ -260,7 +260,9 @@ Public Class StarPlotForm
     Protected Overrides Sub OnResizeEnd(e As EventArgs)
         MyBase.OnResizeEnd(e)
 
+        Dim OldSnapshot = lblStarPlot.BackgroundImage
         lblStarPlot.BackgroundImage = Nothing
+        If OldSnapshot IsNot Nothing Then OldSnapshot.Dispose()
         m_LabelIsRezising = False
 
         If Me.Width > AppMainForm.DisplaySize.Width Then
@@ -292,6 +294,11 @@ Public Class StarPlotForm
         chkMilkyWay.Checked = False
         m_PathOfMilkyway.Dispose()
         MyBase.OnFormClosing(e)
+    End Sub
+
+    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+        m_Timer.Stop()
+        MyBase.OnFormClosed(e)
     End Sub
 
     Private Sub rbtchk_CheckedChanged(sender As Object, e As EventArgs) Handles rbtNorth.CheckedChanged, rbtWest.CheckedChanged, rbtSouth.CheckedChanged, rbtEast.CheckedChanged, chkSectorCross.CheckedChanged, chkNavStars.CheckedChanged, chkMilkyWay.CheckedChanged, chkGrid.CheckedChanged, chkEcliptic.CheckedChanged, chkConstellations.CheckedChanged
@@ -359,7 +366,9 @@ Public Class StarPlotForm
             Constellation.NavConstellations.ForEach(Sub(item) AddDrawingElement(ObsLoc, item))
             AppConstants.ListOfAstroPlotBodies.ForEach(Sub(item) AddDrawingElement(ObsLoc, item))
             m_PointsOfEcliptic = New Ecliptic(ObsLoc).VisiblePointsOfEcliptic
+            Dim OldMilkyWayPath = m_PathOfMilkyway
             m_PathOfMilkyway = Milkyway.CalcOutline(ObsLoc)
+            OldMilkyWayPath.Dispose()
             lblStarPlot.Invalidate()
         End If
     End Sub
@@ -553,10 +562,13 @@ Public Class StarPlotForm
                 Dim sfWidth = CInt(Math.Ceiling(szFString.Width))
                 Dim sfHeight = CInt(Math.Ceiling(szFString.Height))
                 Dim rect As New RectangleF(CardinalPoints(i).X - sfWidth \ 2, CardinalPoints(i).Y - sfHeight \ 2, sfWidth, sfHeight)
-                e.Graphics.FillRectangle(New SolidBrush(lblStarPlot.BackColor), rect)
+                Using BackBrush As New SolidBrush(lblStarPlot.BackColor)
+                    e.Graphics.FillRectangle(BackBrush, rect)
+                End Using
                 e.Graphics.DrawString(Cardinal, myFont, mySolidBrush, rect)
             End Using
         Next
+        myFont.Dispose()
 
         ' Set after the corner labels so the labels stay visible outside the disk. Everything
         ' drawn later, including lines to stars below the horizon, is clipped to the disk.
@@ -606,8 +618,11 @@ Public Class StarPlotForm
                 If Not Me.Enabled Then
                     ColorOfMilkyWay = ColorOfMilkyWay.ToBlackAndWhite()
                 End If
-                .FillPath(New SolidBrush(ColorOfMilkyWay), NewPath)
+                Using MilkyWayBrush As New SolidBrush(ColorOfMilkyWay)
+                    .FillPath(MilkyWayBrush, NewPath)
+                End Using
             End With
+            NewPath.Dispose()
         End If
 
         If chkEcliptic.Checked AndAlso m_PointsOfEcliptic.Count > 0 Then
@@ -666,6 +681,7 @@ Public Class StarPlotForm
             If GraphicsPath.PointCount > 0 Then
                 e.Graphics.DrawPath(LinePen, GraphicsPath)
             End If
+            LinePen.Dispose()
         End If
 
         For Each StarElement In m_ListOfConstElements
@@ -705,8 +721,10 @@ Public Class StarPlotForm
                     ' The region is rebuilt on every paint from the current position, so click
                     ' testing matches what is on screen.
                     RegionPath.AddEllipse(CSng(StarPoint.PlotPoint.X - PointRadius), CSng(StarPoint.PlotPoint.Y - PointRadius), CSng(PointRadius * 2), CSng(PointRadius * 2))
+                    If StarPoint.Region IsNot Nothing Then StarPoint.Region.Dispose()
                     StarPoint.Region = New Region(RegionPath)
                 End If
+                RegionPath.Dispose()
             Next
         Next
 
