@@ -174,8 +174,8 @@ Public Class SunMoonAriesEvent
 					End If
 					If Name = AppConstants.Sun Then
 						If RiseStatus Then
-							ADTHour = New AstroDateAndTime(ADT.UT.AddHours(m_AppRiseZZ + ADT.ZU))
-							m_EclHorizonRise = EclipticAtHorizon(ADTHour.EpsAtET, ObsLoc.Position.Lat, ADTHour.GMST)
+							ADTHour = New AstroDateAndTime(ADT.UT.AddHours(m_AppRiseZZ))
+							m_EclHorizonRise = EclipticAtHorizon(ADTHour.EpsAtET, ObsLoc.Position.Lat, ADTHour.GMST + ObsLoc.Position.Lon)
 							' Acos returns a value from 0 to π, and this folding keeps the
 							' acute angle, e.g. 120° becomes 60°.
 							If m_EclHorizonRise > Math.PI / 2 Then
@@ -186,8 +186,8 @@ Public Class SunMoonAriesEvent
 							m_EclHorizonRiseStr = " -"
 						End If
 						If DownStatus Then
-							ADTHour = New AstroDateAndTime(ADT.UT.AddHours(m_AppDownZZ + ADT.ZU))
-							m_EclHorizonDown = EclipticAtHorizon(ADTHour.EpsAtET, ObsLoc.Position.Lat, ADTHour.GMST)
+							ADTHour = New AstroDateAndTime(ADT.UT.AddHours(m_AppDownZZ))
+							m_EclHorizonDown = EclipticAtHorizon(ADTHour.EpsAtET, ObsLoc.Position.Lat, ADTHour.GMST + ObsLoc.Position.Lon)
 							If m_EclHorizonDown > Math.PI / 2 Then
 								m_EclHorizonDown = Math.PI - m_EclHorizonDown
 							End If
@@ -268,8 +268,8 @@ Public Class SunMoonAriesEvent
 		Next
 
 		If Name = AppConstants.Aries Then
-			' For Aries, the transit depends only on the GMST at the base time.
-			m_TransitZZ = (TwoPi - ADT.GMST) * m_SidFactor
+			' For Aries, the transit depends only on the local sidereal time at the base time.
+			m_TransitZZ = ((2 * TwoPi - ADT.GMST - ObsLoc.Position.Lon) Mod TwoPi) * m_SidFactor
 			m_TransitZZStr = DecToTimeStr(m_TransitZZ)
 			' Lon * 12 / π turns the east-positive longitude in radians into hours, e.g. π/2
 			' adds 6 h.
@@ -318,7 +318,8 @@ Public Class SunMoonAriesEvent
 			Do While (Math.Abs(DiffTime2InterNew) > 0.008) AndAlso (IterCount <= 10)
 				Dim RA_AriesTransit = RA_Aries + m_TransitZZ / 24 * (RA_AriesTomorrow - RA_Aries)
 				Dim Decl_AriesTransit = Decl_Aries + m_TransitZZ / 24 * (Decl_AriesTomorrow - Decl_Aries)
-				DiffTime2InterNew = ((GMST_1 + m_TransitZZ / m_SidFactor - RA_AriesTransit + Math.PI) Mod TwoPi - Math.PI) * m_SidFactor
+				Dim Diff As Double = GMST_1 + m_TransitZZ / m_SidFactor - RA_AriesTransit
+				DiffTime2InterNew = (Diff - TwoPi * Math.Floor((Diff + Math.PI) / TwoPi)) * m_SidFactor
 				m_TransitZZ -= DiffTime2InterNew
 				IterCount += 1
 			Loop
@@ -570,9 +571,9 @@ Public Class SunMoonAriesEvent
 	' Convert decimal hours to HH:MM string
 	Private Shared Function DecToTimeStr(ByVal Hours As Double) As String
 		Dim Houri As Integer, Minutes As Integer
-		' Fix truncates toward zero. Minutes that round to 60 carry into the hour, e.g.
-		' 13.9999 gives 14:00. An hour of 24 or more is wrapped once.
-		Houri = CInt(Fix(Hours))
+		' Hours are rounded down. Minutes that round to 60 carry into the hour, e.g.
+		' 13.9999 gives 14:00. An hour of 24 or more, or below 0, is wrapped once.
+		Houri = CInt(Math.Floor(Hours))
 		Minutes = CInt(MathUtils.RoundApprox((Hours - Houri) * 60, MidpointRounding.AwayFromZero))
 
 		If Minutes = 60 Then
@@ -580,6 +581,7 @@ Public Class SunMoonAriesEvent
 			Houri += 1
 		End If
 		If Houri >= 24 Then Houri -= 24
+		If Houri < 0 Then Houri += 24
 
 		Return Houri.ToString("00") & CultureManager.TimeSeparator & Minutes.ToString("00")
 	End Function
