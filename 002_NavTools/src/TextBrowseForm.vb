@@ -339,11 +339,13 @@ Public Class TextBrowseForm
 
         End If
 
-        ' Pages are cleared only after a real print. After a preview they are kept, and each
-        ' button clears them before counting anyway.
+        ' Pages are cleared only after a real print outside the preview window. After a preview,
+        ' or a print from the preview window, they are kept, and each button clears them before
+        ' counting anyway.
         If Not e.HasMorePages AndAlso                       ' end printing
                 Not m_PrintPreProcessing AndAlso                ' end printing preprocessing
-                Not m_PrintDocument.PrintController.IsPreview Then ' end printing
+                Not m_PrintDocument.PrintController.IsPreview AndAlso ' end printing
+                Not m_PrintPreviewDialog.Visible Then           ' not printed from the preview window
 
             m_Pages.Clear()
 
