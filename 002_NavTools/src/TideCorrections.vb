@@ -266,7 +266,7 @@ Public Class TideCorrections
 
       ' Order must match ConstituentID: 0 is the dummy, 1 is M2 (ID), 4 is K1 (IF2), 6 is O1
       ' (IAU). Purely solar constituents such as S2, S4 and P1 get 1.0.
-      Return {0.0, ID, 1.0, ID, IF2, ID ^ 2, IAU, ID ^ 3, IE * IF2,
+      Return {0.0, ID, 1.0, ID, IF2, ID ^ 2, IAU, ID ^ 3, ID * IF2,
                      1.0, ID ^ 2, ID, 1.0, ID, ID, IC, ID, 1.0, JR, I2U, I1,
                      1.0, 1.0, I1, IA, IAU, IAU, 1.0, 1.0, IAU, 1.0, ID, IE,
                      JRR, ID ^ 2 * IF2, IG, ID ^ 4, ID ^ 2, IA, ID, IA, ID * IG,
