@@ -244,6 +244,13 @@ Partial Public Class TideForm
 
     End Sub
 
+    Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+        MyBase.OnFormClosed(e)
+        ' The hidden map window built by the closed handler is not needed any more.
+        RemoveHandler m_WebViewForm.FormClosed, AddressOf WebViewFormClosedHandler
+        m_WebViewForm.Dispose()
+    End Sub
+
     Private Sub WebViewFormClosedHandler(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         RemoveHandler m_WebViewForm.FormClosed, AddressOf WebViewFormClosedHandler
 
