@@ -23,6 +23,9 @@ Public Class SecondaryPort
         End Get
         Set(ByVal value As StandardPort)
             m_StandardPort = value
+            If Not IsNothing(m_SecondaryPortTideData) Then
+                CalcSecPortData()
+            End If
         End Set
     End Property
 
