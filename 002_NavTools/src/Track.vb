@@ -44,6 +44,7 @@ Public Class Track
     Public Sub New(LocStart As Location, LocDest As Location)
         m_PosStart = LocStart.Position
         m_PosDest = LocDest.Position
+        m_LocDest = LocDest
         ' CalcDist reads m_COG, so the course must be set first.
         m_COG = CalcCourse()
         m_DOG = CalcDist()
@@ -52,6 +53,7 @@ Public Class Track
     Public Sub New(LocStart As Location, LocDest As Location, SOG As Double)
         m_PosStart = LocStart.Position
         m_PosDest = LocDest.Position
+        m_LocDest = LocDest
         m_SOG = SOG
         m_COG = CalcCourse()
         m_DOG = CalcDist()
