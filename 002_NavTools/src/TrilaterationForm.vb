@@ -50,6 +50,12 @@ Partial Public Class TrilaterationForm
         MyBase.OnFormClosing(e)
         m_WebViewForm.Close()
     End Sub
+    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+        MyBase.OnFormClosed(e)
+        ' The hidden map window built by the closed handler is not needed any more.
+        RemoveHandler m_WebViewForm.FormClosed, AddressOf WebViewFormClosedHandler
+        m_WebViewForm.Dispose()
+    End Sub
     Friend Sub btnCalc_Click(sender As Object, e As EventArgs) Handles btnCalc.Click
         ClearResult()
         If IsInputErrorMTB() Then Return
@@ -252,7 +258,7 @@ Partial Public Class TrilaterationForm
         If lblFix.EnableCMS Then lblFix.Focus()
     End Sub
     Private Sub lblFix_KeyDown(sender As Object, e As KeyEventArgs) Handles lblFix.KeyDown
-        If e.Control AndAlso e.KeyCode = Keys.C Then
+        If e.Control AndAlso e.KeyCode = Keys.C AndAlso lblFix.EnableCMS Then
             AppClipboard.Position(True) = New PositionMemory With {
                     .Lat = m_PosFix.Lat,
                     .Lon = m_PosFix.Lon
@@ -270,7 +276,7 @@ Partial Public Class TrilaterationForm
             .MinimizeBox = False
         }
         AddHandler m_WebViewForm.FormClosed, AddressOf WebViewFormClosedHandler
-        btnOsm.Enabled = True
+        btnOsm.Enabled = lblFix.EnableCMS
     End Sub
 
     <DebuggerStepThrough()>
