@@ -67,7 +67,9 @@ Public Class VariationForm
     End Sub
 
     Private Sub TsmiRTBCopy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles m_ResultCMS.CopyClick
-        AppClipboard.Variation(True) = m_Variation.RadValue
+        If m_Variation IsNot Nothing Then
+            AppClipboard.Variation(True) = m_Variation.RadValue
+        End If
     End Sub
 
 #Region "Ergebnis anklicken kopieren usw. mit Labels"
@@ -80,7 +82,7 @@ Public Class VariationForm
     End Sub
 
     Private Sub lblErgebnis_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles lblErgebnis.KeyDown
-        If e.Control AndAlso e.KeyCode = Keys.C Then
+        If e.Control AndAlso e.KeyCode = Keys.C AndAlso m_Variation IsNot Nothing Then
             AppClipboard.Variation(True) = m_Variation.RadValue
         End If
     End Sub

@@ -11,6 +11,8 @@ Public Class DomainTests
         ' Boulder, 40° N 105° W, in mid 1950: 13.92° E.
         Using Form As New VariationForm()
             Form.Show()
+            ' Copy from the result's menu before any calculation copies nothing.
+            CType(Form.Controls("lblErgebnis").ContextMenuStrip.Items("C"), ToolStripMenuItem).PerformClick()
             CType(Form.Controls("mtxtDatum"), ccDateBox).Date = #7/2/1950#
             CType(Form.Controls("mtxtBreite"), ccLatBox).Lat = 40 * Deg
             CType(Form.Controls("mtxtLaenge"), ccLonBox).Lon = -105 * Deg
