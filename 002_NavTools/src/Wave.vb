@@ -164,10 +164,10 @@ Public Class Wave
             m_WindseaHeight = 0.006085918821628871 * WindSpeed ^ 2 * Tanh(0.0085 * Sqrt(Epsilon))
             ' Both Tanh factors stay below 1, so height never exceeds 0.00609 * WindSpeed^2 and
             ' period never exceeds 0.4245 * WindSpeed, however long the fetch. A period of 5.48
-            ' gives a velocity of about 16.6 and a length of about 46.8.
+            ' gives a velocity of about 4.3 and a length of about 46.8.
             m_WindseaPeriod = 0.42446686661182415 * WindSpeed * Tanh(0.067 * Epsilon ^ 0.25)
-            'Calculate wind sea propagation (group) velocity: Vg = 3.03*Tp.
-            m_WindseaPropagationVelocity = 3.03 * m_WindseaPeriod
+            'Calculate wind sea propagation (group) velocity: Vg = gTp/(4*Pi).
+            m_WindseaPropagationVelocity = 0.78 * m_WindseaPeriod
             'Calculate wind sea wave length using dispersion relationship: λp = gTp^2/(2*Pi).
             m_WindseaLength = 1.56 * m_WindseaPeriod ^ 2
             'Calculate wind sea wave power: P = (1/16)pgHs^2Tp.
@@ -197,10 +197,10 @@ Public Class Wave
                             SwellHeightRatioCor = -0.168 - 0.084 * ((100 - FetchWidth) / 100)
                         ' Runs from -0.168 at width 100, matching the case above, to about -0.085
                         ' at 199.
-                        Case 100 To 199
+                        Case < 200
                             SwellHeightRatioCor = -0.084 + 0.084 * ((FetchWidth - 200) / 100)
                         ' Runs from -0.084 at width 200 to about 0 at 399.
-                        Case 200 To 399
+                        Case < 400
                             SwellHeightRatioCor = 0.084 * ((FetchWidth - 400) / 200)
                     End Select
                 End If
@@ -208,10 +208,10 @@ Public Class Wave
                 'Swell height ratio correction factor for fetch width.
                 Select Case FetchWidth
                     ' Runs from 0 at width 400 to about 0.05 at 599.
-                    Case 400 To 599
+                    Case 400 To 600
                         SwellHeightRatioCor = 0.05 * ((FetchWidth - 400) / 200)
                     ' Continues from 0.05 at width 600 to about 0.09 at 799.
-                    Case 600 To 799
+                    Case 600 To 800
                         SwellHeightRatioCor = 0.05 + 0.04 * ((FetchWidth - 600) / 200)
                     ' Grows by 0.02 per 100 of width with no upper bound; the Min below caps the
                     ' total ratio at 1.0 instead.
@@ -247,15 +247,15 @@ Public Class Wave
                             'Calculate correction factor from 0.0 to -0.2 for FetchWidth from 150 to 100 [Forristall eq. 21].
                             PeriodOfSwellPeriodDividedBySeaPeriodCorFetchLength = -0.2 * (FetchWidth - 100) / (150 - 100)
                         ' Runs from 0 at width 100 to about -0.099 at 199.
-                        Case 100 To 199
+                        Case < 200
                             'Calculate correction factor from -0.1 to -0.2 for FetchWidth from 200 to 300 [Forristall eq. 22].
                             PeriodOfSwellPeriodDividedBySeaPeriodCorFetchLength = -0.1 - 0.1 * (FetchWidth - 200) / (300 - 200)
                         ' Runs from +0.1 at width 200 to about 0 at 399.
-                        Case 200 To 399
+                        Case < 400
                             'Calculate correction factor from 0.0 to -0.1 for FetchWidth from 400 to 600 [Forristall eq. 23].
                             PeriodOfSwellPeriodDividedBySeaPeriodCorFetchLength = -0.1 * (FetchWidth - 400) / (600 - 400)
                         ' Runs from 0 at width 400 to about -0.08 at 599.
-                        Case 400 To 599
+                        Case < 600
                             'Calculate correction factor from 0.0 to -0.08 for FetchWidth from 400 to 600 [Forristall eq. 23].
                             PeriodOfSwellPeriodDividedBySeaPeriodCorFetchLength = -0.08 * (FetchWidth - 400) / (600 - 400)
                         ' Reaches -0.118 at width 800 and keeps falling, to -0.156 at 1000.
