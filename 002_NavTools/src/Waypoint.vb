@@ -50,6 +50,7 @@ Public Class Waypoint
     Public Sub New()
         'Call the New sub to initialize Point.
         MyBase.New()
+        m_Name = String.Empty
         m_Type = TypeOfWaypoint.OtherWaypoint
         m_Remarks = String.Empty
     End Sub
