@@ -128,7 +128,7 @@ Public Class WaypointList
     ' Removes an existing two-digit "#NN" suffix before grouping, so earlier renames are numbered
     ' again instead of stacking. The suffix counts only when "#" is the third-from-last character:
     ' "Buoy#03" groups as "Buoy", but "Buoy#3" stays "Buoy#3".
-    Dim NewList = Me.Select(Function(x, i) New With {.Value = x.Name.Substring(0, If(x.Name.LastIndexOf("#"c) = x.Name.Length - 3, x.Name.LastIndexOf("#"c), x.Name.Length)), .Index = i}).GroupBy(Function(y) y.Value)
+    Dim NewList = Me.Select(Function(x, i) New With {.Value = x.Name.Substring(0, If(x.Name.Length > 2 AndAlso x.Name.LastIndexOf("#"c) = x.Name.Length - 3, x.Name.LastIndexOf("#"c), x.Name.Length)), .Index = i}).GroupBy(Function(y) y.Value)
 
     Dim Counter As Integer
     For Each gp In NewList
@@ -422,7 +422,7 @@ Public Class WaypointList
       ' A file that fails to load may be in an older layout. It is converted once and read again.
       ' IsRecursiveCall stops a second conversion, so a file that still fails ends in the error
       ' message and an empty list.
-      If Not IsRecursiveCall AndAlso My.Application.Info.Version.Major > 0 AndAlso My.Application.Info.Version.Minor > 1 AndAlso UpgradeWaypointFile(XmlFileName) Then
+      If Not IsRecursiveCall AndAlso XmlFileName.EndsWith(".ntwpt") AndAlso My.Application.Info.Version.Major > 0 AndAlso (My.Application.Info.Version.Major > 1 OrElse My.Application.Info.Version.Minor > 1) AndAlso UpgradeWaypointFile(XmlFileName) Then
         DeserializedWaypointList = XmlDeserialize(XmlFileName, True)
         Return DeserializedWaypointList
       Else
@@ -458,8 +458,12 @@ Public Class WaypointList
     Else
       reader = New StreamReader(XmlPath, Encoding.UTF8)
     End If
-    Dim retValue As Object = ser.Deserialize(reader)
-    If reader IsNot Nothing Then reader.Close()
+    Dim retValue As Object
+    Try
+      retValue = ser.Deserialize(reader)
+    Finally
+      If reader IsNot Nothing Then reader.Close()
+    End Try
     Return DirectCast(retValue, T)
   End Function
 

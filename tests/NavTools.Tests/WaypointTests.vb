@@ -65,6 +65,13 @@ Public Class WaypointTests
     End Sub
 
     <Fact>
+    Public Sub TwoCharacterNamesAreNumberedToo()
+        Dim Waypoints = List("A1", "A1", "Buoy#07")
+        Waypoints.RenameDuplicates()
+        Assert.Equal({"A1#01", "A1#02", "Buoy#07"}, Waypoints.Select(Function(w) w.Name))
+    End Sub
+
+    <Fact>
     Public Sub KmlLineGivesOneWaypointForEachTupleWhateverWhiteSpaceSeparatesThem()
         Dim FileName = TempFile(".kml")
         File.WriteAllText(FileName, "<kml xmlns=""http://www.opengis.net/kml/2.2""><Document>" &
