@@ -725,7 +725,7 @@ Public Class WebViewForm
             Next
             ' False is passed because the crossing was already handled here; the five-argument
             ' overload would otherwise test the corners again.
-            ZoomToExtent(Lat.Min, arrB.Min, Lat.Max, arrA.Max, False)
+            ZoomToExtent(Lat.Min, arrB.Min, Lat.Max, arrB.Max, False)
         Else
             ZoomToExtent(Lat.Min, Lon.Min, Lat.Max, Lon.Max, False)
         End If
