@@ -54,7 +54,9 @@ Public Class WorldMapForm
         m_OldWidth = ClientRectangle.Width
         m_OldHeight = ClientRectangle.Height
         'save the ratio for latter resizing the form
-        m_WorldMapRatio = CDbl(My.Resources.Weltkarte.Width) / CDbl(My.Resources.Weltkarte.Height)
+        Using worldMap = My.Resources.Weltkarte
+            m_WorldMapRatio = CDbl(worldMap.Width) / CDbl(worldMap.Height)
+        End Using
 
         'locate the form
         Dim ptLoc = New Point()
@@ -183,10 +185,12 @@ Public Class WorldMapForm
                 ' The note sits at the bottom right with a 16 pixel margin; its font grows slowly
                 ' with width, about 6.6 at 480 pixels and 9.0 at 1920.
                 Dim textSize = grfx.MeasureString(m_Source, srcFont)
-                grfx.DrawString(m_Source,
-                                srcFont,
-                                New SolidBrush(Color.FromArgb(10, 10, 50)),
-                                New Point(ClientRectangle.Width - CInt(Math.Ceiling(textSize.Width)) - 16, ClientRectangle.Height - CInt(textSize.Height)))
+                Using srcBrush As New SolidBrush(Color.FromArgb(10, 10, 50))
+                    grfx.DrawString(m_Source,
+                                    srcFont,
+                                    srcBrush,
+                                    New Point(ClientRectangle.Width - CInt(Math.Ceiling(textSize.Width)) - 16, ClientRectangle.Height - CInt(textSize.Height)))
+                End Using
 
             End Using
 
@@ -243,6 +247,8 @@ Public Class WorldMapForm
                 'set the old size and location
                 Size = m_OldSize
                 Location = m_OldLocation
+                m_OldWidth = ClientRectangle.Width
+                m_OldHeight = ClientRectangle.Height
                 m_IsMaximized = False
             Else
                 'save size and location
@@ -375,7 +381,8 @@ Public Class WorldMapForm
     Private Sub CreateBackground(MidLon As Double)
         'Calculate the new start coordinate for drawing
 
-        Dim bmp = New Bitmap(My.Resources.Weltkarte.Width, My.Resources.Weltkarte.Height)
+        Dim worldMap = My.Resources.Weltkarte
+        Dim bmp = New Bitmap(worldMap.Width, worldMap.Height)
         Dim degLon As Double = bmp.Width / (2 * Math.PI)
 
         Using g As Graphics = Graphics.FromImage(bmp)
@@ -386,7 +393,7 @@ Public Class WorldMapForm
 
             ' With a zero middle longitude the image is copied unchanged.
             If MidLon = 0.0 Then
-                g.DrawImage(My.Resources.Weltkarte, New Rectangle(0, 0, bmp.Width, bmp.Height))
+                g.DrawImage(worldMap, New Rectangle(0, 0, bmp.Width, bmp.Height))
             Else
                 Dim srcX As Integer
                 Dim destW As Integer
@@ -403,7 +410,7 @@ Public Class WorldMapForm
                 destW = CInt(centerLon * degLon) 'end source x coordinate
                 destX = bmp.Width - destW 'destination x coordinate
 
-                g.DrawImage(My.Resources.Weltkarte,
+                g.DrawImage(worldMap,
                             New Rectangle(destX, 0, destW, bmp.Height),
                             New Rectangle(srcX, 0, destW, bmp.Height),
                             GraphicsUnit.Pixel)
@@ -413,16 +420,19 @@ Public Class WorldMapForm
                 destW = bmp.Width - srcX
                 destX = 0
 
-                g.DrawImage(My.Resources.Weltkarte,
+                g.DrawImage(worldMap,
                             New Rectangle(destX, 0, destW, bmp.Height),
                             New Rectangle(srcX, 0, destW, bmp.Height),
                             GraphicsUnit.Pixel)
             End If
 
         End Using
+        worldMap.Dispose()
 
         'assign object to Form.BackgroundImage
+        Dim oldBackground = BackgroundImage
         BackgroundImage = bmp
+        If oldBackground IsNot Nothing Then oldBackground.Dispose()
 
     End Sub
 
