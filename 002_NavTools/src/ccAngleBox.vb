@@ -655,7 +655,8 @@ Public Class ccAngleBox
     Private Sub OneStep(Direction As Integer)
 
         'Startwert belegen
-        If m_AngleDeg Is Nothing Then m_AngleDeg = m_MinValue
+        Dim WasEmpty As Boolean = m_AngleDeg Is Nothing
+        If WasEmpty Then m_AngleDeg = m_MinValue
 
         ' Starts from MinValue when empty and moves by one tenth of a minute (1/600°) while inside
         ' the limits.
@@ -671,6 +672,15 @@ Public Class ccAngleBox
             Me.Select(m_MaskStartIndex, m_MaskLength)
         ElseIf Direction < 0 AndAlso m_AngleDeg.Value > m_MinValue Then
             m_AngleDeg = RoundToTenthOfMinute(m_AngleDeg.Value - m_TenthOfMinute)
+            'Raise AngleChanged Event
+            RaiseEvent AngleChanged(Me, New EventArgs)
+
+            'Set text and change promptcharindex
+            SetText(KeyDown:=False)
+
+            'Markieren
+            Me.Select(m_MaskStartIndex, m_MaskLength)
+        ElseIf WasEmpty Then
             'Raise AngleChanged Event
             RaiseEvent AngleChanged(Me, New EventArgs)
 
@@ -706,7 +716,7 @@ Public Class ccAngleBox
             Dim Degrees As Integer
             Dim Minutes As Double
             If Not Integer.TryParse(TextToConvert.Substring(0, m_NumDegDigits).Replace(m_PromptChar, "0"), System.Globalization.NumberStyles.Integer, CultureManager.ThreadCulture, Degrees) OrElse
-                Not Double.TryParse(TextToConvert.Substring(m_SeparatorIndex_Double + 2, 4).Replace(m_PromptChar, "0"), System.Globalization.NumberStyles.Float, CultureManager.ThreadCulture, Minutes) Then
+                Not Double.TryParse(TextToConvert.Substring(m_SeparatorIndex_Double - m_MaskStartIndex + 2, 4).Replace(m_PromptChar, "0"), System.Globalization.NumberStyles.Float, CultureManager.ThreadCulture, Minutes) Then
                 Return Nothing
             End If
             Return Degrees + CDbl(Minutes) / 60
