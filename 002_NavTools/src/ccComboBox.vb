@@ -14,7 +14,7 @@ Public Class ccComboBox
     <Browsable(True)>
     <Category("Darstellung")>
     <Description("Reguläre Hintergrundfarbe")>
-    <DefaultValue("SystemColors.Window")>
+    <DefaultValue(GetType(Color), "Window")>
     Public Property ItemRegularBackColor() As Color
         Get
             Return m_ItemRegularBackColor
@@ -27,7 +27,7 @@ Public Class ccComboBox
     <Browsable(True)>
     <Category("Darstellung")>
     <Description("Alternierede Hintergrundfarbe")>
-    <DefaultValue("SystemColors.Window")>
+    <DefaultValue(GetType(Color), "Window")>
     Public Property ItemAlternateBackColor() As Color
         Get
             Return m_ItemAlternateBackColor
@@ -40,7 +40,7 @@ Public Class ccComboBox
     <Browsable(True)>
     <Category("Darstellung")>
     <Description("Textausrichtung")>
-    <DefaultValue("StringAlignment.Near")>
+    <DefaultValue(GetType(StringAlignment), "Near")>
     Public Property TextAlignment() As StringAlignment
         Get
             Return m_TextAlignment
@@ -125,10 +125,10 @@ Public Class ccComboBox
                             ' 30.
                             b.X = b.X + (b.Size.Width - TextWidth) \ 2
                         Case System.Drawing.StringAlignment.Far
-                            ' Right-aligns with a 3-pixel margin, clamped at 0 for text wider than
-                            ' the row. For width 100 and text 40, X is 57.
-                            b.X = b.Size.Width - TextWidth - 3
-                            If b.X < 0 Then b.X = 0
+                            ' Right-aligns with a 3-pixel margin, clamped at the row's left edge for
+                            ' text wider than the row. For width 100 and text 40, X moves by 57.
+                            b.X = b.X + b.Size.Width - TextWidth - 3
+                            If b.X < e.Bounds.X Then b.X = e.Bounds.X
                         Case Else
                             b.X = b.X + 3
                     End Select
@@ -144,12 +144,18 @@ Public Class ccComboBox
                             ' Only the open list alternates. Even indexes use the regular colour
                             ' and odd ones the alternate; the closed box uses BackColor.
                             If e.Index Mod 2 = 0 Then
-                                g.FillRectangle(New SolidBrush(Me.m_ItemRegularBackColor), e.Bounds)
+                                Using br As New SolidBrush(Me.m_ItemRegularBackColor)
+                                    g.FillRectangle(br, e.Bounds)
+                                End Using
                             Else
-                                g.FillRectangle(New SolidBrush(Me.m_ItemAlternateBackColor), e.Bounds)
+                                Using br As New SolidBrush(Me.m_ItemAlternateBackColor)
+                                    g.FillRectangle(br, e.Bounds)
+                                End Using
                             End If
                         Else
-                            g.FillRectangle(New SolidBrush(Me.BackColor), e.Bounds)
+                            Using br As New SolidBrush(Me.BackColor)
+                                g.FillRectangle(br, e.Bounds)
+                            End Using
                         End If
 
                         ' Draw Item & its selected Color 
@@ -159,15 +165,17 @@ Public Class ccComboBox
                             Dim rc As New RectangleF(rh.X - 2, rh.Y, rh.Width + 4, rh.Height)
                             If rc.X < 0 Then rc.X = 0
                             If rc.Width > e.Bounds.Width Then rc.Width = e.Bounds.Width
-                            g.FillRectangle(New SolidBrush(SystemColors.Highlight), rc)
-                            g.DrawString(strCaption, Me.Font, New SolidBrush(SystemColors.HighlightText), rh, myStringFormat)
+                            g.FillRectangle(SystemBrushes.Highlight, rc)
+                            g.DrawString(strCaption, Me.Font, SystemBrushes.HighlightText, rh, myStringFormat)
                         Else
-                            g.DrawString(strCaption, Me.Font, New SolidBrush(Me.ForeColor), rh, myStringFormat)
+                            Using br As New SolidBrush(Me.ForeColor)
+                                g.DrawString(strCaption, Me.Font, br, rh, myStringFormat)
+                            End Using
                         End If
                     Else
                         ' Draw Background for Control & Item 
-                        g.FillRectangle(New SolidBrush(SystemColors.Control), e.Bounds)
-                        g.DrawString(strCaption, Me.Font, New SolidBrush(SystemColors.GrayText), rh, myStringFormat)
+                        g.FillRectangle(SystemBrushes.Control, e.Bounds)
+                        g.DrawString(strCaption, Me.Font, SystemBrushes.GrayText, rh, myStringFormat)
                     End If
                 End Using
         End If
@@ -178,6 +186,7 @@ Public Class ccComboBox
             ' Enter moves focus to the next control, as Tab would.
             SendKeys.Send("{TAB}")
         End If
+        MyBase.OnKeyDown(e)
     End Sub
 #End Region
 
