@@ -91,7 +91,7 @@ Public Class ccDateBox
    <Description("Datumswert")>
    Public Property [Date] As Date?
       Get
-         ' The time part is stripped, because OneStep may store Date.Now with its time of day.
+         ' The time part is stripped, because a date set from outside may carry a time of day.
          If m_Date IsNot Nothing Then
             Return m_Date.Value.Date
          Else
@@ -292,6 +292,8 @@ Public Class ccDateBox
          Dim IsDirectionKey As Boolean = eKey = Keys.Left OrElse eKey = Keys.Right
          Dim IsTopBottomKey As Boolean = eKey = Keys.Up OrElse eKey = Keys.Down
          m_IsValidKey = False
+         Dim SeparatorSkipped As Boolean = m_SeparatorSkipped
+         If eKey <> Keys.ShiftKey Then m_SeparatorSkipped = False
 
          If IsTabKey OrElse IsDirectionKey Then
             Return MyBase.PreProcessMessage(msg)
@@ -340,7 +342,7 @@ Public Class ccDateBox
                End If
             End If
 
-            If IsSeparatorKey AndAlso Not m_SeparatorSkipped Then
+            If IsSeparatorKey AndAlso Not SeparatorSkipped Then
                ' FirstOrDefault gives 0 when no separator follows, so a separator key in the last
                ' field does nothing.
                Dim nextSeparatorIndex As Integer = CultureManager.ShortDateSeparatorIndex.FirstOrDefault(Function(i) i >= (SelectionStart - m_MaskStartIndex))
@@ -462,12 +464,13 @@ Public Class ccDateBox
    ''' </summary>
    Private Sub OneStep(Direction As Integer)
       If String.IsNullOrEmpty(m_ErrorProv.GetError(Me)) Then
-         If m_Date Is Nothing Then
-            If Now >= m_MinValue AndAlso Now <= m_MaxValue Then
-               m_Date = Date.Now
+         Dim WasEmpty As Boolean = m_Date Is Nothing
+         If WasEmpty Then
+            If Date.Today >= m_MinValue AndAlso Date.Today <= m_MaxValue Then
+               m_Date = Date.Today
             Else
                Dim Span As TimeSpan = m_MaxValue - m_MinValue
-               m_Date = m_MinValue.AddDays((Span.TotalDays) / 2)
+               m_Date = m_MinValue.AddDays(Math.Floor(Span.TotalDays / 2))
             End If
          End If
 
@@ -483,6 +486,12 @@ Public Class ccDateBox
          ElseIf Direction < 0 AndAlso m_Date > m_MinValue Then
             m_Date = m_Date.Value.AddDays(-1)
 
+            RaiseEvent DateChanged(Me, Nothing)
+            m_IsValidDateValue = True
+            Text = CreateText()
+            [Select](m_MaskStartIndex, CultureManager.ShortDatePattern.Length)
+
+         ElseIf WasEmpty Then
             RaiseEvent DateChanged(Me, Nothing)
             m_IsValidDateValue = True
             Text = CreateText()
