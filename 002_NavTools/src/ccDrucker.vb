@@ -28,7 +28,7 @@ Public Class ccDrucker
             Items.Add(strPrinterName)
          End If
 
-         If prnTemp.PrinterSettings.IsDefaultPrinter Then
+         If prnTemp.PrinterSettings.IsDefaultPrinter AndAlso Not prnTemp.PrinterSettings.IsPlotter Then
             m_DefaultPrinterIndex = Items.Count - 1
             m_DefaultPrinterCanDuplex = prnTemp.PrinterSettings.CanDuplex
          End If
