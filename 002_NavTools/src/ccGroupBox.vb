@@ -19,7 +19,7 @@ Public Class ccGroupBox
 
    <Category("Darstellung")>
    <Description("Farbe des Rahmens")>
-   <DefaultValue("SystemColors.ActiveBorder")>
+   <DefaultValue(GetType(Color), "ActiveBorder")>
    <Browsable(True)>
    Public Property BorderColor As System.Drawing.Color
       Get
@@ -46,7 +46,7 @@ Public Class ccGroupBox
 
    <Category("Darstellung")>
    <Description("Textfarbe")>
-   <DefaultValue("SystemColors.Control.Text")>
+   <DefaultValue(GetType(Color), "ControlText")>
    <Browsable(True)>
    Public Property TextColor As System.Drawing.Color
       Get
@@ -68,9 +68,13 @@ Public Class ccGroupBox
       offsetRect.Width -= 1
 
       If Enabled Then
-         e.Graphics.DrawRectangle(New Pen(m_BorderColor), offsetRect)
+         Using borderPen As New Pen(m_BorderColor)
+            e.Graphics.DrawRectangle(borderPen, offsetRect)
+         End Using
       Else
-         e.Graphics.DrawRectangle(New Pen(SystemColors.ActiveBorder), offsetRect)
+         Using borderPen As New Pen(SystemColors.ActiveBorder)
+            e.Graphics.DrawRectangle(borderPen, offsetRect)
+         End Using
       End If
 
       If Not String.IsNullOrWhiteSpace(Text) Then
@@ -81,8 +85,8 @@ Public Class ccGroupBox
          If TextWidth > AreaWidth Then
             Dim dotsWidth = TextRenderer.MeasureText("…", Font).Width
 
-            ' Drops one character at a time until the text plus "…" fits the display area.
-            While TextWidth + dotsWidth > AreaWidth
+            ' Drops one character at a time until the text plus "…" fits the display area or no text remains.
+            While DispText.Length > 0 AndAlso TextWidth + dotsWidth > AreaWidth
                DispText = DispText.Remove(DispText.Length - 1, 1)
                TextWidth = TextRenderer.MeasureText(DispText, Font).Width
             End While
@@ -95,7 +99,9 @@ Public Class ccGroupBox
          Rect.Width -= 1
 
 #Disable Warning BC42016
-         e.Graphics.FillRectangle(New SolidBrush(BackColor), Rect)
+         Using backBrush As New SolidBrush(BackColor)
+            e.Graphics.FillRectangle(backBrush, Rect)
+         End Using
 #Enable Warning BC42016
          If Not Enabled Then
             Dim Rect2 = Rect
