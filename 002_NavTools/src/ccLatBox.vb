@@ -597,6 +597,7 @@ Public Class ccLatBox
     Private Sub OneStep(Direction As Integer)
         ' An empty value starts at 0 when the limits lie on opposite sides of zero, otherwise at
         ' MinValue.
+        Dim WasEmpty As Boolean = Not m_LatDeg.HasValue
         If Not m_LatDeg.HasValue Then
             If Math.Sign(m_MinValue) <> Math.Sign(m_MaxValue) Then
                 m_LatDeg = 0
@@ -605,8 +606,8 @@ Public Class ccLatBox
             End If
         End If
 
-        ' Steps by one tenth of a minute only while strictly inside the limits; a Direction of 0
-        ' does nothing.
+        ' Steps by one tenth of a minute only while strictly inside the limits; without a step a
+        ' start value taken from an empty box is still shown.
         If Direction > 0 AndAlso m_LatDeg.Value < m_MaxValue Then
             m_LatDeg = RoundToTenthOfMinute(m_LatDeg.Value + m_TenthOfMinute)
             RaiseEvent LatChanged(Me, New EventArgs)
@@ -614,6 +615,10 @@ Public Class ccLatBox
             MyBase.Select(m_MaskStartIndex, m_MaskLength)
         ElseIf Direction < 0 AndAlso m_LatDeg.Value > m_MinValue Then
             m_LatDeg = RoundToTenthOfMinute(m_LatDeg.Value - m_TenthOfMinute)
+            RaiseEvent LatChanged(Me, New EventArgs)
+            SetText(-1, False)
+            MyBase.Select(m_MaskStartIndex, m_MaskLength)
+        ElseIf WasEmpty Then
             RaiseEvent LatChanged(Me, New EventArgs)
             SetText(-1, False)
             MyBase.Select(m_MaskStartIndex, m_MaskLength)
@@ -627,9 +632,9 @@ Public Class ccLatBox
         Dim dDeg As Double = Math.Truncate(d)
         Dim dMin As Double = MathUtils.RoundApprox((d - dDeg) * 60, 1, MidpointRounding.AwayFromZero)
         ' A rounded 60.0 minutes carries into the degrees: 10.99995° gives 59.997, which rounds to
-        ' 60.0 and becomes 11° 00.0. Degrees are not carried past MaxValue.
+        ' 60.0 and becomes 11° 00.0. Degrees are not carried past the limit of their hemisphere.
         If dMin = 60 Then
-            If dDeg < m_MaxValue Then dDeg += 1
+            If dDeg < If(Degree < 0, -m_MinValue, m_MaxValue) Then dDeg += 1
             dMin = 0
         End If
         Return (dDeg + dMin / 60) * Math.Sign(Degree)
@@ -650,7 +655,7 @@ Public Class ccLatBox
 
         Dim l As Double? = dDeg + dMin / 60
 
-        If Me.Text.Substring(m_MaskStartIndex + m_MaskLength - 1, 1) = m_ResourceManager.GetString("S") Then
+        If TextToConvert.Substring(m_MaskLength - 1, 1) = m_ResourceManager.GetString("S") Then
             l = -l
         End If
 
