@@ -516,11 +516,13 @@ Public Class ccLonBox
             If (VarCount < 1) Then Return False
 
             For VarCountStep As Integer = 1 To VarCount Step 1
-                Dim VarNewValue As Double = (Math.Truncate(VarDegrees / 10) + VarMinutes / 60) * Math.Sign(VarNewDeg)
+                Dim VarNewValue As Double = (Math.Truncate(VarDegrees / (10 ^ VarCountStep)) + VarMinutes / 60) * Math.Sign(VarNewDeg)
                 If (VarNewValue >= Me.m_MinValue) AndAlso (VarNewValue <= Me.m_MaxValue) Then
                     VarNewDeg = VarNewValue
                     VarNewIndex = VarCountStep
-                    VarTempPromptCharIndex(MyBase.SelectionStart - Me.m_MaskStartIndex + VarNewIndex) = False
+                    For VarFillPos As Integer = 1 To VarNewIndex Step 1
+                        VarTempPromptCharIndex(MyBase.SelectionStart - Me.m_MaskStartIndex + VarFillPos) = False
+                    Next
                     Exit For
                 End If
             Next
@@ -673,6 +675,7 @@ Public Class ccLonBox
 
     Private Sub OneStep(Direction As Integer)
 
+        Dim WasEmpty As Boolean = Not Me.m_LonDeg.HasValue
         If Not Me.m_LonDeg.HasValue Then
             ' With no value, a range that spans zero starts at 0. Otherwise it starts at MinValue.
             If (Math.Sign(m_MinValue) <> Math.Sign(m_MaxValue)) Then
@@ -692,6 +695,10 @@ Public Class ccLonBox
             RaiseEvent LonChanged(Me, New EventArgs())
             Me.SetText(KeyDown:=False)
             MyBase.Select(Me.m_MaskStartIndex, Me.m_MaskLength)
+        ElseIf WasEmpty Then
+            RaiseEvent LonChanged(Me, New EventArgs())
+            Me.SetText(KeyDown:=False)
+            MyBase.Select(Me.m_MaskStartIndex, Me.m_MaskLength)
         End If
 
     End Sub
@@ -703,9 +710,9 @@ Public Class ccLonBox
         Dim VarDeg As Double = Math.Truncate(VarUnsigned)
         Dim VarMin As Double = MathUtils.RoundApprox((VarUnsigned - VarDeg) * 60, 1, MidpointRounding.AwayFromZero)
         ' Rounding can give 60.0'. For example 12.99999° gives 59.9994', which rounds to 60.0 and
-        ' becomes 13° 00.0´. Degrees do not carry past MaxValue.
+        ' becomes 13° 00.0´. Degrees do not carry past the limit on the side of the sign.
         If (VarMin = 60.0) Then
-            If (VarDeg < Me.m_MaxValue) Then VarDeg += 1
+            If (VarDeg < If(Degree < 0, -Me.m_MinValue, Me.m_MaxValue)) Then VarDeg += 1
             VarMin = 0
         End If
         ' The sign is restored here. An input of 0 yields 0.
@@ -732,7 +739,7 @@ Public Class ccLonBox
         End If
 
         Dim VarLon As Double? = VarDegree + (VarMinutes / 60)
-        If (String.Compare(Me.Text.Substring(Me.m_MaskStartIndex + Me.m_MaskLength - 1, 1), Me.m_ResourceManager.GetString(NameOf(User_Orientation.W))) = 0) Then VarLon = -VarLon
+        If (String.Compare(TextToConvert.Substring(m_MaskLength - 1, 1), Me.m_ResourceManager.GetString(NameOf(User_Orientation.W))) = 0) Then VarLon = -VarLon
         Return VarLon
 
     End Function
