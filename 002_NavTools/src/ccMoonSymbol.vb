@@ -32,27 +32,27 @@ Public Class ccMoonSymbol
     End Property
 
     Protected Overloads Overrides Sub OnPaint(e As PaintEventArgs)
-        Using g As Graphics = e.Graphics
-            Using bb As SolidBrush = New SolidBrush(Me.BackColor)
-                g.FillRectangle(bb, Me.ClientRectangle)
-            End Using
-            If m_LunarPhaseType >= 0 Then
-                Using f As New Font("Segoe UI Symbol", Me.Font.Size)
-                    Dim w As Integer = f.Height
-                    ' Centres a square as wide as the font's line height, e.g. a 22-pixel
-                    ' control with a 16-pixel height starts at 3.0.
-                    Dim rc As RectangleF = New RectangleF((Me.Width - w) / 2.0F, (Me.Height - w) / 2.0F, w, w)
-                    ' Phase 0 gets no disc, while phases 1 to 3 get one.
-                    If m_LunarPhaseType > 0 Then
-                        Using mb As SolidBrush = New SolidBrush(Color.LightYellow)
-                            Dim rs As RectangleF = rc
-                            ' Shrinks each side by 3, so a 16-pixel square gives a 10-pixel
-                            ' disc.
-                            rs.Inflate(New SizeF(-3.0F, -3.0F))
-                            g.FillEllipse(mb, rs)
-                        End Using
-                    End If
-                    Dim fm As StringFormat = New StringFormat(StringFormat.GenericTypographic)
+        Dim g As Graphics = e.Graphics
+        Using bb As SolidBrush = New SolidBrush(Me.BackColor)
+            g.FillRectangle(bb, Me.ClientRectangle)
+        End Using
+        If m_LunarPhaseType >= 0 Then
+            Using f As New Font("Segoe UI Symbol", Me.Font.Size)
+                Dim w As Integer = f.Height
+                ' Centres a square as wide as the font's line height, e.g. a 22-pixel
+                ' control with a 16-pixel height starts at 3.0.
+                Dim rc As RectangleF = New RectangleF((Me.Width - w) / 2.0F, (Me.Height - w) / 2.0F, w, w)
+                ' Phase 0 gets no disc, while phases 1 to 3 get one.
+                If m_LunarPhaseType > 0 Then
+                    Using mb As SolidBrush = New SolidBrush(Color.LightYellow)
+                        Dim rs As RectangleF = rc
+                        ' Shrinks each side by 3, so a 16-pixel square gives a 10-pixel
+                        ' disc.
+                        rs.Inflate(New SizeF(-3.0F, -3.0F))
+                        g.FillEllipse(mb, rs)
+                    End Using
+                End If
+                Using fm As New StringFormat(StringFormat.GenericTypographic)
                     fm.Alignment = StringAlignment.Center
                     fm.Trimming = StringTrimming.None
                     ' Without LineLimit, as libgdiplus draws no glyph whose line it finds too tall.
@@ -68,9 +68,9 @@ Public Class ccMoonSymbol
                         g.DrawString(AppConstants.MoonSymbols(m_LunarPhaseType), f, mb, rc, fm)
                     End Using
                 End Using
-            End If
-            g.Flush()
-        End Using
+            End Using
+        End If
+        g.Flush()
     End Sub
 
 End Class
