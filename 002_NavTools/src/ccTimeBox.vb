@@ -336,6 +336,12 @@ Public Class ccTimeBox
                 End If
             Next i
         End If
+        For i As Integer = m_MaskStartIndex To m_MaskStartIndex + m_MaskLength - 1
+            If CharArray(i) = " "c Then
+                CharArray(i) = m_PromptChar
+                MaskArray(i - m_MaskStartIndex) = True
+            End If
+        Next i
         Dim sTime As String = New String(CharArray)
 
         m_SuppressSeparator = False
@@ -562,6 +568,7 @@ Public Class ccTimeBox
             If m_Time Is Nothing Then m_Time = m_MinValue.Subtract(TimeSpan.FromSeconds(1))
             If m_Time.Value < m_MaxValue Then
                 m_Time = m_Time.Value.Add(TimeSpan.FromSeconds(1))
+                Array.Clear(m_PromptCharIndex, 0, m_MaskLength)
 
                 RaiseEvent TimeChanged(Me, New EventArgs)
 
@@ -573,6 +580,7 @@ Public Class ccTimeBox
             ' Down does nothing on an empty box or at MinValue.
             If m_Time IsNot Nothing AndAlso m_Time.Value > m_MinValue Then
                 m_Time = m_Time.Value.Subtract(TimeSpan.FromSeconds(1))
+                Array.Clear(m_PromptCharIndex, 0, m_MaskLength)
 
                 RaiseEvent TimeChanged(Me, New EventArgs)
 
