@@ -144,15 +144,16 @@ Public Class ccTrackBar
         Set(Value As Boolean)
             If m_DisplayZoomIcons <> Value Then
                 m_DisplayZoomIcons = Value
+                Dim OldMarginIcons As Integer = m_MarginIcons
                 m_MarginIcons = 0
                 ' The icons take a strip above the channel when horizontal, or to its left when
                 ' vertical, and the control grows by that strip.
                 If IsHorizontal Then
                     If m_DisplayZoomIcons Then m_MarginIcons = m_IconSize.Height
-                    m_Size = New System.Drawing.Size(Width, Height + m_MarginIcons)
+                    m_Size = New System.Drawing.Size(Width, Height + m_MarginIcons - OldMarginIcons)
                 Else
                     If m_DisplayZoomIcons Then m_MarginIcons = m_IconSize.Width
-                    m_Size = New System.Drawing.Size(Width + m_MarginIcons, Height)
+                    m_Size = New System.Drawing.Size(Width + m_MarginIcons - OldMarginIcons, Height)
                 End If
                 Size = m_Size
                 LayoutTrackBar()
@@ -209,6 +210,7 @@ Public Class ccTrackBar
                 ' Raising Minimum above Maximum pulls Maximum along, so Minimum never exceeds
                 ' Maximum; the Maximum setter does the reverse.
                 If m_Maximum < m_Minimum Then m_Maximum = m_Minimum
+                Me.Value = m_Value
                 LayoutTrackBar()
                 Invalidate()
             End If
@@ -227,6 +229,7 @@ Public Class ccTrackBar
             If m_Maximum <> Value Then
                 m_Maximum = Value
                 If m_Minimum > m_Maximum Then m_Minimum = m_Maximum
+                Me.Value = m_Value
                 LayoutTrackBar()
                 Invalidate()
             End If
@@ -295,7 +298,7 @@ Public Class ccTrackBar
             If Value <> m_Scale Then
                 m_Scale = Value
                 m_ThumbSize = m_DefaultThumbSize * m_Scale
-                m_IconSize = New System.Drawing.Size(m_DefaultIconSize.Width * m_Scale * 1.5F, m_DefaultIconSize.Height * m_Scale * 1.5F)
+                m_IconSize = New System.Drawing.Size(m_DefaultIconSize.Width * m_Scale, m_DefaultIconSize.Height * m_Scale)
                 If m_DisplayZoomIcons Then m_MarginIcons = m_DefaultMarginIcons * m_Scale
                 If IsHorizontal Then
                     m_Size = New System.Drawing.Size(m_DefaultChannelLength * m_Scale + m_ChannelMargin * 2, (m_ThumbSize + m_ChannelMargin) * 2 + m_MarginIcons)
@@ -311,7 +314,7 @@ Public Class ccTrackBar
 
     <Category("Darstellung")>
     <Description("Hervorhebungsfarbe des Thumb")>
-    <DefaultValue(GetType(SystemColors), "GradientActiveCaption")>
+    <DefaultValue(GetType(Color), "GradientActiveCaption")>
     <Browsable(True)>
     Public Property ThumbColor As Color
         Get
@@ -319,6 +322,7 @@ Public Class ccTrackBar
         End Get
         Set(ByVal Value As System.Drawing.Color)
             m_ThumbColor = Value
+            Invalidate()
         End Set
     End Property
 
@@ -358,32 +362,34 @@ Public Class ccTrackBar
             ' the left end and zoom-out at the right. Vertical mode draws zoom-out at the top and
             ' zoom-in at the bottom.
             Dim GU As GraphicsUnit = GraphicsUnit.Pixel
-            Dim SourceRect As Rectangle = New Rectangle(0, 0, m_DefaultIconSize.Width, m_DefaultIconSize.Height)
+            Using ZoomInIcon As Bitmap = My.Resources.ZoomIn, ZoomOutIcon As Bitmap = My.Resources.ZoomOut
+            Dim SourceRect As Rectangle = New Rectangle(0, 0, ZoomInIcon.Width, ZoomInIcon.Height)
             If IsHorizontal Then
                 Dim P1 As Point = New Point(0, 0)
                 Dim P2 As Point = New Point(m_IconSize.Width, 0)
                 Dim P3 As Point = New Point(0, m_IconSize.Height)
                 Dim DestParallelogram() As Point = {P1, P2, P3}
-                e.Graphics.DrawImage(My.Resources.ZoomIn, DestParallelogram, SourceRect, GU)
+                e.Graphics.DrawImage(ZoomInIcon, DestParallelogram, SourceRect, GU)
 
                 P1 = New Point(Width - m_IconSize.Width, 0)
                 P2 = New Point(P1.X + m_IconSize.Width, 0)
                 P3 = New Point(P1.X, m_IconSize.Height)
                 DestParallelogram = {P1, P2, P3}
-                e.Graphics.DrawImage(My.Resources.ZoomOut, DestParallelogram, SourceRect, GU)
+                e.Graphics.DrawImage(ZoomOutIcon, DestParallelogram, SourceRect, GU)
             Else
                 Dim P1 As Point = New Point(0, 0)
                 Dim P2 As Point = New Point(m_IconSize.Width, 0)
                 Dim P3 As Point = New Point(0, m_IconSize.Height)
                 Dim DestParallelogram() As Point = {P1, P2, P3}
-                e.Graphics.DrawImage(My.Resources.ZoomOut, DestParallelogram, SourceRect, GU)
+                e.Graphics.DrawImage(ZoomOutIcon, DestParallelogram, SourceRect, GU)
 
                 P1 = New Point(0, Height - m_IconSize.Height)
                 P2 = New Point(m_IconSize.Width, P1.Y)
                 P3 = New Point(0, Height)
                 DestParallelogram = {P1, P2, P3}
-                e.Graphics.DrawImage(My.Resources.ZoomIn, DestParallelogram, SourceRect, GU)
+                e.Graphics.DrawImage(ZoomInIcon, DestParallelogram, SourceRect, GU)
             End If
+            End Using
         End If
 
     End Sub
@@ -474,12 +480,12 @@ Public Class ccTrackBar
     Private Sub LayoutTrackBar()
         Dim dValueRange As Single = m_Maximum - m_Minimum
         Dim dPixelsPerUnit As Single = 0.0F
+        m_ChannelLength = If(IsHorizontal, ClientRectangle.Width, ClientRectangle.Height) - (m_ChannelMargin * 2)
         ' Thumb travel is the channel length minus the thumb size. Example: channel 94, thumb 12
         ' and range 10 give 8.2 px per unit, so value 5 puts the thumb 41 px in. With an empty
         ' range the thumb stays at the start.
         If dValueRange > 0 Then dPixelsPerUnit = (m_ChannelLength - m_ThumbSize) / dValueRange
-        ' This offset uses m_ChannelLength as it stood before this call; the channel length is
-        ' recomputed from the client area further down.
+        ' This offset uses m_ChannelLength as computed above from the current client area.
         Dim dThumbPosition As Single = (dPixelsPerUnit * (m_Value - m_Minimum))
         If IsHorizontal Then
             m_ThumbRect.Size = New Size(m_ThumbSize, m_ThumbSize * 2)
