@@ -114,8 +114,8 @@ Public Class ccVarBox
         End Get
 
         Set
+            m_VarDeg = Nothing
             If Value.HasValue Then
-                m_VarDeg = Nothing
                 ' A value outside MinValue..MaxValue leaves the box empty. VarChanged is
                 ' raised in every case.
                 Dim val As Double = MathUtils.RoundApprox(Value.Value * 180 / Math.PI, 1, MidpointRounding.AwayFromZero)
@@ -428,7 +428,7 @@ Public Class ccVarBox
             IsParsed = sText0
         Else
             ' For an out-of-range value, trailing unentered degree digits allow the whole
-            ' degrees to be divided by ten. For example, with MaxValue 20, "05_" (50) becomes
+            ' degrees to be divided by ten per digit. For example, with MaxValue 20, "05_" (50) becomes
             ' 5 and the caret moves one place further.
             Dim iReduceNum As Integer = m_NumDegDigits - sText.Substring(0, m_NumDegDigits).TrimEnd(m_PromptChar).Length
             If iReduceNum >= 1 Then
@@ -436,11 +436,13 @@ Public Class ccVarBox
                 Dim x As Double
                 For iCount As Integer = 1 To iReduceNum
                     Dim y As Double = Math.Truncate(sText0)
-                    x = Math.Truncate(y / 10) + MathUtils.RoundApprox(sText0 - y, 1, MidpointRounding.AwayFromZero)
+                    x = Math.Truncate(y / (10 ^ iCount)) + MathUtils.RoundApprox(sText0 - y, 1, MidpointRounding.AwayFromZero)
                     If x >= m_MinValue AndAlso x <= m_MaxValue Then
                         sText0 = x
                         iRunIndex = iCount
-                        sPromptCharIdx(SelectionStart - m_MaskStartIndex + iRunIndex) = False
+                        For j As Integer = 1 To iRunIndex
+                            sPromptCharIdx(SelectionStart - m_MaskStartIndex + j) = False
+                        Next
                         Exit For
                     End If
                 Next
@@ -595,6 +597,7 @@ Public Class ccVarBox
     End Function
 
     Private Sub OneStep(ByVal Direction As Integer)
+        Dim WasEmpty As Boolean = Not m_VarDeg.HasValue
         If Not m_VarDeg.HasValue Then
             ' An empty box starts stepping from 0 when the range covers zero, otherwise from
             ' MinValue.
@@ -616,6 +619,10 @@ Public Class ccVarBox
             RaiseEvent VarChanged(Me, New EventArgs())
             SetText(, False)
             MyBase.Select(m_MaskStartIndex, m_MaskLength)
+        ElseIf WasEmpty Then
+            RaiseEvent VarChanged(Me, New EventArgs())
+            SetText(, False)
+            MyBase.Select(m_MaskStartIndex, m_MaskLength)
         End If
     End Sub
 
@@ -624,8 +631,8 @@ Public Class ccVarBox
         ' Returns Nothing for a short string, an all-prompt mask or an unparsable number.
         If TextToConvert.Length < m_MaskLength OrElse TextToConvert.Count(Function(c As Char) c = m_PromptChar) = m_NumDegDigits + 2 OrElse Not Double.TryParse(TextToConvert.Substring(0, m_NumDegDigits + 2).Replace(CStr(m_PromptChar), "0"), Globalization.NumberStyles.Float, CultureManager.ThreadCulture, dValue) Then Return Nothing
         Dim IsParsed As Double? = dValue
-        ' The sign comes from the letter currently in the control's Text.
-        If Text.Substring(m_MaskStartIndex + m_MaskLength - 1, 1) = m_ResourceManager.GetString("W") Then
+        ' The sign comes from the letter in the text passed in.
+        If TextToConvert.Substring(m_MaskLength - 1, 1) = m_ResourceManager.GetString("W") Then
             IsParsed = -IsParsed
         End If
         Return IsParsed
