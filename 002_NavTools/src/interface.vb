@@ -86,7 +86,7 @@ Public Class ccLabel
     ''' <summary>
     ''' setzt/liesst die Hintergrundfarbe Textinhalt
     ''' </summary>
-    <Category("Darstellung"), Description("Hintergrundfarbe bei Textinhalt"), DefaultValue(GetType(SystemColors), "Info"), Browsable(True)>
+    <Category("Darstellung"), Description("Hintergrundfarbe bei Textinhalt"), DefaultValue(GetType(Color), "Info"), Browsable(True)>
     Public Property BackColorText As Color
         Get
             Return m_BackColorText
@@ -101,7 +101,7 @@ Public Class ccLabel
     ''' <summary>
     ''' Rahmenfarbe Textinhalt
     ''' </summary>
-    <Category("Darstellung"), Description("Rahmenfarbe bei Textinhalt"), DefaultValue(GetType(SystemColors), "Highlight"), Browsable(True)>
+    <Category("Darstellung"), Description("Rahmenfarbe bei Textinhalt"), DefaultValue(GetType(Color), "Highlight"), Browsable(True)>
     Public Property BorderColorText As Color
         Get
             Return m_BorderColorText
@@ -144,7 +144,7 @@ Public Class ccLabel
     ''' <summary>
     ''' setzt/liesst horizontale Textausrichtung
     ''' </summary>
-    <Category("Darstellung"), Description("horizontale Textausrichtung"), DefaultValue(GetType(HorizontalAlignment), "HorizontalAlignment.Right"), Browsable(True)>
+    <Category("Darstellung"), Description("horizontale Textausrichtung"), DefaultValue(GetType(HorizontalAlignment), "Right"), Browsable(True)>
     Public Property TextAlign As HorizontalAlignment
         Get
             Return m_TextAlign
@@ -353,9 +353,7 @@ Public Class ccLabel
             End If
             myGrafik.Flush()
         Finally
-            If Not myGrafik Is Nothing Then
-                myGrafik.Dispose()
-            End If
+            ' The Graphics belongs to the paint event and is released by the framework.
         End Try
     End Sub
 
@@ -454,7 +452,7 @@ Public Class ccLabelFormat
     ''' <summary>
     ''' setzt/liesst die Hintergrundfarbe Textinhalt
     ''' </summary>
-    <Category("Darstellung"), Description("Hintergrundfarbe bei Textinhalt"), DefaultValue(GetType(SystemColors), "Info"), Browsable(True)>
+    <Category("Darstellung"), Description("Hintergrundfarbe bei Textinhalt"), DefaultValue(GetType(Color), "Info"), Browsable(True)>
     Public Property BackColorText As Color
         Get
             Return m_BackColorText
@@ -469,7 +467,7 @@ Public Class ccLabelFormat
     ''' <summary>
     ''' Rahmenfarbe Textinhalt
     ''' </summary>
-    <Category("Darstellung"), Description("Rahmenfarbe bei Textinhalt"), DefaultValue(GetType(SystemColors), "Highlight"), Browsable(True)>
+    <Category("Darstellung"), Description("Rahmenfarbe bei Textinhalt"), DefaultValue(GetType(Color), "Highlight"), Browsable(True)>
     Public Property BorderColorText As Color
         Get
             Return m_BorderColorText
@@ -648,6 +646,10 @@ Public Class ccLabelFormat
     Protected Overrides Sub OnHandleCreated(e As EventArgs)
         MyBase.OnHandleCreated(e)
         ContextMenuStrip = m_CMS
+        If m_TextElements.Count = 0 AndAlso Not String.IsNullOrEmpty(MyBase.Text) Then
+            m_TextElements.Add(New TextElement(MyBase.Text, m_SelectionFont, m_SelectionColor, m_SelectionCharOffset))
+            MyBase.Text = String.Empty
+        End If
     End Sub
 
     ''' <summary>
@@ -807,9 +809,7 @@ Public Class ccLabelFormat
             Next txtElement
             myGrafic.Grf.Flush()
         Finally
-            If Not myGrafic.Grf Is Nothing Then
-                myGrafic.Grf.Dispose()
-            End If
+            ' The Graphics belongs to the paint event and is released by the framework.
         End Try
     End Sub
 
