@@ -168,7 +168,7 @@ Public Class ccLabelTide
 
 			g.Flush()
 		Finally
-			If (g IsNot Nothing) Then g.Dispose()
+			' The Graphics belongs to the paint event and is released by the framework.
 		End Try
 	End Sub
 
