@@ -82,6 +82,12 @@ Public Class CrossBearingForm
         MyBase.OnFormClosing(e)
         m_WebViewForm.Close()
     End Sub
+    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+        MyBase.OnFormClosed(e)
+        ' The hidden map window built by the closed handler is not needed any more.
+        RemoveHandler m_WebViewForm.FormClosed, New FormClosedEventHandler(AddressOf WebViewFormClosedHandler)
+        m_WebViewForm.Dispose()
+    End Sub
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAdd.Click
         Dim grpbxCount As Integer = m_ListOfGroupBoxObs.Count
         ' Count is taken before the new group exists. Going from one to two enables Remove and
@@ -158,6 +164,7 @@ Public Class CrossBearingForm
         If CalcCrossBearing() = False Then
             With lblFix
                 .Clear()
+                .EnableCMS = False
                 .SelectionColor = Color.Red
                 .SelectedText = My.Resources.NoOrInexactSolution
             End With
@@ -276,7 +283,7 @@ Public Class CrossBearingForm
         End If
     End Sub
     Private Sub lblFix_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles lblFix.KeyDown
-        If e.Control AndAlso e.KeyCode = Keys.C Then
+        If e.Control AndAlso e.KeyCode = Keys.C AndAlso lblFix.EnableCMS Then
             AppClipboard.Position(True) = New PositionMemory With {.Lat = m_PosFix.Lat, .Lon = m_PosFix.Lon}
         End If
     End Sub
@@ -307,7 +314,7 @@ Public Class CrossBearingForm
         RemoveHandler m_WebViewForm.FormClosed, New FormClosedEventHandler(AddressOf WebViewFormClosedHandler)
         m_WebViewForm = New WebViewForm(Me) With {.MdiParent = AppMainForm, .MinimizeBox = False}
         AddHandler m_WebViewForm.FormClosed, New FormClosedEventHandler(AddressOf WebViewFormClosedHandler)
-        btnOsm.Enabled = True
+        btnOsm.Enabled = lblFix.EnableCMS
     End Sub
 #End Region
 #Region "PRIVATE METHODS"
@@ -533,6 +540,7 @@ Public Class CrossBearingForm
 #Region "PUBLIC METHODS"
     Public Sub ClearResult()
         lblFix.Clear()
+        lblFix.EnableCMS = False
         btnOsm.Enabled = False
         If m_WebViewForm.Visible Then m_WebViewForm.ClearAllFeatures(True)
     End Sub
