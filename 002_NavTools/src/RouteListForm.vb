@@ -178,6 +178,13 @@ Public Class RouteListForm
         End If
     End Sub
 
+    Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+        MyBase.OnFormClosed(e)
+        ' The hidden map window built by the closed handler is not needed any more.
+        RemoveHandler m_WebViewForm.FormClosed, AddressOf WebViewFormClosedHandler
+        m_WebViewForm.Dispose()
+    End Sub
+
     Private Sub btnOsm_MouseHover(sender As Object, e As EventArgs) Handles btnOsm.MouseHover
         m_ToolTip.Show(My.Resources.ToolTipShowOsm, TryCast(sender, Button), 20, 40, 5000)
     End Sub
