@@ -356,6 +356,12 @@ Public Class ccTimeSpanBox : Inherits TextBox
                 End If
             Next
         End If
+        For n = m_MaskStartIndex To m_MaskStartIndex + m_MaskLength - 1
+            If Chars(n) = " "c Then
+                Chars(n) = m_PromptChar
+                PromptCharIndex(n - m_MaskStartIndex) = True
+            End If
+        Next
         '-----------------------
         ' sign key
         '-----------------------
@@ -614,11 +620,13 @@ Public Class ccTimeSpanBox : Inherits TextBox
         End If
         If Direction > 0 AndAlso m_TimeSpan.Value < m_MaxValue Then
             m_TimeSpan = m_TimeSpan.Value.Add(System.TimeSpan.FromMinutes(1))
+            Array.Clear(m_PromptCharIndex, 0, m_MaskLength)
             RaiseEvent TimeSpanChanged(Me, New EventArgs())
             SetText(-1, False)
             MyBase.Select(m_MaskStartIndex, m_MaskLength)
         ElseIf Direction < 0 AndAlso m_TimeSpan.Value > m_MinValue Then
             m_TimeSpan = m_TimeSpan.Value.Subtract(System.TimeSpan.FromMinutes(1))
+            Array.Clear(m_PromptCharIndex, 0, m_MaskLength)
             RaiseEvent TimeSpanChanged(Me, New EventArgs())
             SetText(-1, False)
             MyBase.Select(m_MaskStartIndex, m_MaskLength)
