@@ -1524,4 +1524,172 @@ Partial Class DeadReckonForm
 
     End Sub
 
+    Friend WithEvents tabBesteck_2 As TabPage
+    Friend WithEvents tabBesteck_1 As TabPage
+    Friend WithEvents mtxtBreiteStart_1 As ccLatBox
+    Friend WithEvents tabPassage As TabPage
+    Friend WithEvents tabTreff As TabPage
+    Friend WithEvents mtxtLaengeStart_1 As ccLonBox
+    Friend WithEvents lblBreiteStart_1 As Label
+    Friend WithEvents lblLängeStart_1 As Label
+    Friend WithEvents btnCalc_1 As Button
+    Friend WithEvents btnGoOn_1 As Button
+    Friend WithEvents lblBreiteZ_1 As Label
+    Friend WithEvents lblLängeZ_1 As Label
+    Friend WithEvents grpOptions_1 As ccGroupBox
+    Friend WithEvents rbtSOG_TTG_1 As RadioButton
+    Friend WithEvents rbtDOG_1 As RadioButton
+    Friend WithEvents lblFahrtdauer_1 As Label
+    Friend WithEvents lblAnkunft_1 As Label
+    Friend WithEvents lblStartzeit_1 As Label
+    Friend WithEvents lblFahrt_1 As Label
+    Friend WithEvents lblDist_1 As Label
+    Friend WithEvents mtxtFahrtdauer_1 As ccTimeSpanBox
+    Friend WithEvents mtxtStartzeit_1 As ccTimeSpanBox
+    Friend WithEvents mtxtDist_1 As ccNumBox
+    Friend WithEvents mtxtFahrt_1 As ccNumBox
+    Friend WithEvents lblKurs_1 As Label
+    Friend WithEvents mtxtKurs_1 As ccNumBox
+    Friend WithEvents lblPhiS_1 As Label
+    Friend WithEvents lblLambdaS_1 As Label
+    Friend WithEvents lblE_1 As Label
+    Friend WithEvents lblLambdaZ_1 As Label
+    Friend WithEvents lblPhiZ_1 As Label
+    Friend WithEvents lblF_1 As Label
+    Friend WithEvents lblD_1 As Label
+    Friend WithEvents lblK_1 As Label
+    Friend WithEvents mtxtLaengeZiel_2 As ccLonBox
+    Friend WithEvents mtxtBreiteZiel_2 As ccLatBox
+    Friend WithEvents lblLambdaZ_2 As Label
+    Friend WithEvents lblPhiZ_2 As Label
+    Friend WithEvents lblLambdaS_2 As Label
+    Friend WithEvents lblPhiS_2 As Label
+    Friend WithEvents lblBreiteZ_2 As Label
+    Friend WithEvents lblLaengeZ_2 As Label
+    Friend WithEvents lblBreiteS_2 As Label
+    Friend WithEvents lblLaengeS_2 As Label
+    Friend WithEvents mtxtLaengeStart_2 As ccLonBox
+    Friend WithEvents mtxtBreiteStart_2 As ccLatBox
+    Friend WithEvents grpOptions_2 As ccGroupBox
+    Friend WithEvents rbtWithSpeed_2 As RadioButton
+    Friend WithEvents rbtWithoutSpeed_2 As RadioButton
+    Friend WithEvents lblE_2 As Label
+
+    Friend WithEvents lblAnkunft_2 As Label
+    Friend WithEvents lblK_2 As Label
+    Friend WithEvents lblKurs_2 As Label
+    Friend WithEvents lblD_2 As Label
+    Friend WithEvents lblDist_2 As Label
+    Friend WithEvents lblF_2 As Label
+    Friend WithEvents mtxtFahrt_2 As ccNumBox
+
+    Friend WithEvents mtxtStartzeit_2 As ccTimeSpanBox
+
+    Friend WithEvents lblStartzeit_2 As Label
+    Friend WithEvents lblFahrt_2 As Label
+    Friend WithEvents btnGoOn_2 As Button
+    Friend WithEvents btnCalc_2 As Button
+    Friend WithEvents btnCalc_3 As Button
+
+    Friend WithEvents lblE_3 As Label
+    Friend WithEvents lblAnkunft_3 As Label
+    Friend WithEvents lblK_3 As Label
+    Friend WithEvents lblKurs_3 As Label
+    Friend WithEvents lblD_3 As Label
+    Friend WithEvents lblDist_3 As Label
+    Friend WithEvents lblF_3 As Label
+    Friend WithEvents mtxtFahrt_3 As ccNumBox
+
+    Friend WithEvents mtxtStartzeit_3 As ccTimeSpanBox
+
+    Friend WithEvents lblStartzeit_3 As Label
+    Friend WithEvents lblFahrt_3 As Label
+    Friend WithEvents grpOptions3_1 As ccGroupBox
+    Friend WithEvents rbtWithSpeed_3 As RadioButton
+    Friend WithEvents rbtWithoutSpeed_3 As RadioButton
+    Friend WithEvents mtxtLaengeZiel_3 As ccLonBox
+
+    Friend WithEvents mtxtBreiteZiel_3 As ccLatBox
+
+    Friend WithEvents lblLambdaP_3 As Label
+    Friend WithEvents lblPhiP_3 As Label
+    Friend WithEvents lblLambdaS_3 As Label
+    Friend WithEvents lblPhiS_3 As Label
+    Friend WithEvents lblBreiteP_3 As Label
+    Friend WithEvents lblLaengeP_3 As Label
+    Friend WithEvents lblBreiteS_3 As Label
+    Friend WithEvents lbllaengeS_3 As Label
+    Friend WithEvents mtxtLaengeStart_3 As ccLonBox
+
+    Friend WithEvents mtxtBreiteStart_3 As ccLatBox
+
+    Friend WithEvents btnCalc_4 As Button
+    Friend WithEvents lblE_4 As Label
+    Friend WithEvents lblAnkunft_4 As Label
+    Friend WithEvents lblK_4 As Label
+    Friend WithEvents lblKurs_4 As Label
+    Friend WithEvents lblD_4 As Label
+    Friend WithEvents lblDist_4 As Label
+    Friend WithEvents lblFS_4 As Label
+    Friend WithEvents mtxtFahrtEigen_4 As ccNumBox
+
+    Friend WithEvents mtxtStartzeit_4 As ccTimeSpanBox
+
+    Friend WithEvents lblStartzeit_4 As Label
+    Friend WithEvents lblFahrtS_4 As Label
+
+    Friend WithEvents mtxtLaengeZiel_4 As ccLonBox
+    Friend WithEvents mtxtBreiteZiel_4 As ccLatBox
+    Friend WithEvents lblLambdaZ_4 As Label
+    Friend WithEvents lblPhiZ_4 As Label
+    Friend WithEvents lblLambdaS_4 As Label
+    Friend WithEvents lblPhiS_4 As Label
+    Friend WithEvents lblBreiteZ_4 As Label
+    Friend WithEvents lblLaenge_4 As Label
+    Friend WithEvents lblBreiteS_4 As Label
+    Friend WithEvents lblLaengeS_4 As Label
+    Friend WithEvents mtxtLaengeStart_4 As ccLonBox
+    Friend WithEvents mtxtBreiteStart_4 As ccLatBox
+    Friend WithEvents lblA_3 As Label
+    Friend WithEvents btnGoOn_3 As Button
+    Friend WithEvents grpOptions3_2 As ccGroupBox
+    Friend WithEvents rbtPort_3 As RadioButton
+    Friend WithEvents rbtStarboard_3 As RadioButton
+    Friend WithEvents lblKZ_4 As Label
+    Friend WithEvents mtxtKursZiel_4 As ccNumBox
+    Friend WithEvents lblKursZ_4 As Label
+    Friend WithEvents lblFZ_4 As Label
+    Friend WithEvents lblFahrtZ_4 As Label
+    Friend WithEvents mtxtFahrtZiel_4 As ccNumBox
+    Friend WithEvents lblETA_1 As ccLabel
+    Friend WithEvents lblETA_2 As ccLabel
+    Friend WithEvents lblDueG_2 As ccLabel
+    Friend WithEvents lblKueG_2 As ccLabel
+    Friend WithEvents lblETA_3 As ccLabel
+    Friend WithEvents lblDueG_3 As ccLabel
+    Friend WithEvents lblKueG_3 As ccLabel
+    Friend WithEvents lblETA_4 As ccLabel
+    Friend WithEvents lblDueG_4 As ccLabel
+    Friend WithEvents lblKueG_4 As ccLabel
+    Friend WithEvents lblLaengeZiel_1 As ccLabel
+    Friend WithEvents lblBreiteZiel_1 As ccLabel
+    Friend WithEvents mtxtAbstand_3 As ccNumBox
+    Friend WithEvents grpStart_1 As ccGroupBox
+    Friend WithEvents grpData_1 As ccGroupBox
+    Friend WithEvents grpStart_2 As ccGroupBox
+    Friend WithEvents grpZiel_2 As ccGroupBox
+    Friend WithEvents grpData_2 As ccGroupBox
+    Friend WithEvents grpStart_3 As ccGroupBox
+    Friend WithEvents grpZiel_3 As ccGroupBox
+    Friend WithEvents grpData_3 As ccGroupBox
+    Friend WithEvents grpZiel_4 As ccGroupBox
+    Friend WithEvents grpStart_4 As ccGroupBox
+    Friend WithEvents TabControl As ccTabControl
+    Friend WithEvents grpResult_1 As ccGroupBox
+    Friend WithEvents grpResult_3 As ccGroupBox
+    Friend WithEvents grpResult_2 As ccGroupBox
+    Friend WithEvents grpResult_4 As ccGroupBox
+    Friend WithEvents btnOsm_1 As Button
+    Friend WithEvents btnOsm_2 As Button
+
 End Class
