@@ -2,7 +2,7 @@ Public Class CurrentForm
 
     ''' <summary>
     ''' Both queries are deferred, so they re-sort on every use. Indexing relies on TabIndex order:
-    ''' speed then direction alternate per hour, and the six hour labels must come before any other
+    ''' direction then speed alternate per hour, and the six hour labels must come before any other
     ''' Label on the page.
     ''' </summary>
     Private m_SortedListOfMTB_3 As IEnumerable(Of ccNumBox)
@@ -50,7 +50,7 @@ Public Class CurrentForm
         m_SortedListOfLabel_3 = From lbl In tabStrom_3.Controls.OfType(Of Label)()
                                 Order By lbl.TabIndex
 
-        ' Only the speed box of each pair (even index) carries a Tag, holding its row's
+        ' Only the direction box of each pair (even index) carries a Tag, holding its row's
         ' observation index.
         For i As Integer = 0 To m_SortedListOfMTB_3.Count - 1 Step 2
             m_SortedListOfMTB_3(i).Tag = i \ 2
@@ -170,15 +170,15 @@ Public Class CurrentForm
     End Sub
 
     Private Sub btnCalc_3_Click(sender As Object, e As EventArgs) Handles btnCalc_3.Click
-        ' The first speed box's Tag is the block offset (0, 6, 12, …). Counting starts there, so
+        ' The first direction box's Tag is the block offset (0, 6, 12, …). Counting starts there, so
         ' earlier blocks stay in m_CurrentVecArray and this block's readings are appended after
         ' them.
         m_NoObs = CInt(m_SortedListOfMTB_3(0).Tag)
         Dim MomentaryObs As Boolean
         For i As Integer = 0 To m_SortedListOfMTB_3.Count - 1 Step 2
-            Dim speedMTB As ccNumBox = m_SortedListOfMTB_3(i)
-            Dim dirMTB As ccNumBox = m_SortedListOfMTB_3(i + 1)
-            If Not speedMTB.IsInputError AndAlso Not dirMTB.IsInputError Then
+            Dim dirMTB As ccNumBox = m_SortedListOfMTB_3(i)
+            Dim speedMTB As ccNumBox = m_SortedListOfMTB_3(i + 1)
+            If Not dirMTB.IsInputError AndAlso Not speedMTB.IsInputError Then
                 ' Rows must be filled without gaps. A complete row after an empty one aborts the
                 ' whole calculation.
                 If MomentaryObs Then
@@ -186,14 +186,14 @@ Public Class CurrentForm
                     My.Computer.Audio.Play(My.Resources.WinBalloon, AudioPlayMode.Background)
                     Exit Sub
                 Else
-                    m_CurrentVecArray(m_NoObs) = New Vector2D(speedMTB.Number.Value, dirMTB.Number.Value, False)
+                    m_CurrentVecArray(m_NoObs) = New Vector2D(dirMTB.Number.Value, speedMTB.Number.Value, False)
                     m_NoObs += 1
                 End If
             Else
                 ' A row with only one of speed or direction filled aborts and focuses the missing
                 ' box.
-                If speedMTB.IsInputError Xor dirMTB.IsInputError Then
-                    If speedMTB.IsInputError Then speedMTB.Select() Else dirMTB.Select()
+                If dirMTB.IsInputError Xor speedMTB.IsInputError Then
+                    If dirMTB.IsInputError Then dirMTB.Select() Else speedMTB.Select()
                     My.Computer.Audio.Play(My.Resources.WinBalloon, AudioPlayMode.Background)
                     Exit Sub
                 Else
