@@ -570,53 +570,53 @@ Public NotInheritable Class AppMainForm
         ' SettingsForm raises this when the reference system changes. Results computed for the old
         ' system are cleared in the open calculation windows. Route lists are refilled, and
         ' waypoint lists too, but only when their route box is checked.
-        Dim Forms As IEnumerable(Of CrossBearingForm) = Me.MdiChildren.OfType(Of CrossBearingForm)()
-        For Each childform As CrossBearingForm In Forms
+        Dim CrossBearingForms As IEnumerable(Of CrossBearingForm) = Me.MdiChildren.OfType(Of CrossBearingForm)()
+        For Each childform As CrossBearingForm In CrossBearingForms
             childform.ClearResult()
         Next
 
-        Dim MoreForms As IEnumerable(Of TrilaterationForm) = Me.MdiChildren.OfType(Of TrilaterationForm)()
-        For Each childform As TrilaterationForm In MoreForms
+        Dim TrilaterationForms As IEnumerable(Of TrilaterationForm) = Me.MdiChildren.OfType(Of TrilaterationForm)()
+        For Each childform As TrilaterationForm In TrilaterationForms
             childform.ClearResult()
         Next
 
-        Dim MoreForms_2 As IEnumerable(Of ResectionForm) = Me.MdiChildren.OfType(Of ResectionForm)()
-        For Each childform As ResectionForm In MoreForms_2
+        Dim ResectionForms As IEnumerable(Of ResectionForm) = Me.MdiChildren.OfType(Of ResectionForm)()
+        For Each childform As ResectionForm In ResectionForms
             childform.ClearResult()
         Next
 
-        Dim EvenMoreForms As IEnumerable(Of DeadReckonForm) = Me.MdiChildren.OfType(Of DeadReckonForm)()
-        For Each childform As DeadReckonForm In EvenMoreForms
+        Dim DeadReckonForms As IEnumerable(Of DeadReckonForm) = Me.MdiChildren.OfType(Of DeadReckonForm)()
+        For Each childform As DeadReckonForm In DeadReckonForms
             childform.ClearAllResults()
         Next
 
-        Dim EvenOneMoreForm As IEnumerable(Of GreatEllipticForm) = Me.MdiChildren.OfType(Of GreatEllipticForm)()
-        For Each childform As GreatEllipticForm In EvenOneMoreForm
+        Dim GreatEllipticForms As IEnumerable(Of GreatEllipticForm) = Me.MdiChildren.OfType(Of GreatEllipticForm)()
+        For Each childform As GreatEllipticForm In GreatEllipticForms
             childform.ClearAllResults(sender)
         Next
 
-        Dim EvenOneMoreForm_2 As IEnumerable(Of InterceptForm) = Me.MdiChildren.OfType(Of InterceptForm)()
-        For Each childform As InterceptForm In EvenOneMoreForm_2
+        Dim InterceptForms As IEnumerable(Of InterceptForm) = Me.MdiChildren.OfType(Of InterceptForm)()
+        For Each childform As InterceptForm In InterceptForms
             childform.ClearAllResults()
         Next
 
-        Dim EvenOneMoreForm_3 As IEnumerable(Of CompassForm) = Me.MdiChildren.OfType(Of CompassForm)()
-        For Each childform As CompassForm In EvenOneMoreForm_3
+        Dim CompassForms As IEnumerable(Of CompassForm) = Me.MdiChildren.OfType(Of CompassForm)()
+        For Each childform As CompassForm In CompassForms
             childform.ClearResults()
         Next
 
-        Dim EvenOneMoreForm_4 As IEnumerable(Of TransitForm) = Me.MdiChildren.OfType(Of TransitForm)()
-        For Each childform As TransitForm In EvenOneMoreForm_4
+        Dim TransitForms As IEnumerable(Of TransitForm) = Me.MdiChildren.OfType(Of TransitForm)()
+        For Each childform As TransitForm In TransitForms
             childform.ClearResults()
         Next
 
-        Dim EvenOneMoreForm_5 As IEnumerable(Of WaypointListForm) = (From WPForm As WaypointListForm In Me.MdiChildren.OfType(Of WaypointListForm)() Where WPForm.chkRoute.Checked)
-        For Each childform As WaypointListForm In EvenOneMoreForm_5
+        Dim RouteWaypointListForms As IEnumerable(Of WaypointListForm) = (From WPForm As WaypointListForm In Me.MdiChildren.OfType(Of WaypointListForm)() Where WPForm.chkRoute.Checked)
+        For Each childform As WaypointListForm In RouteWaypointListForms
             childform.Refill()
         Next
 
-        Dim EvenOneMoreForm_6 As IEnumerable(Of RouteListForm) = Me.MdiChildren.OfType(Of RouteListForm)()
-        For Each childform As RouteListForm In EvenOneMoreForm_6
+        Dim RouteListForms As IEnumerable(Of RouteListForm) = Me.MdiChildren.OfType(Of RouteListForm)()
+        For Each childform As RouteListForm In RouteListForms
             childform.Refill()
         Next
     End Sub

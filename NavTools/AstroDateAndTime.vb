@@ -196,8 +196,8 @@ Public Class AstroDateAndTime
         Dim hr As Double = CalcDate.Hour
         Dim min As Double = CalcDate.Minute
         Dim sec As Double = CalcDate.Second
-        Dim tanker As Double
-        tanker = 0
+        Dim LeapDayTerm As Double
+        LeapDayTerm = 0
 
         ' January and February count as months 13 and 14 of the previous year, so the leap day
         ' falls at the end of the counted year.
@@ -209,10 +209,10 @@ Public Class AstroDateAndTime
         ' Dates up to 1582-10-04 get the Julian-calendar term, later ones the Gregorian leap-year
         ' term; the two conditions are complementary.
         If (10000 * year + 100 * month + day) <= 15821004.0# Then _
-            tanker = -2 + Fix((year + 4716) / 4) - 1179
+            LeapDayTerm = -2 + Fix((year + 4716) / 4) - 1179
         If (10000 * year + 100 * month + day) > 15821004.0# Then _
-            tanker = Fix(year / 400) - Fix(year / 100) + Fix(year / 4)
-        Return (365 * year - 679004 + tanker + Fix(30.6001 * (month + 1)) + day + (hr + (min / 60) + (sec / 3600)) / 24)
+            LeapDayTerm = Fix(year / 400) - Fix(year / 100) + Fix(year / 4)
+        Return (365 * year - 679004 + LeapDayTerm + Fix(30.6001 * (month + 1)) + day + (hr + (min / 60) + (sec / 3600)) / 24)
     End Function
 
     'Greenwish Sideric time in Radians

@@ -193,20 +193,20 @@ Partial Public Class DeadReckonForm
     ''' </summary>
     Private Shared Sub SelectFirstEmptyMTB(TPage As TabPage)
 
-        Dim LingoSortedGroupBoxes = TPage.Controls.OfType(Of GroupBox).OrderBy(Function(grp) grp.TabIndex)
-        Dim LingoSortedMaskedTextBoxes = Enumerable.Empty(Of TextBoxBase)()
-        For Each grp In LingoSortedGroupBoxes
-            LingoSortedMaskedTextBoxes = LingoSortedMaskedTextBoxes.Concat(
+        Dim LinqSortedGroupBoxes = TPage.Controls.OfType(Of GroupBox).OrderBy(Function(grp) grp.TabIndex)
+        Dim LinqSortedMaskedTextBoxes = Enumerable.Empty(Of TextBoxBase)()
+        For Each grp In LinqSortedGroupBoxes
+            LinqSortedMaskedTextBoxes = LinqSortedMaskedTextBoxes.Concat(
                 grp.Controls.OfType(Of TextBoxBase).
                 Where(Function(mtb) CallByName(mtb, "IsInputError", CallType.Get)).OrderBy(Function(mtb) mtb.TabIndex))
         Next
 
-        If LingoSortedMaskedTextBoxes.Any Then
-            LingoSortedMaskedTextBoxes.First().Select()
+        If LinqSortedMaskedTextBoxes.Any Then
+            LinqSortedMaskedTextBoxes.First().Select()
         Else
-            Dim LingoSortedButtonsEnabled = TPage.Controls.OfType(Of Button).Where(Function(btn) btn.Enabled).OrderBy(Function(btn) btn.TabIndex)
-            If LingoSortedButtonsEnabled.Any Then
-                LingoSortedButtonsEnabled.First().Select()
+            Dim LinqSortedButtonsEnabled = TPage.Controls.OfType(Of Button).Where(Function(btn) btn.Enabled).OrderBy(Function(btn) btn.TabIndex)
+            If LinqSortedButtonsEnabled.Any Then
+                LinqSortedButtonsEnabled.First().Select()
             End If
         End If
 
@@ -218,16 +218,16 @@ Partial Public Class DeadReckonForm
     ''' </summary>
     Private Shared Function IsInputErrorMTB(TPage As TabPage) As Boolean
 
-        Dim LingoSortedGroupBoxes = TPage.Controls.OfType(Of GroupBox).OrderBy(Function(grp) grp.TabIndex)
-        Dim LingoSortedMaskedTextBoxes = Enumerable.Empty(Of TextBoxBase)()
-        For Each grp In LingoSortedGroupBoxes
-            LingoSortedMaskedTextBoxes = LingoSortedMaskedTextBoxes.Concat(
+        Dim LinqSortedGroupBoxes = TPage.Controls.OfType(Of GroupBox).OrderBy(Function(grp) grp.TabIndex)
+        Dim LinqSortedMaskedTextBoxes = Enumerable.Empty(Of TextBoxBase)()
+        For Each grp In LinqSortedGroupBoxes
+            LinqSortedMaskedTextBoxes = LinqSortedMaskedTextBoxes.Concat(
                 grp.Controls.OfType(Of TextBoxBase).
                 Where(Function(mtb) CallByName(mtb, "IsInputError", CallType.Get)).OrderBy(Function(mtb) mtb.TabIndex))
         Next
 
-        If LingoSortedMaskedTextBoxes.Any Then
-            LingoSortedMaskedTextBoxes.First.Select()
+        If LinqSortedMaskedTextBoxes.Any Then
+            LinqSortedMaskedTextBoxes.First.Select()
             My.Computer.Audio.Play(My.Resources.WinBalloon, AudioPlayMode.Background)
             Return True
         End If

@@ -321,15 +321,15 @@ Public Class RiseTransitDownForm
     Private Sub AdjustFormSize()
         Dim totalwidth As Integer = 0
         Dim itemheight As Integer
-        Dim realform As Integer
-        Dim realListView As Integer
+        Dim ListViewWidth As Integer
+        Dim ListViewHeight As Integer
 
         For Each column As ColumnHeader In lvwEvents.Columns
             totalwidth += column.Width
         Next
         ' Sum of the column widths plus the list's non-client width. Example at load with a 17 px
         ' scrollbar: 180 + 3 × 95 + 92 = 557, plus the border.
-        realform = totalwidth + (lvwEvents.Width - lvwEvents.ClientSize.Width)
+        ListViewWidth = totalwidth + (lvwEvents.Width - lvwEvents.ClientSize.Width)
         ' Berechnung der Listview Höhe
         If lvwEvents.Items.Count > 0 Then
             itemheight = lvwEvents.Items(0).Bounds.Height
@@ -344,9 +344,9 @@ Public Class RiseTransitDownForm
                 .Items.Clear()
             End With
         End If
-        realListView = ((lvwEvents.ClientSize.Height \ itemheight) * itemheight + 4 + lvwEvents.Height) - _
+        ListViewHeight = ((lvwEvents.ClientSize.Height \ itemheight) * itemheight + 4 + lvwEvents.Height) - _
                 lvwEvents.ClientSize.Height
-        lvwEvents.Size = New Size(realform, realListView)
+        lvwEvents.Size = New Size(ListViewWidth, ListViewHeight)
         ClientSize = New Size(lvwEvents.Width + m_ClientFrameWidth, lvwEvents.Height + m_ClientFrameHeight)
     End Sub
 

@@ -136,18 +136,18 @@ Public Class TransitForm
     ' Functions
     Friend Sub CalculateTransit(Forecast As Boolean)
         Dim Pos As Location
-        Dim suna As SunMoonAriesEvent
-        Dim SMA As AstroDateAndTime
+        Dim SunEvent As SunMoonAriesEvent
+        Dim TransitTime As AstroDateAndTime
         Dim SunPos As HorCoord
         Dim Bow As Double
         Dim AC As String, HeightObs As String, MaBr As String
 
         Pos = New Location(mtxtDatum.Date.Value, mtxtBreite.Lat.Value, mtxtLaenge.Lon.Value)
-        suna = New SunMoonAriesEvent(Pos, AppConstants.Sun)
+        SunEvent = New SunMoonAriesEvent(Pos, AppConstants.Sun)
 
         'Declination at local cul
-        SMA = New AstroDateAndTime(mtxtDatum.Date.Value.AddHours(suna.Transit), mtxtLaenge.Lon.Value)
-        Pos = New Location(SMA, mtxtBreite.Lat.Value, mtxtLaenge.Lon.Value)
+        TransitTime = New AstroDateAndTime(mtxtDatum.Date.Value.AddHours(SunEvent.Transit), mtxtLaenge.Lon.Value)
+        Pos = New Location(TransitTime, mtxtBreite.Lat.Value, mtxtLaenge.Lon.Value)
         SunPos = New HorCoord(Pos, AppConstants.Sun)
 
         AC = String.Empty
@@ -179,8 +179,8 @@ Public Class TransitForm
             ' One tab stop at 150 px lines up the second column on each row.
             .SelectionTabs = {150}
 
-            .SelectedText = My.Resources.MP & ": " & suna.TransitMOZStr & " " & My.Resources.LMT &
-              " = " & SMA.UTStr & " = " & SMA.ZZStr(mtxtLaenge.Lon.Value) & " " & My.Resources.ZT & vbCrLf
+            .SelectedText = My.Resources.MP & ": " & SunEvent.TransitMOZStr & " " & My.Resources.LMT &
+              " = " & TransitTime.UTStr & " = " & TransitTime.ZZStr(mtxtLaenge.Lon.Value) & " " & My.Resources.ZT & vbCrLf
 
             If Forecast = False Then
                 .SelectedText = My.Resources.Dec & " = " & SunPos.DeclStr & vbTab & My.Resources.AC & " = " & AC & vbCrLf

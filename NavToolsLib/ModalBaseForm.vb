@@ -45,10 +45,10 @@ Public Class ModalBaseForm
                     If t Is Me.GetType Then
                         Dim sizeProp As Reflection.PropertyInfo
                         sizeProp = t.GetMember("Size")(0)
-                        Dim frmSeasonAddEdit = Activator.CreateInstance(t)
+                        Dim frmSizeProbe = Activator.CreateInstance(t)
 
-                        l_frmSize = sizeProp.GetValue(frmSeasonAddEdit)
-                        frmSeasonAddEdit.Dispose()
+                        l_frmSize = sizeProp.GetValue(frmSizeProbe)
+                        frmSizeProbe.Dispose()
                     End If
                 Next
 
