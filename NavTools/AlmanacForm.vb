@@ -716,7 +716,7 @@ Public Class AlmanacForm
 		Next
 
 		' Calculate diff value
-		Dim KA As Double = MathUtils.RoundApprox((Math.Abs(Decl24h - Decl0h) * 57.29577951308232 * 60 / 24), 1, MidpointRounding.AwayFromZero)
+		Dim KA As Double = MathUtils.RoundApprox((Math.Abs(Decl24h - Decl0h) * Rho * 60 / 24), 1, MidpointRounding.AwayFromZero)
 		RectMinute.Y += 2 * m_DoublePadding
 		RectMinute.Height = m_TextHeight_8
 
@@ -834,12 +834,12 @@ Public Class AlmanacForm
 			If DiffGrt < 0 Then DiffGrt += 2 * Math.PI
 			' The printed value is the departure from the usual hourly change, in arcminutes and
 			' always positive. Example: an hourly change of 14° 27.5´ prints 27.5´ − 19´ = 8.5.
-			DiffGrt = MathUtils.RoundApprox(Math.Abs(DiffGrt - Grt0) * 57.29577951308232 * 60, 1, MidpointRounding.AwayFromZero)
+			DiffGrt = MathUtils.RoundApprox(Math.Abs(DiffGrt - Grt0) * Rho * 60, 1, MidpointRounding.AwayFromZero)
 
 			' Both declinations are rounded to 0.1´ before the difference is taken, so the result
 			' is the difference of two rounded values. Example: 1234.56´ and 1220.04´ become
 			' 1234.6 − 1220.0 = 14.6.
-			Dim DiffDecl As Double = Math.Abs(MathUtils.RoundApprox(Decl(Counter + 1) * 57.29577951308232 * 60, 1, MidpointRounding.AwayFromZero) - MathUtils.RoundApprox(Decl(Counter) * 57.29577951308232 * 60, 1, MidpointRounding.AwayFromZero))
+			Dim DiffDecl As Double = Math.Abs(MathUtils.RoundApprox(Decl(Counter + 1) * Rho * 60, 1, MidpointRounding.AwayFromZero) - MathUtils.RoundApprox(Decl(Counter) * Rho * 60, 1, MidpointRounding.AwayFromZero))
 			Graphics.DrawString(DiffGrt.ToString("0.0"), m_FontItalic_8, Brushes.Black, RectDiff1, SF)
 			Graphics.DrawString(DiffDecl.ToString("0.0"), m_FontItalic_8, Brushes.Black, RectDiff2, SF)
 			RectDiff1.Y += RectDiff1.Height
@@ -995,9 +995,9 @@ Public Class AlmanacForm
 		Next Counter
 
 		' Korriegiert (Rundungstoleranzen 0.0´)
-		GrtDiff = MathUtils.RoundApprox((GrtDiff / 24 * 57.29577951308232 * 60), 1, MidpointRounding.AwayFromZero)
+		GrtDiff = MathUtils.RoundApprox((GrtDiff / 24 * Rho * 60), 1, MidpointRounding.AwayFromZero)
 		' Differenz Deklenationsänderung
-		Dim KA As Double = MathUtils.RoundApprox((Math.Abs(Decl24h - Decl0h) * 57.29577951308232 * 60 / 24), 1, MidpointRounding.AwayFromZero)
+		Dim KA As Double = MathUtils.RoundApprox((Math.Abs(Decl24h - Decl0h) * Rho * 60 / 24), 1, MidpointRounding.AwayFromZero)
 
 		' Print partial increment and declination change
 		RectDegree.Y += 2 * m_DoublePadding
@@ -1283,10 +1283,10 @@ Public Class AlmanacForm
 				Dim EquCoord As New EquCoord(AppConstants.Sun, ADaT.ET, ADaT.EpsAtET, ADaT.GAST)
 
 				' Difference of the semi-diameter to its mean value in arcmin
-				Dim KREf As Double = (EquCoord.Radius - m_MediumAppRadiusSun) * 57.29577951308232 * 60
+				Dim KREf As Double = (EquCoord.Radius - m_MediumAppRadiusSun) * Rho * 60
 
 				' Horizontal parallax correction in arcmin
-				Dim KHP As Double = (EquCoord.HP - m_MediumDailyHPSun) * Math.Cos(45 / 180 * Math.PI) * 57.29577951308232 * 60
+				Dim KHP As Double = (EquCoord.HP - m_MediumDailyHPSun) * Math.Cos(45 / 180 * Math.PI) * Rho * 60
 
 				'Gesamtdifferenz 
 				AvS(Counter) = MathUtils.RoundApprox(KREf - KHP, 1, MidpointRounding.AwayFromZero)
@@ -2207,32 +2207,32 @@ Public Class AlmanacForm
 		If IsSun = True Then
 			'Sun's HP is set constant for a day
 			Horpax = m_MediumDailyHPSun
-			rECm = 696000
+			rECm = R_Sun
 		ElseIf HP > 0 Then
 			'Moon: HE is here ignored. In the table of corrections there is a connected and for this curve valid value of HE to be found
-			Horpax = HP / 60.0F / 57.29577951308232
-			rECm = 1738
+			Horpax = HP / 60.0F / Rho
+			rECm = R_Moon
 		End If
 
 		'Height of eye and correction of refraction
-		Dim KBH As Double = 1.779 * Math.Sqrt(Ah) / 60.0F / 57.29577951308232
+		Dim KBH As Double = 1.779 * Math.Sqrt(Ah) / 60.0F / Rho
 
 		'True altitude
-		Dim TH As Double = (KA / 57.29577951308232) - KBH
+		Dim TH As Double = (KA / Rho) - KBH
 
 		' Correction for refraction
-		Dim Kr As Double = 7.31 / (TH * 57.29577951308232 + 4.4)
+		Dim Kr As Double = 7.31 / (TH * Rho + 4.4)
 
 		' Approximated h´
-		Dim IHaS As Double = TH + Kr / 57.29577951308232
+		Dim IHaS As Double = TH + Kr / Rho
 
 		' Correction for refraction R
 		Dim R As Double = 1 / Math.Tan(IHaS)
 		' R is in arcminutes here. Corr_R below converts it to radians.
-		R -= 0.06 * Math.Sin((14.7 * R + 13) / 57.29577951308232)
+		R -= 0.06 * Math.Sin((14.7 * R + 13) / Rho)
 
 		' Indicate R
-		Dim Corr_R As Double = R / 60 / 57.29577951308232
+		Dim Corr_R As Double = R / 60 / Rho
 
 		' Subtract refraction to obtain h
 		Dim HAR As Double = TH - Corr_R
@@ -2240,7 +2240,7 @@ Public Class AlmanacForm
 		'Auxiliary angle 
 		Dim BP As Double
 		' TAU is evaluated at HAR, the altitude already corrected for refraction.
-		Dim TAU As Double = Math.Asin(Math.Sin(Horpax) * (Math.Cos(HAR) + rECm / 6378.137))
+		Dim TAU As Double = Math.Asin(Math.Sin(Horpax) * (Math.Cos(HAR) + rECm / R_Earth))
 
 		'True altitude + differential mean normal refraction + height of eye correction - 27.02.2009
 		BP = -KBH - Corr_R + TAU

@@ -19,21 +19,21 @@ Public Class CelObs
         Dim GBMerc As Double
 
         'Dip of the horizon in rad
-        Rg = (1.779 * Math.Sqrt(Ah) + 0.0) / 60.0 / 57.29577951308232
+        Rg = (1.779 * Math.Sqrt(Ah) + 0.0) / 60.0 / Rho
 
         'Apparent altitude
         Corr = SA + Ib - Rg
 
         'Refraction
-        Par = 1.0 / Math.Tan(Corr + (7.31 / ((Corr * 57.29577951308232) + 4.4) / 57.29577951308232))
-        Par = Par - (0.06 * Math.Sin(((Par * 14.7) + 13) / 57.29577951308232))
-        Par = Par / 60.0 / 57.29577951308232
+        Par = 1.0 / Math.Tan(Corr + (7.31 / ((Corr * Rho) + 4.4) / Rho))
+        Par = Par - (0.06 * Math.Sin(((Par * 14.7) + 13) / Rho))
+        Par = Par / 60.0 / Rho
 
         'Altitude corrected for refraction
         RParUp = Corr - Par
 
         'Semidiameter
-        RApp = RealObjectRadius / 6378.137
+        RApp = RealObjectRadius / R_Earth
 
         'Parallax and semidiameter
         ParSd = Math.Asin(Math.Sin(HP) * (Math.Cos(RParUp) + RApp))
@@ -74,7 +74,7 @@ Public Class CelObs
         Dim sign As Integer
 
         'Get degrees and minutes
-        DegTot = Math.Abs(m_hObs * 57.29577951308232)
+        DegTot = Math.Abs(m_hObs * Rho)
         If m_hObs >= 0.0 Then
             sign = 1
         Else
@@ -113,7 +113,7 @@ Public Class CelObs
         End If
 
         'Get minutes
-        GBMin = MathUtils.RoundApprox(Math.Abs(m_GB) * 57.29577951308232 * 60.0, 1, MidpointRounding.AwayFromZero)
+        GBMin = MathUtils.RoundApprox(Math.Abs(m_GB) * Rho * 60.0, 1, MidpointRounding.AwayFromZero)
 
         'Report G.B
         If sign > 0 Then

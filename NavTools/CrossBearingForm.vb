@@ -144,7 +144,7 @@ Public Class CrossBearingForm
             m_Lat(m_NoObs) = mtxtBreite.Lat.Value
             m_Lon(m_NoObs) = mtxtLaenge.Lon.Value
             ' Degrees to radians (57.2957… = 180/π).
-            m_Bearing(m_NoObs) = mtxtPeilung.Number.Value / 57.29577951308232
+            m_Bearing(m_NoObs) = mtxtPeilung.Number.Value / Rho
         Next
         If m_NoObs < 2 Then
             Exit Sub
@@ -488,7 +488,7 @@ Public Class CrossBearingForm
                 Next obs
                 ' Scaled by 180/π·60, radians to minutes of arc, and shown with the ´ sign. The
                 ' colour limits 0.5 and 1 in btnCalc_Click apply to this value.
-                m_SD = MathUtils.RoundApprox(Math.Sqrt(m_SD / (m_NoObs - 2)) * 57.29577951308232 * 60, 1, MidpointRounding.AwayFromZero)
+                m_SD = MathUtils.RoundApprox(Math.Sqrt(m_SD / (m_NoObs - 2)) * Rho * 60, 1, MidpointRounding.AwayFromZero)
             End If
             If PrjMove Then
                 Dim faktor As Double = My.GlobalVariables.ReferenceSpheroid.PiAR

@@ -366,13 +366,13 @@ Partial Public Class DeadReckonForm
             ' found no error in the tab.
             Dim pos As New Position(mtxtBreiteStart_1.Lat.Value, mtxtLaengeStart_1.Lon.Value)
             If m_FlagDist_1 Then
-                ' 57.29577951308232 is degrees per radian (180/π), so the course in degrees
+                ' Rho is degrees per radian (180/π), so the course in degrees
                 ' becomes radians for Track, e.g. 90° / 57.2958 = 1.5708 rad.
-                m_Track_1 = New Track(pos, mtxtKurs_1.Number.Value / 57.29577951308232, mtxtDist_1.Number.Value, grpStart_1.Text)
+                m_Track_1 = New Track(pos, mtxtKurs_1.Number.Value / Rho, mtxtDist_1.Number.Value, grpStart_1.Text)
                 lblBreiteZiel_1.Text = String.Concat(m_Track_1.PosDest.LatStr, " ")
                 lblLaengeZiel_1.Text = String.Concat(m_Track_1.PosDest.LonStr, " ")
             Else
-                m_Track_1 = New Track(pos, mtxtKurs_1.Number.Value / 57.29577951308232, mtxtFahrt_1.Number.Value, mtxtFahrtdauer_1.TimeSpan.Value, grpStart_1.Text)
+                m_Track_1 = New Track(pos, mtxtKurs_1.Number.Value / Rho, mtxtFahrt_1.Number.Value, mtxtFahrtdauer_1.TimeSpan.Value, grpStart_1.Text)
                 lblBreiteZiel_1.Text = String.Concat(m_Track_1.PosDest.LatStr, " ")
                 lblLaengeZiel_1.Text = String.Concat(m_Track_1.PosDest.LonStr, " ")
 

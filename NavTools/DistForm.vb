@@ -91,7 +91,7 @@ Public Class DistForm
 		' Converts the angle from radians to arc minutes (×57.2958 degrees per radian ×60) and
 		' subtracts the eye-height term. Example: 1° with a 4 m eye height gives 60 − 1.779 × 2 =
 		' 56.442'.
-		Angle = Angle * 57.29577951308232 * 60.0 - 1.779 * Math.Sqrt(HeightOfEye)
+		Angle = Angle * Rho * 60.0 - 1.779 * Math.Sqrt(HeightOfEye)
 		' A negative or zero discriminant has no real root. Continuing the example with a 50 m
 		' object: 3.18 × 46 + 56.442² = 3331.98.
 		Dim rad = 3.18 * (HeightOfObject - HeightOfEye) + Math.Pow(Angle, 2)
@@ -401,8 +401,8 @@ Public Class DistForm
 
 		ToolTip.ToolTipTitle = My.Resources.ToolTipConstPosLine
 		Dim text = My.Resources.ToolTipConstPosLine_1 + vbCrLf
-		' 1.5707963267948966 is π/2, so any angle over 90° gets the second hint text.
-		If mtxtSext_3.Angle.Value > 1.5707963267948966 Then
+		' PiHalf is π/2, so any angle over 90° gets the second hint text.
+		If mtxtSext_3.Angle.Value > PiHalf Then
 			text += My.Resources.ToolTipConstPosLine_2
 		Else
 			text += My.Resources.ToolTipConstPosLine_3

@@ -241,7 +241,7 @@ Public Class EclCoord
         ' m_R is inversely proportional to MoonSomme2, so doubling the sum halves the distance.
         ' Example: with only the 3422.7 base, m_R = 1315585192.5224364 / (3422.7 * 0.999953253) /
         ' 149597870.0, about 0.00257. A zero sum gives an infinite Double, not an exception.
-        m_R = 1315585192.5224364 / (MoonSomme2 * 0.999953253) / 149597870.0
+        m_R = 1315585192.5224364 / (MoonSomme2 * 0.999953253) / AU
 
     End Sub
 

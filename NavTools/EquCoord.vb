@@ -277,9 +277,9 @@ Public Class EquCoord
         T = m_ET - T0
 
         ' Präzessionswinkel
-        zeta = (2306.2181 + (1.39656 - 0.000139 * T0) * T0 + (0.30188 - 0.000344 * T0 + 0.017998 * T) * T) * T / 3600.0 / 57.29577951308232
-        theta = zeta + (0.7928 + 0.000411 * T0 + 0.000205 * T) * T * T / 3600.0 / 57.29577951308232
-        z = (2004.3109 - (0.8533 + 0.000217 * T0) * T0 - (0.42665 + 0.000217 * T0 + 0.041833 * T) * T) * T / 3600.0 / 57.29577951308232
+        zeta = (2306.2181 + (1.39656 - 0.000139 * T0) * T0 + (0.30188 - 0.000344 * T0 + 0.017998 * T) * T) * T / 3600.0 / Rho
+        theta = zeta + (0.7928 + 0.000411 * T0 + 0.000205 * T) * T * T / 3600.0 / Rho
+        z = (2004.3109 - (0.8533 + 0.000217 * T0) * T0 - (0.42665 + 0.000217 * T0 + 0.041833 * T) * T) * T / 3600.0 / Rho
 
         xEqu1 = m_XEqu * (-Math.Sin(theta) * Math.Sin(zeta) + Math.Cos(theta) * Math.Cos(z) * Math.Cos(zeta)) +
                 m_YEqu * (-Math.Sin(theta) * Math.Cos(zeta) - Math.Cos(theta) * Math.Cos(z) * Math.Sin(zeta)) +
@@ -344,9 +344,9 @@ Public Class EquCoord
         ' Nutation in Länge und Schiefe
 
         DeltaLambda = (-17.2 * Math.Sin(Eps) - 1.319 * Math.Sin(2 * (Omega - L1 + Eps)) - 0.227 * Math.Sin(2 * (Omega + Eps)) +
-                               0.206 * Math.Sin(2 * Eps) + 0.143 * Math.Sin(L0)) / 57.29577951308232 / 3600.0
+                               0.206 * Math.Sin(2 * Eps) + 0.143 * Math.Sin(L0)) / Rho / 3600.0
         DeltaEps = (9.203 * Math.Cos(Eps) + 0.574 * Math.Cos(2 * (Omega - L1 + Eps)) + 0.098 * Math.Cos(2 * (Omega + Eps)) -
-                               0.09 * Math.Cos(2 * Eps)) / 57.29577951308232 / 3600.0
+                               0.09 * Math.Cos(2 * Eps)) / Rho / 3600.0
 
         ' Eps is reused. Above it held the argument of the 17.2" and 9.203" terms; from here on it
         ' is the mean obliquity, so DeltaLambda and DeltaEps must stay before this line.
@@ -378,42 +378,42 @@ Public Class EquCoord
             Case AppConstants.Venus
                 AP = 0.72333566 + 0.0000039 * m_ET
                 EP = 0.00677672 - 0.00004107 * m_ET
-                IP = (3.39467605 - 0.0007889 * m_ET) / 57.29577951308232
-                LP = (76.67984255 - 0.27769418 * m_ET) / 57.29577951308232
-                GP = (131.60246718 + 0.00268329 * m_ET) / 57.29577951308232
-                MP = (181.9790995 + 58517.81538729 * m_ET) / 57.29577951308232 - GP
+                IP = (3.39467605 - 0.0007889 * m_ET) / Rho
+                LP = (76.67984255 - 0.27769418 * m_ET) / Rho
+                GP = (131.60246718 + 0.00268329 * m_ET) / Rho
+                MP = (181.9790995 + 58517.81538729 * m_ET) / Rho - GP
 
             Case AppConstants.Earth
                 AP = 1.00000261 + 0.00000562 * m_ET
                 EP = 0.01671123 - 0.00004392 * m_ET
-                IP = (-0.00001531 - 0.01294668 * m_ET) / 57.29577951308232
-                LP = (174.876 - 0.242 * m_ET) / 57.29577951308232
-                GP = (102.93768193 + 0.32327364 * m_ET) / 57.29577951308232
-                MP = (100.46457166 + 35999.37244981 * m_ET) / 57.29577951308232 - GP
+                IP = (-0.00001531 - 0.01294668 * m_ET) / Rho
+                LP = (174.876 - 0.242 * m_ET) / Rho
+                GP = (102.93768193 + 0.32327364 * m_ET) / Rho
+                MP = (100.46457166 + 35999.37244981 * m_ET) / Rho - GP
 
             Case AppConstants.Mars
                 AP = 1.52371034 + 0.00001847 * m_ET
                 EP = 0.0933941 + 0.00007882 * m_ET
-                IP = (1.84969142 - 0.00813131 * m_ET) / 57.29577951308232
-                LP = (49.55953891 - 0.29257343 * m_ET) / 57.29577951308232
-                GP = (-23.94362959 + 0.44441088 * m_ET) / 57.29577951308232
-                MP = (-4.55343205 + 19140.30268499 * m_ET) / 57.29577951308232 - GP
+                IP = (1.84969142 - 0.00813131 * m_ET) / Rho
+                LP = (49.55953891 - 0.29257343 * m_ET) / Rho
+                GP = (-23.94362959 + 0.44441088 * m_ET) / Rho
+                MP = (-4.55343205 + 19140.30268499 * m_ET) / Rho - GP
 
             Case AppConstants.Jupiter
                 AP = 5.202887 - 0.00011607 * m_ET
                 EP = 0.04838624 - 0.00013253 * m_ET
-                IP = (1.30439695 - 0.00183714 * m_ET) / 57.29577951308232
-                LP = (100.47390909 + 0.20469106 * m_ET) / 57.29577951308232
-                GP = (14.72847983 + 0.21252668 * m_ET) / 57.29577951308232
-                MP = (34.39644051 + 3034.74612775 * m_ET) / 57.29577951308232 - GP
+                IP = (1.30439695 - 0.00183714 * m_ET) / Rho
+                LP = (100.47390909 + 0.20469106 * m_ET) / Rho
+                GP = (14.72847983 + 0.21252668 * m_ET) / Rho
+                MP = (34.39644051 + 3034.74612775 * m_ET) / Rho - GP
 
             Case AppConstants.Saturn
                 AP = 9.53667594 - 0.0012506 * m_ET
                 EP = 0.05386179 - 0.00050991 * m_ET
-                IP = (2.48599187 + 0.00193609 * m_ET) / 57.29577951308232
-                LP = (113.66242448 - 0.28867794 * m_ET) / 57.29577951308232
-                GP = (92.59887831 - 0.41897216 * m_ET) / 57.29577951308232
-                MP = (49.95424423 + 1222.49362201 * m_ET) / 57.29577951308232 - GP
+                IP = (2.48599187 + 0.00193609 * m_ET) / Rho
+                LP = (113.66242448 - 0.28867794 * m_ET) / Rho
+                GP = (92.59887831 - 0.41897216 * m_ET) / Rho
+                MP = (49.95424423 + 1222.49362201 * m_ET) / Rho - GP
 
             Case Else
                 m_VelX = 0.0
@@ -503,7 +503,7 @@ Public Class EquCoord
     Private Function CalcHP() As Double
         Dim ret As Double
 
-        ret = Math.Asin(6378.137 / m_DistToEarth / 1.4959787E+08)
+        ret = Math.Asin(R_Earth / m_DistToEarth / AU)
 
         Return ret
 
@@ -515,11 +515,11 @@ Public Class EquCoord
 
         Select Case m_Name
             Case AppConstants.Sun
-                m_RealRadius = 696000.0 ' km
-                angle = Math.Asin(m_RealRadius / m_DistToEarth / 1.4959787E+08)
+                m_RealRadius = R_Sun ' km
+                angle = Math.Asin(m_RealRadius / m_DistToEarth / AU)
             Case AppConstants.Moon
-                m_RealRadius = 1738.0 ' km
-                angle = Math.Asin(m_RealRadius / m_DistToEarth / 1.4959787E+08)
+                m_RealRadius = R_Moon ' km
+                angle = Math.Asin(m_RealRadius / m_DistToEarth / AU)
 
             Case Else
                 m_RealRadius = 0.0
@@ -540,7 +540,7 @@ Public Class EquCoord
         Dim Grad As Integer
         Dim Min As Double
 
-        val = m_Grt * 57.295779513082323
+        val = m_Grt * Rho
         Grad = CInt(Fix(val))
         Min = MathUtils.RoundApprox((val - Grad) * 60, 1, MidpointRounding.AwayFromZero)
         If Min = 60 Then
@@ -559,7 +559,7 @@ Public Class EquCoord
         Dim Sign As Integer
 
         ' The sign is kept apart so −0.5° prints as "00 30.0 S". Exactly zero counts as north.
-        val = Math.Abs(m_Decl * 57.295779513082323)
+        val = Math.Abs(m_Decl * Rho)
         If m_Decl >= 0.0 Then
             Sign = +1
         Else
@@ -587,7 +587,7 @@ Public Class EquCoord
         Dim Grad As Integer
         Dim Min As Double
 
-        val = m_Beta * 57.295779513082323
+        val = m_Beta * Rho
         Grad = CInt(Fix(val))
         Min = MathUtils.RoundApprox((val - Grad) * 60, 1, MidpointRounding.AwayFromZero)
         If Min = 60 Then
@@ -604,14 +604,14 @@ Public Class EquCoord
         Dim val As Double
 
         ' Shown in arcminutes with one decimal.
-        val = MathUtils.RoundApprox(m_HP * 57.295779513082323 * 60, 1, MidpointRounding.AwayFromZero)
+        val = MathUtils.RoundApprox(m_HP * Rho * 60, 1, MidpointRounding.AwayFromZero)
         HP2Str = $"{val:#0.0}" ' Anzeige als Bogenminuten
     End Function
 
     Private Function Radius2Str() As String
         Dim val As Double
 
-        val = MathUtils.RoundApprox(m_Radius * 57.295779513082323 * 60, 1, MidpointRounding.AwayFromZero)
+        val = MathUtils.RoundApprox(m_Radius * Rho * 60, 1, MidpointRounding.AwayFromZero)
         Radius2Str = $"{val:#0.0}´" ' Anzeige als Bogenminuten
     End Function
 

@@ -97,9 +97,9 @@ Public Class SaturnCoord
                                  -SaturnCart.Cartesian.Y * CEps + SaturnCart.Cartesian.Z * SEps,
                                  -SaturnCart.Cartesian.Y * SEps - SaturnCart.Cartesian.Z * CEps)
 
-        Dim CentSA1977 As Double = (40.589 - 0.036 * T) / 57.29577951308232
-        Dim CentSA2000 As Double = (83.537 - 0.004 * T) / 57.29577951308232
-        Dim TotalRot As Double = ((227.2037 + 30838057.5 * T) Mod 360) / 57.29577951308232
+        Dim CentSA1977 As Double = (40.589 - 0.036 * T) / Rho
+        Dim CentSA2000 As Double = (83.537 - 0.004 * T) / Rho
+        Dim TotalRot As Double = ((227.2037 + 30838057.5 * T) Mod 360) / Rho
 
         Dim SPhi As Double = Math.Sin(CentSA1977)
         Dim CPhi As Double = Math.Cos(CentSA1977)

@@ -114,7 +114,7 @@ Public Class IndexCorrForm
         'jetzt HS für Greenwich berechnen
         Dim horCoord As New HorCoord(currentLocation, AppConstants.Sun)
         ' rad -> arcmin
-        Dim rCalculated As Double = MathUtils.RoundApprox(horCoord.Radius * 3437.746770784939, 1, MidpointRounding.AwayFromZero)
+        Dim rCalculated As Double = MathUtils.RoundApprox(horCoord.Radius * Rad2Nm, 1, MidpointRounding.AwayFromZero)
         ' The computed radius came from radians via 10800 / π ≈ 3437.75 arc minutes per radian.
         lblErgebnisRCalc.Text = rCalculated.ToString("0.0´ ")
         'Fehler der Ablesung prüfen

@@ -44,13 +44,13 @@ Public Class Milkyway
         ' centuries from the start epoch. Dividing by 3600 gives degrees, and dividing by
         ' 57.2957... gives radians. Example: ET = 0.25 gives about 576.57 arcseconds, which is
         ' 0.16016 degrees or 0.0027953 radians.
-        Dim zeta As Double = (((2306.2181 + (1.39656 - 0.000139 * T) * T + (0.30188 - 0.000344 * T + 0.017998 * ET) * ET) * ET) / 3600 / 57.295779513082323)
+        Dim zeta As Double = (((2306.2181 + (1.39656 - 0.000139 * T) * T + (0.30188 - 0.000344 * T + 0.017998 * ET) * ET) * ET) / 3600 / Rho)
         ' z has the same first-order coefficient as zeta and only adds 0.7928 (plus small
         ' terms) to the second-order one, so it is built on top of zeta. Example: ET = 0.25
         ' adds about 0.0496 arcseconds, giving z of about 576.62 arcseconds.
-        Dim z As Double = zeta + ((0.7928 + 0.000411 * T + 0.000205 * ET) * ET * ET) / 3600 / 57.295779513082323
+        Dim z As Double = zeta + ((0.7928 + 0.000411 * T + 0.000205 * ET) * ET * ET) / 3600 / Rho
         ' Example: ET = 0.25 gives about 501.05 arcseconds, or 0.0024292 radians.
-        Dim theta As Double = ((2004.3109 - (0.8533 + 0.000217 * T) * T - (0.42665 + 0.000217 * T + 0.041833 * ET) * ET) * ET) / 3600 / 57.295779513082323
+        Dim theta As Double = ((2004.3109 - (0.8533 + 0.000217 * T) * T - (0.42665 + 0.000217 * T + 0.041833 * ET) * ET) * ET) / 3600 / Rho
 
 
         ' Iterates the shared Outline, never the segments of an instance.

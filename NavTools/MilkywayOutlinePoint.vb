@@ -5,9 +5,9 @@ Public Class MilkywayOutlinePoint
     Public Sub New(ByVal RA As Single, ByVal DECL As Single, StraightLine As Boolean)
         ' Input RA is in hours and is stored in radians: hours times 15 gives degrees. Example: 6
         ' h is 90°, which is π/2.
-        m_RA = RA * 15.0 / 57.29577951308232
+        m_RA = RA * 15.0 / Rho
         ' Declination input is in degrees and is stored in radians.
-        m_DECL = DECL / 57.29577951308232
+        m_DECL = DECL / Rho
         m_StraightLine = StraightLine
     End Sub
     Public ReadOnly Property RA As Double

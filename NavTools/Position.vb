@@ -156,7 +156,7 @@ Public Class Position
         Dim gg As Integer
         Dim signum As Integer
 
-        Breite = Abs(m_Lat * 57.29577951308232)
+        Breite = Abs(m_Lat * Rho)
         signum = If(m_Lat >= 0, 1, -1)
         gg = CInt(Fix(Breite))
         ' Minutes round to 0.1′. A value of 59.95′ rounds to 60.0 and carries, so 12.99999° prints
@@ -187,7 +187,7 @@ Public Class Position
             Not Double.TryParse(m_LatStr.Substring(4, 4), Float, CurrentCulture, M) Then
             m_Lat = 0
         Else
-            m_Lat = (B + M / 60) / 57.29577951308232
+            m_Lat = (B + M / 60) / Rho
             If m_LatStr.Substring(10, 1) = "S" Then m_Lat = -m_Lat
         End If
     End Sub
@@ -197,7 +197,7 @@ Public Class Position
         Dim gg As Integer
         Dim signum As Integer
 
-        Laenge = Abs(m_Lon * 57.29577951308232)
+        Laenge = Abs(m_Lon * Rho)
         signum = If(m_Lon >= 0, 1, -1)
         gg = CInt(Fix(Laenge))
         mm = MathUtils.RoundApprox((Laenge - gg) * 60, 1, MidpointRounding.AwayFromZero)
@@ -224,7 +224,7 @@ Public Class Position
             Not Double.TryParse(m_LonStr.Substring(5, 4), Float, CurrentCulture, M) Then
             m_Lon = 0
         Else
-            m_Lon = (L + M / 60) / 57.29577951308232
+            m_Lon = (L + M / 60) / Rho
             If m_LonStr.Substring(11, 1) = "W" Then m_Lon = -m_Lon
         End If
     End Sub
@@ -280,7 +280,7 @@ Public Module PositionExtension
                 Double.TryParse(LatString, m_NumberStylesFloat, InvariantCulture, Latitude) AndAlso
                 Not LonString = InvariantInfo.NaNSymbol AndAlso
                 Not LatString = InvariantInfo.NaNSymbol Then
-            Position = New Position(Latitude / 57.29577951308232, Longitude / 57.29577951308232)
+            Position = New Position(Latitude / Rho, Longitude / Rho)
             Return True
         Else
             Return False

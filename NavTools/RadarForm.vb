@@ -650,7 +650,7 @@ Public Class RadarForm
 
         ' Degrees to radians (57.2957… = 180/π), so 090.0° becomes 1.5708. Every later angle test
         ' (SPCPA against π, the 2π wrap) assumes radians.
-        m_OwnShipData.Course = mtxtKursA.Number.Value / 57.29577951308232
+        m_OwnShipData.Course = mtxtKursA.Number.Value / Rho
         m_OwnShipData.Speed = mtxtFahrtA.Number.Value
 
         ' Starts at zero and is raised to the latest used time in CheckInput.
@@ -683,7 +683,7 @@ Public Class RadarForm
                     ' RadarTarget how many slots are real.
                     m_NoObsTarget(rg) += 1
                     m_ObsTime(rg)(counter) = CType(grpZeiten.Controls(RadarFormFields.mtxtZ.ToString & (i + 1).ToString), ccTimeSpanBox).TimeSpan.Value
-                    m_Bearing(rg)(counter) = mtxtTargetP.Number.Value / 57.29577951308232
+                    m_Bearing(rg)(counter) = mtxtTargetP.Number.Value / Rho
                     m_Distance(rg)(counter) = mtxtTargetA.Number.Value
                     ' North-up entries are measured from north. Subtracting own course makes every
                     ' bearing passed to RadarTarget relative to the heading, as head-up entries

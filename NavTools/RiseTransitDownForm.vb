@@ -440,7 +440,7 @@ Public Class RiseTransitDownForm
     Private Shared Function Lon2ZU(ByVal Lon As Double) As String
         ' The longitude is taken as radians: × 180/π gives degrees, ÷ 15 gives hours. Example:
         ' 0.5236 rad ≈ 30° → "+2 h"; 0 → "±0 h"; a west longitude gives a "-" sign.
-        Return CInt(MathUtils.RoundApprox(Lon * 57.29577951308232 / 15, MidpointRounding.AwayFromZero)) _
+        Return CInt(MathUtils.RoundApprox(Lon * Rho / 15, MidpointRounding.AwayFromZero)) _
                     .ToString("+0 h;-0 h;±0 h")
     End Function
 

@@ -79,7 +79,7 @@ Public Class Spheroid
     '...major semi-axis times one arc minute in radians
     ReadOnly Property FactorAR() As Double
         Get
-            Return m_MajorSemiAxis * 0.0002908882086657216
+            Return m_MajorSemiAxis * Nm2Rad
         End Get
     End Property
 

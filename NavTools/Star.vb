@@ -164,18 +164,18 @@ Public Class Star
 
         m_Mag = Mag
 
-        ' Hours are converted to degrees (x15) and then to radians (/57.29577951308232, which is
+        ' Hours are converted to degrees (x15) and then to radians (/Rho, which is
         ' 180/π). For Sirius, 6h 45m 8.917s = 6.752477 h = 101.2872° = 1.767794 rad.
-        m_RA = (RAhour + (RAminute / 60) + (RAsecond / 3600)) * 15 / 57.29577951308232
+        m_RA = (RAhour + (RAminute / 60) + (RAsecond / 3600)) * 15 / Rho
         ' The catalogue figure is divided by 36000 and then converted to radians. Sirius -546
         ' gives -0.0151667°, which is -2.64708e-4 rad. DECLppm is scaled the same way.
-        m_RAppm = RAppm / 36000 / 57.29577951308232
+        m_RAppm = RAppm / 36000 / Rho
 
         ' The sign comes from the degree value alone and is applied to the summed magnitude. For
         ' Sirius, -16° 42' 58.02" = -16.716117° = -0.291751 rad. A zero degree part is handled by
         ' GetSign.
-        m_DECL = GetSign(DECLhour) * (Math.Abs(DECLhour) + DECLminute / 60 + DECLsecond / 3600) / 57.29577951308232
-        m_DECLppm = DECLppm / 36000 / 57.29577951308232
+        m_DECL = GetSign(DECLhour) * (Math.Abs(DECLhour) + DECLminute / 60 + DECLsecond / 3600) / Rho
+        m_DECLppm = DECLppm / 36000 / Rho
 
         m_CatNo = CatNo
         m_DrawInstruction = DrawInstruction
@@ -290,7 +290,7 @@ Public Class Star
     Public Function DeclToStr() As String
 
 
-        Dim DMS As Double = Math.Abs(m_DECL * 57.29577951308232)
+        Dim DMS As Double = Math.Abs(m_DECL * Rho)
         Dim DECLs As String
         Dim sign As Integer
         Dim m As Double
@@ -340,9 +340,9 @@ Public Class Star
     Public Function RaToBetaToStr() As String
 
 
-        ' 6.283185307179586 is 2π. For an RA between 0 and 2π, the result lies between 0° and
+        ' TwoPi is 2π. For an RA between 0 and 2π, the result lies between 0° and
         ' 360°.
-        Dim DMS As Double = (6.283185307179586 - m_RA) * 57.29577951308232
+        Dim DMS As Double = (TwoPi - m_RA) * Rho
         Dim m As Double
         Dim d As Integer
 
@@ -369,7 +369,7 @@ Public Class Star
     ''' </summary>
     Public Function RaToBeta() As Double
 
-        Return 6.283185307179586 - m_RA
+        Return TwoPi - m_RA
 
     End Function
 

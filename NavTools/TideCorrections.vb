@@ -184,13 +184,13 @@ Public Class TideCorrections
     Dim LonAscNodeMoonDeg = 259.1560564 - 19.328185764 * LeapYear - 5.29539336E-02 * D -
                             2.2064139E-03 * UT
     Result.LonAscNodeMoon_D = NormTo360(LonAscNodeMoonDeg)
-    ' 57.29577951308232 is 180/pi and converts between degrees and radians throughout.
-    Result.LonAscNodeMoon_R = Result.LonAscNodeMoon_D / 57.29577951308232
+    ' Rho is 180/pi and converts between degrees and radians throughout.
+    Result.LonAscNodeMoon_R = Result.LonAscNodeMoon_D / Rho
 
     Dim LonLunarPerigeeDeg = 334.3837214 + 40.66246584 * LeapYear + 1.11404016E-01 * D +
                              4.641834E-03 * UT
     Result.LonLunarPerigee_D = NormTo360(LonLunarPerigeeDeg)
-    Result.LonLunarPerigee_R = Result.LonLunarPerigee_D / 57.29577951308232
+    Result.LonLunarPerigee_R = Result.LonLunarPerigee_D / Rho
 
     Dim MeanLonSunDeg = 280.1895014 - 0.238724988 * LeapYear + 0.9856473288 * D +
                         4.10686387E-02 * UT
@@ -207,24 +207,24 @@ Public Class TideCorrections
     ' The Acos argument stays within 0.9137 ± 0.0357, so the inclination lies between about 18.3°
     ' and 28.6° and Sin(I) is never zero in the divisions below.
     Result.ObliquityMoon_R = Acos(9.136949E-01 - 3.56926E-02 * Cos(Result.LonAscNodeMoon_R))
-    Result.ObliquityMoon_D = NormTo360(Result.ObliquityMoon_R * 57.29577951308232)
+    Result.ObliquityMoon_D = NormTo360(Result.ObliquityMoon_R * Rho)
 
     Result.Ny_R = Asin(8.97056E-02 * Sin(Result.LonAscNodeMoon_R) / Sin(Result.ObliquityMoon_R))
-    Result.Ny_D = Result.Ny_R * 57.29577951308232
+    Result.Ny_D = Result.Ny_R * Rho
 
     Dim XiRad = Result.LonAscNodeMoon_R - 2 * Atan(6.4412E-01 * Tan(Result.LonAscNodeMoon_R / 2)) - Result.Ny_R
-    Result.Xi_D = XiRad * 57.29577951308232
+    Result.Xi_D = XiRad * Rho
 
     ' Uses Xi_D, so it must follow the Xi calculation.
     Dim MeanLonLunarPerigeeDeg = NormTo360(Result.LonLunarPerigee_D - Result.Xi_D)
-    Result.MeanLonLunarPerigee_R = MeanLonLunarPerigeeDeg / 57.29577951308232
+    Result.MeanLonLunarPerigee_R = MeanLonLunarPerigeeDeg / Rho
 
     Dim NyS = Atan(Sin(Result.Ny_R) / (Cos(Result.Ny_R) + 0.334766 / Sin(2.0 * Result.ObliquityMoon_R)))
-    Result.NyS_D = NyS * 57.29577951308232
+    Result.NyS_D = NyS * Rho
 
     ' Halved after Atan; users of 2Ny'' double it.
     Dim NySS = Atan(Sin(2.0 * Result.Ny_R) / (Cos(2.0 * Result.Ny_R) + 7.26184E-02 / (Sin(Result.ObliquityMoon_R) ^ 2))) / 2.0
-    Result.NySS_D = NySS * 57.29577951308232
+    Result.NySS_D = NySS * Rho
 
     Return Result
 
@@ -298,12 +298,12 @@ Public Class TideCorrections
     Dim TemQ As Double = (7.0 * Cos(OE.ObliquityMoon_R) + 1.0) * Cos(OE.MeanLonLunarPerigee_R)
 
     ' Atan2 keeps the quadrant of TemP and TemQ, which Atan of their ratio would lose.
-    Dim PIR As Double = NormTo360(Atan2(TemP, TemQ) * 57.29577951308232)
+    Dim PIR As Double = NormTo360(Atan2(TemP, TemQ) * Rho)
 
     ' Plain Atan limits Q2R to ±90° before it is normalised.
     Dim Q2R As Double = Atan(Sin(2.0 * OE.MeanLonLunarPerigee_R) / (1.0 / 6.0 *
       Tan(0.5 * OE.ObliquityMoon_R) ^ -2.0 - Cos(2.0 * OE.MeanLonLunarPerigee_R)))
-    Q2R = NormTo360(Q2R * 57.29577951308232)
+    Q2R = NormTo360(Q2R * Rho)
 
     ' set the equilibrium args. (as per the admiralty tide handbook appendix D)
     EquiArg(1) = 2 * (TSDeg - OE.MeanLonMoon_D + OE.MeanLonSun_D) + 2 * (OE.Xi_D - OE.Ny_D)

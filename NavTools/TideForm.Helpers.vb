@@ -195,8 +195,8 @@ Partial Public Class TideForm
     Private Sub FillPositionPanel()
 
         ' Dividing by 180/π converts degrees to radians.
-        m_Position.Lat = m_TideStation.Lat / 57.29577951308232
-        m_Position.Lon = m_TideStation.Lon / 57.29577951308232
+        m_Position.Lat = m_TideStation.Lat / Rho
+        m_Position.Lon = m_TideStation.Lon / Rho
         lblPosition_3.Text = m_Position.LatStr + " | " + m_Position.LonStr
     End Sub
 

@@ -40,7 +40,7 @@ Public Class TideStation
       For ConstituentCntr = 1 To 37
         ' Compose cosine terms adding height increments to obtain total due to harmonic constituents
         HeightOfTide += .NodeFactors(ConstituentCntr) * Amplitudes(ConstituentCntr) *
-          Cos((.EquilibriumArgs(ConstituentCntr) - PhaseLags(ConstituentCntr)) / 57.29577951308232)
+          Cos((.EquilibriumArgs(ConstituentCntr) - PhaseLags(ConstituentCntr)) / Rho)
       Next ConstituentCntr
 
       Return HeightOfTide
@@ -96,7 +96,7 @@ Public Class TideStation
         For TideCntr = 1 To 37
           ' Compose cosine terms adding height increments to obtain total due to harmonic constituents
           HeightOfTide += .NodeFactors(TideCntr) * Me.Amplitudes(TideCntr) * Cos((DeltaT * .ConstituentSpeed(TideCntr) +
-            .EquilibriumArgs(TideCntr) - PhaseLags(TideCntr)) / 57.29577951308232)
+            .EquilibriumArgs(TideCntr) - PhaseLags(TideCntr)) / Rho)
         Next TideCntr
 
         'Add height observation to output
@@ -245,8 +245,8 @@ Public Class TideStation
       For TideCntr = 1 To 37
         ' Each term is proportional to the negative of d/dt of f·A·cos(ωΔt + V − g).
         TideFuncDerivative += .NodeFactors(TideCntr) * Me.Amplitudes(TideCntr) *
-          .ConstituentSpeed(TideCntr) * 57.29577951308232 * Sin((DeltaHours * .ConstituentSpeed(TideCntr) +
-          .EquilibriumArgs(TideCntr) - PhaseLags(TideCntr)) / 57.29577951308232)
+          .ConstituentSpeed(TideCntr) * Rho * Sin((DeltaHours * .ConstituentSpeed(TideCntr) +
+          .EquilibriumArgs(TideCntr) - PhaseLags(TideCntr)) / Rho)
       Next
     End With
 

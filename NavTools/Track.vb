@@ -327,12 +327,12 @@ Public Class Track
                     dLonRad -= 2 * PI
                 End If
 
-                Return Abs(dLonRad) * Cos(m_PosStart.Lat) * 3437.746770784939
+                Return Abs(dLonRad) * Cos(m_PosStart.Lat) * Rad2Nm
             End If
 
             ' Distance equals the latitude difference over cos(course). For example, 1° of
             ' latitude at course 60° gives 60 / 0.5 = 120 NM.
-            Return Abs(dLatRad / cosCog) * 3437.746770784939
+            Return Abs(dLatRad / cosCog) * Rad2Nm
         End If
 
         If cosCog = 0 OrElse dLatRad = 0 Then
@@ -347,7 +347,7 @@ Public Class Track
 
             ' On the ellipsoid the parallel's radius is scaled by TransverseWarping.
             Return Abs(dLonRad) * Cos(m_PosStart.Lat) *
-                   My.GlobalVariables.ReferenceSpheroid.TransverseWarping(m_PosStart.Lat) * 3437.746770784939
+                   My.GlobalVariables.ReferenceSpheroid.TransverseWarping(m_PosStart.Lat) * Rad2Nm
         End If
 
         ' On the ellipsoid the latitude difference is measured as meridian arc, not as plain
@@ -355,7 +355,7 @@ Public Class Track
         Dim dLatmt As Double = My.GlobalVariables.ReferenceSpheroid.MeridianArc(m_PosDest.Lat) -
                                My.GlobalVariables.ReferenceSpheroid.MeridianArc(m_PosStart.Lat)
 
-        Return Abs(dLatmt / cosCog) * 3437.746770784939
+        Return Abs(dLatmt / cosCog) * Rad2Nm
     End Function
 
     ''' <summary>
@@ -367,7 +367,7 @@ Public Class Track
             ' Distance times radians per arc minute (PI / 10800) times cos(course) gives the
             ' change in latitude. Mod binds after the products, so only that result is wrapped
             ' into (-2 PI, 2 PI).
-            Dim dLatRad As Double = 0.0002908882086657216 * m_DOG * Cos(m_COG) Mod (2 * PI)
+            Dim dLatRad As Double = Nm2Rad * m_DOG * Cos(m_COG) Mod (2 * PI)
             Dim latDst As Double = m_PosStart.Lat + dLatRad
             ' A track that runs past a pole comes back down the other side, so 100° N folds to
             ' 80° N. The longitude must then jump by 180°, which m_ChangeLon flags.
@@ -388,7 +388,7 @@ Public Class Track
             ' is zero or undefined. The longitude then comes from departure divided by
             ' cos(latitude).
             If Abs(dy) < EPS_DV OrElse m_COG = PI / 2 OrElse m_COG = 3 * PI / 2 Then
-                dLonRad = 0.0002908882086657216 * m_DOG * Sin(m_COG) / Cos(m_PosStart.Lat)
+                dLonRad = Nm2Rad * m_DOG * Sin(m_COG) / Cos(m_PosStart.Lat)
             Else
                 dLonRad = dy * Tan(m_COG)
             End If
@@ -410,7 +410,7 @@ Public Class Track
             ' On the ellipsoid the distance is added as meridian arc and then turned back into
             ' a latitude.
             Dim latmTar As Double = My.GlobalVariables.ReferenceSpheroid.MeridianArc(m_PosStart.Lat) +
-                                    m_DOG * 0.0002908882086657216 * Cos(m_COG)
+                                    m_DOG * Nm2Rad * Cos(m_COG)
             Dim latTar As Double = My.GlobalVariables.ReferenceSpheroid.MeridianArc2Latitude(latmTar) Mod (2 * PI)
 
             m_ChangeLon = False
@@ -430,7 +430,7 @@ Public Class Track
             ' longitude change is then departure over the parallel's radius, signed east or
             ' west by sin(course).
             If Abs(latTar - latSrc) < EPS_DPHI OrElse m_COG = PI / 2 OrElse m_COG = 3 * PI / 2 Then
-                dLonRad = m_DOG * 0.0002908882086657216 /
+                dLonRad = m_DOG * Nm2Rad /
                           (My.GlobalVariables.ReferenceSpheroid.TransverseWarping(latTar) * Cos(latTar)) *
                           Sign(Sin(m_COG))
             Else
@@ -475,7 +475,7 @@ Public Class Track
     Private Function COG2Str() As String
         ' 359.96° rounds up to 360.0, which is shown as 000.0 so the course stays within
         ' 000.0..359.9.
-        Dim Course As Double = RoundApprox(m_COG * 57.29577951308232, 1, MidpointRounding.AwayFromZero)
+        Dim Course As Double = RoundApprox(m_COG * Rho, 1, MidpointRounding.AwayFromZero)
         If Course = 360 Then
             Course = 0
         End If

@@ -171,7 +171,7 @@ Public Class TransitForm
             ' Bow is an angle, and 3437.7467… is arc minutes per radian, so this turns the
             ' altitude difference into nautical miles (0.001 rad ≈ 3.44 nm); stepping that far
             ' along the sun's azimuth from the entered position gives the noon latitude.
-            MaBr = New Track(New Position(mtxtBreite.Lat.Value, mtxtLaenge.Lon.Value), SunPos.Az, Bow * 3437.746770784939, "").PosDest.LatStr
+            MaBr = New Track(New Position(mtxtBreite.Lat.Value, mtxtLaenge.Lon.Value), SunPos.Az, Bow * Rad2Nm, "").PosDest.LatStr
         End If
 
         With rtxtErgebnis

@@ -76,9 +76,9 @@ Partial Public Class TrilaterationForm
         ' The distance becomes an angle in radians: one nautical mile is one arc minute, so /60
         ' gives degrees and /57.2957… gives radians. For example, 6 NM gives 0.1° and about
         ' 0.001745 rad, and the 20 NM maximum gives about 0.00582 rad.
-        Dim dDist_1 As Double = CDbl(mtxtDist1.Number) / 60 / 57.29577951308232
-        Dim dDist_2 As Double = CDbl(mtxtDist2.Number) / 60 / 57.29577951308232
-        Dim dDist_3 As Double = CDbl(mtxtDist3.Number) / 60 / 57.29577951308232
+        Dim dDist_1 As Double = CDbl(mtxtDist1.Number) / 60 / Rho
+        Dim dDist_2 As Double = CDbl(mtxtDist2.Number) / 60 / Rho
+        Dim dDist_3 As Double = CDbl(mtxtDist3.Number) / 60 / Rho
 
         Dim v1 As New Vector3D(m_Pos_1)
         Dim v2 As New Vector3D(m_Pos_2)

@@ -413,8 +413,8 @@ Public Class WebViewForm
                 Case "RightClick"
                     AppClipboard.Position(True) = New PositionMemory With {
                         .Name = String.Empty,
-                        .Lat = JSMsg.Lat / 57.29577951308232,
-                        .Lon = JSMsg.Lon / 57.29577951308232
+                        .Lat = JSMsg.Lat / Rho,
+                        .Lon = JSMsg.Lon / Rho
                     }
                 Case "Route"
                     TransferRoute(JSMsg.Data)
@@ -539,9 +539,9 @@ Public Class WebViewForm
         ' m_MaxLat.
         If m_WebView.CoreWebView2 Is Nothing OrElse MarkerPosition Is Nothing OrElse Math.Abs(MarkerPosition.Position.Lat) > m_MaxLat Then Exit Sub
 
-        ' Positions are kept in radians and the page expects degrees. 57.29577951308232 is 180/π,
+        ' Positions are kept in radians and the page expects degrees. Rho is 180/π,
         ' so 0.5 rad becomes about 28.648°. All drawing methods apply the same factor.
-        Dim LatLon As String = (MarkerPosition.Position.Lat * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & "," & (MarkerPosition.Position.Lon * 57.29577951308232).ToString(CultureInfo.InvariantCulture)
+        Dim LatLon As String = (MarkerPosition.Position.Lat * Rho).ToString(CultureInfo.InvariantCulture) & "," & (MarkerPosition.Position.Lon * Rho).ToString(CultureInfo.InvariantCulture)
         Dim Script As String
         If isBlue Then
             ' Names go into a double-quoted JavaScript string, so double quotes become
@@ -599,8 +599,8 @@ Public Class WebViewForm
             Fill = """" & String.Format("#{0:X2}{1:X2}{2:X2}", FillColor.R, FillColor.G, FillColor.B) & """"
         End If
 
-        Dim PointData As String = (CenterLat * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & ", " &
-                                  (CenterLon * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & ", """ &
+        Dim PointData As String = (CenterLat * Rho).ToString(CultureInfo.InvariantCulture) & ", " &
+                                  (CenterLon * Rho).ToString(CultureInfo.InvariantCulture) & ", """ &
                                   Name.Replace(m_Quote, "'"c) & ""","
 
         ' IsAstroFix wins over IsDRPosition. Only the plain point takes an Index.
@@ -631,10 +631,10 @@ Public Class WebViewForm
         ' A line that is both dotted and dashed is not drawn.
         If m_WebView.CoreWebView2 Is Nothing OrElse (IsDotted And IsDashed) Then Exit Sub
 
-        Dim LineData As String = (StartLat * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & "," &
-                                 (StartLon * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & "," &
-                                 (EndLat * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & "," &
-                                 (EndLon * 57.29577951308232).ToString(CultureInfo.InvariantCulture)
+        Dim LineData As String = (StartLat * Rho).ToString(CultureInfo.InvariantCulture) & "," &
+                                 (StartLon * Rho).ToString(CultureInfo.InvariantCulture) & "," &
+                                 (EndLat * Rho).ToString(CultureInfo.InvariantCulture) & "," &
+                                 (EndLon * Rho).ToString(CultureInfo.InvariantCulture)
         ' Booleans are sent as lowercase JavaScript literals.
         Await m_WebView.ExecuteScriptAsync("addLineAt(" & LineData & ",""" & LineName.Replace(m_Quote, "'"c) & """," & IsDotted.ToString().ToLower() & "," & IsDashed.ToString().ToLower() & "," & Index.ToString(CultureInfo.InvariantCulture) & ");")
     End Sub
@@ -643,8 +643,8 @@ Public Class WebViewForm
         If m_WebView.CoreWebView2 Is Nothing Then Exit Sub
 
         ' Radius is in nautical miles and goes to the page in metres: 2 nm gives 3704.
-        Dim CircleData As String = (Position.Lat * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & "," &
-                                   (Position.Lon * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & "," &
+        Dim CircleData As String = (Position.Lat * Rho).ToString(CultureInfo.InvariantCulture) & "," &
+                                   (Position.Lon * Rho).ToString(CultureInfo.InvariantCulture) & "," &
                                    (Radius * 1852.0).ToString(CultureInfo.InvariantCulture)
         Await m_WebView.ExecuteScriptAsync("addCircleAt(" & CircleData & ");")
     End Sub
@@ -654,9 +654,9 @@ Public Class WebViewForm
 
         ' The zenith angle gives the circle's radius and is converted to degrees like the ground
         ' point. The label reads "object | date and time".
-        Dim CircleData As String = (PositionLine.GroundPoint.Lat * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & "," &
-                                   (PositionLine.GroundPoint.Lon * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & "," &
-                                   (PositionLine.ZenithAngle * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & ",""" &
+        Dim CircleData As String = (PositionLine.GroundPoint.Lat * Rho).ToString(CultureInfo.InvariantCulture) & "," &
+                                   (PositionLine.GroundPoint.Lon * Rho).ToString(CultureInfo.InvariantCulture) & "," &
+                                   (PositionLine.ZenithAngle * Rho).ToString(CultureInfo.InvariantCulture) & ",""" &
                                    PositionLine.CelObject & " | " & PositionLine.DateAndTime & ""","
         Dim LineColor As String = """" & String.Format("#{0:X2}{1:X2}{2:X2}", PositionLine.Color.R, PositionLine.Color.G, PositionLine.Color.B) & """"
         Await m_WebView.ExecuteScriptAsync("addMercatorCircleAt(" & CircleData & LineColor & ",true);")
@@ -673,7 +673,7 @@ Public Class WebViewForm
     Public Async Sub CenterMap(Center As Position)
         If m_WebView.CoreWebView2 Is Nothing OrElse Center Is Nothing Then Exit Sub
 
-        Dim LatLon As String = (Center.Lat * 57.29577951308232).ToString(CultureInfo.InvariantCulture) & "," & (Center.Lon * 57.29577951308232).ToString(CultureInfo.InvariantCulture)
+        Dim LatLon As String = (Center.Lat * Rho).ToString(CultureInfo.InvariantCulture) & "," & (Center.Lon * Rho).ToString(CultureInfo.InvariantCulture)
         Await m_WebView.ExecuteScriptAsync("setCenterAt(" & LatLon & ");")
     End Sub
 
@@ -746,10 +746,10 @@ Public Class WebViewForm
 
         ' Arguments are radians and may come in either corner order; minima and maxima are taken
         ' per axis before the conversion to degrees.
-        Dim MinLat As Double = Math.Min(LatLowerLeft, LatUpperRight) * 57.29577951308232
-        Dim MinLon As Double = Math.Min(LonLowerLeft, LonUpperRight) * 57.29577951308232
-        Dim MaxLat As Double = Math.Max(LatLowerLeft, LatUpperRight) * 57.29577951308232
-        Dim MaxLon As Double = Math.Max(LonLowerLeft, LonUpperRight) * 57.29577951308232
+        Dim MinLat As Double = Math.Min(LatLowerLeft, LatUpperRight) * Rho
+        Dim MinLon As Double = Math.Min(LonLowerLeft, LonUpperRight) * Rho
+        Dim MaxLat As Double = Math.Max(LatLowerLeft, LatUpperRight) * Rho
+        Dim MaxLon As Double = Math.Max(LonLowerLeft, LonUpperRight) * Rho
 
         ' With CheckAntimeridian, corners more than π apart in longitude are read as an extent
         ' across the antimeridian. Corners at 170° and -170° become MinLon 170 and MaxLon 190, so

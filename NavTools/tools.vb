@@ -22,7 +22,7 @@ Public Class Manoeuver
 
     <DebuggerStepThrough()> _
     Public Overrides Function ToString() As String
-        Return $"{ComplianceWithColreg} - {MathUtils.RoundApprox(ChangeOfCourse * 57.29577951308232, 1, MidpointRounding.AwayFromZero).ToString("+000.0°;-000.0°;±000.0°")} - {MathUtils.RoundApprox(ChangeOfSpeed, 1, MidpointRounding.AwayFromZero).ToString("+00.0 ;-00.0 ;±00.0 ")}{My.Resources.kn}"
+        Return $"{ComplianceWithColreg} - {MathUtils.RoundApprox(ChangeOfCourse * Rho, 1, MidpointRounding.AwayFromZero).ToString("+000.0°;-000.0°;±000.0°")} - {MathUtils.RoundApprox(ChangeOfSpeed, 1, MidpointRounding.AwayFromZero).ToString("+00.0 ;-00.0 ;±00.0 ")}{My.Resources.kn}"
     End Function
 
     Public Class Comparer

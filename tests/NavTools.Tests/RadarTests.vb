@@ -11,7 +11,7 @@ Public Class RadarTests
     Private Shared Function StationaryTarget() As RadarTarget
         Dim Own As New OwnShipData With {.Course = 0, .Speed = 10, .RadarMode = RadarTarget.Mode.HeadUp, .PlotTime = TimeSpan.FromMinutes(12)}
         Dim Times = {TimeSpan.Zero, TimeSpan.FromMinutes(6), TimeSpan.FromMinutes(12)}
-        Return New RadarTarget(Own, 3, Times, {14.0 / 57.29577951308232, 15.9 / 57.29577951308232, 18.4 / 57.29577951308232}, {8.2, 7.3, 6.3})
+        Return New RadarTarget(Own, 3, Times, {14.0 / AppConstants.Rho, 15.9 / AppConstants.Rho, 18.4 / AppConstants.Rho}, {8.2, 7.3, 6.3})
     End Function
 
     <Fact>
@@ -23,7 +23,7 @@ Public Class RadarTests
         Assert.InRange(Target.CPA, 1.95, 2.05)
         Assert.InRange(Target.TCPA.TotalMinutes, 35.5, 36.5)
         Assert.Equal("00:48", Target.TCAStr)
-        Assert.InRange(Target.SPCPA * 57.29577951308232, 89.5, 90.5)
+        Assert.InRange(Target.SPCPA * AppConstants.Rho, 89.5, 90.5)
     End Sub
 
     <Fact>
