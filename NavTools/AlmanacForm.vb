@@ -1832,7 +1832,6 @@ Public Class AlmanacForm
 	''' the two blocks together fill the page width.
 	''' </summary>
 	Private Sub DrawTableOfIncrements(Graphics As Graphics, PrintArea As RectangleF, Minute As Integer)
-		Dim RectCell As RectangleF
 		Dim sf As New StringFormat With {
 							.FormatFlags = StringFormatFlags.NoWrap,
 							.Alignment = StringAlignment.Near,

@@ -331,7 +331,7 @@ Public Class CurrentForm
         Next
         ' This averages vectors, not angles. Example: 2 kn at 350° and 2 kn at 010° average to
         ' 1.97 kn at 000.0°, not 180°.
-        m_VectorSum /= CDbl(m_NoObs)
+        m_VectorSum /= m_NoObs
         ' Correction of rounding errors
         If Math.Abs(m_VectorSum.Length) < 0.01 Then
             m_VectorSum.X = 0

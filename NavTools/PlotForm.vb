@@ -21,7 +21,7 @@ Public Class PlotForm
         m_OldHeight = Me.ClientRectangle.Height
         ' SetInitialFormSize makes the client area square, so this ratio is 1.0 in practice; every
         ' later resize and full-screen size is derived from it.
-        m_PlotRatio = CDbl(m_OldWidth) / CDbl(m_OldHeight)
+        m_PlotRatio = m_OldWidth / m_OldHeight
 
         Dim FormLocation As Point = New Point
         ' The plot is placed 12 px to the right of the master; if that would pass the working-area

@@ -24,7 +24,7 @@ Partial Public Class TideForm
       ' HW and LW
       Dim Height1 As Double = m_HeightsOfTide.Max
       Dim Height2 As Double = m_HeightsOfTide.Min
-      Dim PointsPerX As Double = CDbl(PanelTides.Width) / CDbl(m_HeightsOfTide.Length)
+      Dim PointsPerX As Double = PanelTides.Width / m_HeightsOfTide.Length
       Dim PointsPerY As Double = PanelTides.Height * 0.8F
       Dim RefY As Double
       Dim PointsPerUnit As Double

@@ -205,7 +205,7 @@ Public Class Vector2D
 
     Public Function Dot(Vector As Vector2D) As Double
         'Dot Product a.b=|a||b|cos(angle)
-        Return CDbl(m_X * Vector.X + m_Y * Vector.Y)
+        Return m_X * Vector.X + m_Y * Vector.Y
     End Function
 
     Public Function Divide(Scalar As Double) As Vector2D

@@ -124,11 +124,9 @@ Public Class Vector3D
     Public Shared Operator /(Vector As Vector3D, Scalar As Double) As Vector3D
         'Divide a vector by a scalar v2=v1/s
         If Scalar = 0.0 Then
-            Dim Result = New Vector3D(0.0, 0.0, 0.0)
-            Return Result
+            Return New Vector3D(0.0, 0.0, 0.0)
         Else
-            Dim Result = New Vector3D(Vector.X / Scalar, Vector.Y / Scalar, Vector.Z / Scalar)
-            Return Result
+            Return New Vector3D(Vector.X / Scalar, Vector.Y / Scalar, Vector.Z / Scalar)
         End If
     End Operator
     ''' <summary>

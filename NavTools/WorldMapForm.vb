@@ -55,7 +55,7 @@ Public Class WorldMapForm
         m_OldHeight = ClientRectangle.Height
         'save the ratio for latter resizing the form
         Using worldMap = My.Resources.Weltkarte
-            m_WorldMapRatio = CDbl(worldMap.Width) / CDbl(worldMap.Height)
+            m_WorldMapRatio = worldMap.Width / worldMap.Height
         End Using
 
         'locate the form

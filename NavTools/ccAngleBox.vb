@@ -459,7 +459,7 @@ Public Class ccAngleBox
             Return False
         End If
 
-        Dim NewAngle As Double = NewDegrees + CDbl(NewMinutes) / 60
+        Dim NewAngle As Double = NewDegrees + NewMinutes / 60
         If NewAngle < m_MinValue OrElse NewAngle > m_MaxValue Then
             'Versuch einstellige Grade rechts zu schieben
             Dim ShiftPos As Integer = m_NumDegDigits - KeyText.Substring(0, m_NumDegDigits).TrimEnd(m_PromptChar).Length
@@ -719,7 +719,7 @@ Public Class ccAngleBox
                 Not Double.TryParse(TextToConvert.Substring(m_SeparatorIndex_Double - m_MaskStartIndex + 2, 4).Replace(m_PromptChar, "0"), System.Globalization.NumberStyles.Float, CultureManager.ThreadCulture, Minutes) Then
                 Return Nothing
             End If
-            Return Degrees + CDbl(Minutes) / 60
+            Return Degrees + Minutes / 60
         End If
     End Function
     Private Function Deg2AngleStr(Degree As Double?) As String
