@@ -140,7 +140,7 @@ Public Class PlanetStarEvent
                         End Select
                         ' The angular miss is converted to hours: 0.1 rad moves the estimate by
                         ' 0.38 h.
-                        DEltaTArray = (Diff - 2 * PI * Floor((Diff + PI) / (2 * PI))) * m_SidFactor
+                        DEltaTArray = (2 * PI * MathUtils.Frac((Diff + PI) / (2 * PI)) - PI) * m_SidFactor
 
                         KorrektHArray -= DEltaTArray
                         SArray += 1

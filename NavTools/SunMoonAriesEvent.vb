@@ -318,8 +318,7 @@ Public Class SunMoonAriesEvent
 			Do While (Math.Abs(DiffTime2InterNew) > 0.008) AndAlso (IterCount <= 10)
 				Dim RA_AriesTransit = RA_Aries + m_TransitZZ / 24 * (RA_AriesTomorrow - RA_Aries)
 				Dim Decl_AriesTransit = Decl_Aries + m_TransitZZ / 24 * (Decl_AriesTomorrow - Decl_Aries)
-				Dim Diff As Double = GMST_1 + m_TransitZZ / m_SidFactor - RA_AriesTransit
-				DiffTime2InterNew = (Diff - TwoPi * Math.Floor((Diff + Math.PI) / TwoPi)) * m_SidFactor
+				DiffTime2InterNew = (TwoPi * MathUtils.Frac((GMST_1 + m_TransitZZ / m_SidFactor - RA_AriesTransit + Math.PI) / TwoPi) - Math.PI) * m_SidFactor
 				m_TransitZZ -= DiffTime2InterNew
 				IterCount += 1
 			Loop
