@@ -491,7 +491,6 @@ Public Class ccTrackBar
             m_ThumbRect.Size = New Size(m_ThumbSize, m_ThumbSize * 2)
             m_ThumbRect.Location = Point.Round(New PointF(m_ChannelMargin + dThumbPosition, m_ChannelMargin + m_MarginIcons))
 
-            m_ChannelLength = ClientRectangle.Width - (m_ChannelMargin * 2)
             ' Centres the channel inside the thumb height: a 24 px thumb and a 4 px channel give
             ' an offset of 10.
             m_ChannelRect = New Rectangle(CInt(m_ChannelMargin), m_ChannelMargin + m_MarginIcons + ((m_ThumbRect.Height - m_ChannelHeight) \ 2), m_ChannelLength, m_ChannelHeight)
@@ -501,7 +500,6 @@ Public Class ccTrackBar
             ' the maximum at the top.
             m_ThumbRect.Location = Point.Round(New PointF(m_ChannelMargin + m_MarginIcons, m_ChannelMargin + m_ChannelLength - m_ThumbRect.Height - dThumbPosition))
 
-            m_ChannelLength = ClientRectangle.Height - (m_ChannelMargin * 2)
             m_ChannelRect = New Rectangle(m_ChannelMargin + m_MarginIcons + ((m_ThumbRect.Width - m_ChannelHeight) \ 2), CInt(m_ChannelMargin), m_ChannelHeight, m_ChannelLength)
         End If
     End Sub
