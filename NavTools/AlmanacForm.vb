@@ -181,7 +181,7 @@ Public Class AlmanacForm
 		' Printing needs an A4 paper size on the chosen printer, and the first match is used.
 		' Without one an error box appears and nothing is printed.
 		If oA4.Any Then
-			m_PrintDocument.PrinterSettings.DefaultPageSettings.PaperSize = oA4(0)
+			m_PrintDocument.DefaultPageSettings.PaperSize = oA4(0)
 		Else
 			Dim InfoBox As New InfoForm(AppMainForm, Nothing, "NavTools", My.Resources.A4Missing, True, InfoForm.IconType.ErrorIcon)
 			InfoBox.Show()
