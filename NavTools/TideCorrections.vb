@@ -132,15 +132,15 @@ Public Class TideCorrections
   Private ReadOnly m_OrbitElementsOfDate As OrbitElements
 
   ''' <summary>
-  ''' Order matters: node factors and equilibrium arguments both read m_OrbitElementsOfDate, and the
-  ''' form number reads NodeFactors.
+  ''' Order matters: node factors and equilibrium arguments both read m_OrbitElementsOfDate. The
+  ''' form number needs a station's Amplitudes; without them it stays 0.
   ''' </summary>
-  Public Sub New(CalcDate As Date)
+  Public Sub New(CalcDate As Date, Optional Amplitudes As Single() = Nothing)
     m_OrbitElementsOfDate = CalcOrbitElements(CalcDate)
     NodeFactors = CalcNodeFactors()
     EquilibriumArgs = CalcEquiArgs(CalcDate)
     ' Indices 4, 6, 1 and 2 are K1, O1, M2 and S2 in the ConstituentID order.
-    m_FormNumber = (NodeFactors(4) + NodeFactors(6)) / (NodeFactors(1) + NodeFactors(2))
+    If Amplitudes IsNot Nothing Then m_FormNumber = (Amplitudes(4) + Amplitudes(6)) / (Amplitudes(1) + Amplitudes(2))
   End Sub
 
 

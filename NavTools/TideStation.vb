@@ -140,8 +140,8 @@ Public Class TideStation
     Dim MidMonthDate As New Date(StartDate.Year, StartDate.Month, 16, 0, 0, 0)
     Dim SearchStepSizeMin As Integer
 
-    ' Create a set of tidal corrections
-    Dim TideCorrections As New TideCorrections(MidMonthDate)
+    ' Create a set of tidal corrections, with the form number of this station's amplitudes
+    Dim TideCorrections As New TideCorrections(MidMonthDate, Amplitudes)
 
     'Set search time resolution (in minutes) to the nature of the tide
     'Take the form number of the constituents to determine the nature of tide at a particular point, using this information to

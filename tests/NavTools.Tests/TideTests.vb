@@ -75,6 +75,8 @@ Public Class TideTests
     Public Sub HarConsStationGivesAlternatingHighAndLowWaters()
         Dim Station = HarCons()("AEU_Sample Harbour A")
         Dim Tides = Station.HighAndLowWaters(#6/15/2025#, 1, 0)
+        ' Its form number (K1 + O1) / (M2 + S2) = 0.13 / 2.90 makes it semidiurnal.
+        Assert.Equal(TideCorrections.NatureType.Semidiurnal, New TideCorrections(#6/16/2025#, Station.Amplitudes).NatureOfTide)
 
         Assert.InRange(Tides.Count, 3, 4)
         For i = 0 To Tides.Count - 1
