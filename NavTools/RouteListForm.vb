@@ -89,9 +89,12 @@ Public Class RouteListForm
                     If Index < 0 Then Index = 0
                 End If
                 .Focus()
-                .Items.Item(Index).Selected = True
-                .Items.Item(Index).Focused = True
-                .EnsureVisible(Index)
+                ' A delete of the last point leaves no row to select.
+                If .Items.Count > 0 Then
+                    .Items.Item(Index).Selected = True
+                    .Items.Item(Index).Focused = True
+                    .EnsureVisible(Index)
+                End If
             End With
         End Set
     End Property
@@ -158,8 +161,8 @@ Public Class RouteListForm
         ' The map window is closed in either branch, even when the close is cancelled.
         m_WebViewForm.Close()
         ' Closing only proceeds when the route is saved. Otherwise it is cancelled and a non-modal
-        ' question is shown. Its handler sets the saved flag and calls Close again, which then
-        ' takes this first branch.
+        ' question is shown. Unless a chosen save is cancelled or fails, its handler sets the saved
+        ' flag and calls Close again, which then takes this first branch.
         If m_XmlFileIsSaved = True Then
             MyBase.OnFormClosing(e)
             If Not m_ParentForm Is Nothing Then m_ParentForm.RouteListFormLoaded = False
@@ -171,6 +174,7 @@ Public Class RouteListForm
             Dim frmQuestion As New QuestionForm(AppMainForm, Location, My.Resources.Waypoints, My.Resources.WaypointQuestionSave, True)
             AddHandler frmQuestion.DialogResultValueChanged, New ModalBaseForm.DialogResultValueChangedEventHandler(Sub(s, de)
                                                                                                                         If de.DialogRes = DialogResult.OK Then btnSave_Click(s, e)
+                                                                                                                        If de.DialogRes = DialogResult.OK AndAlso Not m_XmlFileIsSaved Then Return
                                                                                                                         m_XmlFileIsSaved = True
                                                                                                                         Close()
                                                                                                                     End Sub)

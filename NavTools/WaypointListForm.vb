@@ -8,6 +8,11 @@ Public Class WaypointListForm
     Private ReadOnly m_NewFileText As String = My.Resources.WaypointNewFile
     Private m_WaypointEditForm As WaypointEditForm
     Private m_IsWaypointEditFormLoaded As Boolean
+    ''' <summary>
+    ''' The row being edited. The list stays usable while the edit window is open, so the
+    ''' selection may have moved by the time OK is pressed.
+    ''' </summary>
+    Private m_EditIndex As Integer
     Private m_WaypointSearchForm As WaypointSearchForm
     Private WithEvents m_WebViewForm As WebViewForm
     Private m_IsAllDisplayed As Boolean
@@ -126,7 +131,7 @@ Public Class WaypointListForm
 
             ' When the route is shown, the whole route is redrawn, because the legs on both sides
             ' of the changed point change too. Otherwise only a new point needs a marker.
-            If chkRoute.Checked Then
+            If chkRoute.Checked AndAlso m_Waypoints.Count > 0 Then
                 MarkRoute(False)
             Else
                 If value.Item1 = "ADD" Then
@@ -146,9 +151,12 @@ Public Class WaypointListForm
                         idx = 0
                     End If
                 End If
-                .Items(idx).Selected = True
-                .Items(idx).Focused = True
-                .EnsureVisible(idx)
+                ' A delete of the last point leaves no row to select.
+                If .Items.Count > 0 Then
+                    .Items(idx).Selected = True
+                    .Items(idx).Focused = True
+                    .EnsureVisible(idx)
+                End If
                 .EndUpdate()
                 .Select()
             End With
@@ -248,7 +256,8 @@ Public Class WaypointListForm
             End If
         Else
             ' An unsaved, non-empty list cancels this close and asks its question through a
-            ' non-modal QuestionForm. The answer handler then calls Close again.
+            ' non-modal QuestionForm. The answer handler then calls Close again, unless a chosen
+            ' save is cancelled or fails.
             e.Cancel = True
             MyBase.OnFormClosing(e)
             If Me.WindowState = FormWindowState.Minimized Then
@@ -259,11 +268,12 @@ Public Class WaypointListForm
             With New QuestionForm(AppMainForm, closePt, My.Resources.Waypoints, My.Resources.WaypointQuestionSave, True)
                 AddHandler .DialogResultValueChanged,
                     Sub(s, de)
+                        ' Unless a chosen save is cancelled or fails, the flag is set, so the
+                        ' repeated Close takes the first branch.
                         If de.DialogRes = DialogResult.OK Then
                             btnSave_Click(s, e)
+                            If Not m_XmlFileIsSaved Then Return
                         End If
-                        ' The flag is set whatever the answer and whatever the save result, so the
-                        ' repeated Close takes the first branch and the window always closes.
                         m_XmlFileIsSaved = True
                         My.GlobalVariables.OpenWaypointLists.Remove(m_XmlFileName)
                         Me.Close()
@@ -311,6 +321,8 @@ Public Class WaypointListForm
                     Sub(s, de)
                         If de.DialogRes = DialogResult.OK Then
                             btnSave_Click(sender, e)
+                            ' A save that is cancelled or fails keeps the list; nothing is opened.
+                            If Not m_XmlFileIsSaved Then Return
                         End If
                         .Close()
                         My.GlobalVariables.OpenWaypointLists.Remove(m_XmlFileName)
@@ -351,6 +363,7 @@ Public Class WaypointListForm
 
             If .ShowDialog() = DialogResult.OK Then
                 My.GlobalVariables.ActualPath = Path.GetDirectoryName(.FileName)
+                My.GlobalVariables.OpenWaypointLists.Remove(m_XmlFileName)
                 m_XmlFileName = .FileName
                 ' XmlSerialize receives only the path, so the extension is forced here to match
                 ' the chosen filter. A name ending in a dot gets the extension without a second
@@ -391,11 +404,12 @@ Public Class WaypointListForm
                     Case Else
                         Return
                 End Select
-                ' Duplicates are removed before writing. The saved flag changes only when
-                ' XmlSerialize reports success.
+                ' Duplicates are removed before writing. The saved flag and the entry in
+                ' OpenWaypointLists change only when XmlSerialize reports success.
                 m_Waypoints.DeleteDuplicates()
                 If m_Waypoints.XmlSerialize(m_XmlFileName) Then
                     m_XmlFileIsSaved = True
+                    My.GlobalVariables.OpenWaypointLists.Add(m_XmlFileName)
                     My.Computer.Audio.Play(My.Resources.WinBalloon, AudioPlayMode.Background)
                 End If
                 UpdateFormText()
@@ -408,7 +422,6 @@ Public Class WaypointListForm
         If GetFileNameToOpen(My.Resources.WaypointAppend) Then
             Dim appendWaypointList = WaypointList.XmlDeserialize(m_XmlFileName, False)
             If appendWaypointList.Count = 0 Then
-                RestoreFromListViewTag()
                 m_XmlFileName = m_OldXmlFileName
                 UpdateFormText(False)
                 Return
@@ -421,7 +434,7 @@ Public Class WaypointListForm
             m_Waypoints.RenameDuplicates()
             FillListView()
             m_XmlFileIsSaved = False
-            My.GlobalVariables.OpenWaypointLists.Remove(m_XmlFileName)
+            My.GlobalVariables.OpenWaypointLists.Remove(m_OldXmlFileName)
             ' The merged list no longer matches a single file, so it becomes unnamed and the next
             ' save asks for a name.
             m_XmlFileName = String.Empty
@@ -709,6 +722,7 @@ Public Class WaypointListForm
                     }
         AddHandler m_WaypointEditForm.WaypointSetEvent, AddressOf EditEventHandler
         m_WaypointEditForm.Show()
+        m_EditIndex = lvwWaypoints.SelectedIndices.Item(0)
         m_WaypointEditForm.WaypointToEdit = m_Waypoints.Item(lvwWaypoints.SelectedIndices.Item(0))
 
         If m_WebViewForm.Visible Then
@@ -729,7 +743,7 @@ Public Class WaypointListForm
         ' If an identical point already exists, nothing is replaced. The warning appears only when
         ' that point is in another row, so confirming an unchanged point does nothing.
         If m_Waypoints.ItemExitsByAllProps(m_WaypointEditForm.WaypointToEdit) Then
-            If lvwWaypoints.SelectedIndices.Item(0) <>
+            If m_EditIndex <>
                 m_Waypoints.FindIndex(Function(WptItem) WptItem.ToStringAll = m_WaypointEditForm.WaypointToEdit.ToStringAll) Then
                 Dim errPt As New Point(Me.Location.X + SystemInformation.Border3DSize.Width + lvwWaypoints.Location.X + SystemInformation.BorderSize.Width + lvwWaypoints.ClientSize.Width \ 2,
                         Me.Location.Y + SystemInformation.Border3DSize.Height + SystemInformation.CaptionHeight + lvwWaypoints.Location.Y + lvwWaypoints.ClientSize.Height \ 2)
@@ -739,7 +753,7 @@ Public Class WaypointListForm
             Return
         End If
 
-        Dim idx As Integer = lvwWaypoints.SelectedIndices.Item(0)
+        Dim idx As Integer = m_EditIndex
         ' The old name is kept because the map marker is removed by name.
         Dim prevName As String = m_Waypoints.Item(idx).Name
         m_Waypoints.Item(idx) = m_WaypointEditForm.WaypointToEdit
@@ -893,9 +907,10 @@ Public Class WaypointListForm
             Dim idx As Integer = lvwWaypoints.SelectedIndices.Item(0)
             Dim item As ListViewItem = lvwWaypoints.Items.Item(idx)
             ' Remarks are wrapped at 50 characters and shown under the selected row for 10
-            ' seconds.
+            ' seconds. They come from the row's own waypoint, as a dragged row is inserted and
+            ' selected before m_Waypoints follows the new order.
             m_TooltipRemarks.Show(
-                m_Waypoints.Item(idx).Remarks.SplitToLines(50),
+                CType(item.Tag, Waypoint).Remarks.SplitToLines(50),
                 lvwWaypoints,
                 item.Position.X + 12,
                 item.Position.Y + item.Bounds.Height + 6,
@@ -961,9 +976,10 @@ Public Class WaypointListForm
         m_XmlFileIsSaved = False
         UpdateFormText()
 
+        ' Course, distance and total of the route view follow the new order, map or no map.
+        If chkRoute.Checked Then FillListView()
         If m_WebViewForm.Visible AndAlso
             chkRoute.Checked Then
-            FillListView()
             m_WebViewForm.ClearAllFeatures(False)
             MarkRoute(Not m_WebViewForm.IsRouteModificationPermitted)
         End If

@@ -197,11 +197,12 @@ Public Class KmlPosition
         Set(value As String)
             m_Coordinates = value
             Dim CoordinateList = m_Coordinates.Split(","c)
-            ' A failed parse leaves 0, and exponents and surrounding white space are not accepted.
-            ' Input without a comma makes CoordinateList(1) throw.
-            Double.TryParse(CoordinateList(0), NumberStyles.AllowLeadingSign Or NumberStyles.AllowDecimalPoint,
+            ' A failed parse leaves 0, and exponents are not accepted; surrounding white space, such
+            ' as the indentation of the coordinates element, is. Input without a comma makes
+            ' CoordinateList(1) throw.
+            Double.TryParse(CoordinateList(0), NumberStyles.AllowLeadingSign Or NumberStyles.AllowDecimalPoint Or NumberStyles.AllowLeadingWhite Or NumberStyles.AllowTrailingWhite,
                             CultureInfo.InvariantCulture, m_Longitude)
-            Double.TryParse(CoordinateList(1), NumberStyles.AllowLeadingSign Or NumberStyles.AllowDecimalPoint,
+            Double.TryParse(CoordinateList(1), NumberStyles.AllowLeadingSign Or NumberStyles.AllowDecimalPoint Or NumberStyles.AllowLeadingWhite Or NumberStyles.AllowTrailingWhite,
                             CultureInfo.InvariantCulture, m_Latitude)
             m_Longitude /= Rho
             m_Latitude /= Rho

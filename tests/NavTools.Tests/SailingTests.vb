@@ -31,11 +31,16 @@ Public Class SailingTests
 
         ' The route list adds up its legs to the whole distance.
         Dim Route As WaypointList = New GreatEllipticSailing(Lizard, NewYork).Route
-        Dim List As New RouteListForm(f, Route)
+        Dim List As New RouteListForm(f, New WaypointList(Route))
         List.Show()
         Dim Items As ListView.ListViewItemCollection = Ctl(List, "lvwRoute").Items
         Assert.Equal(Route.Count, Items.Count)
         Assert.Equal(2860.0, Val(Items(Items.Count - 2).SubItems(5).Text.Replace(",", "")), 0)
+        ' The map may delete every point, the last one too.
+        For i = Route.Count - 1 To 0 Step -1
+            List.ModifyRouteList = Tuple.Create("DEL", i, Lizard)
+        Next
+        Assert.Equal(0, Items.Count)
 
         ' While the world map is open its button stays disabled.
         Dim Map As New WorldMapForm(f, Route)

@@ -65,6 +65,53 @@ Public Class WaypointTests
     End Sub
 
     <Fact>
+    Public Sub RouteViewFollowsDraggedRowsAndTheMapDeletingEveryPoint()
+        Dim FileName = TempFile(".ntwpt")
+        List("Alpha", "Bravo", "Charlie").XmlSerialize(FileName)
+        Using Main = CurrentTests.ProgramMainWindow()
+            Main.Show()
+            Dim f As New WaypointListForm(FileName) With {.MdiParent = Main}
+            f.Show()
+            Dim Lvw = CType(f.Controls("lvwWaypoints"), ListView)
+            CType(f.Controls("chkRoute"), CheckBox).Checked = True
+            ' Charlie dropped on Alpha, with the map closed: Bravo is now last and has no leg.
+            Lvw.Items(2).Selected = True
+            Dim Drop = Lvw.PointToScreen(Lvw.Items(0).Bounds.Location + New Size(5, 3))
+            GetType(ListView).GetMethod("OnDragDrop", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Lvw, {New DragEventArgs(Nothing, 0, Drop.X, Drop.Y, DragDropEffects.Move, DragDropEffects.Move)})
+            Assert.Equal({"Charlie", "Alpha", "Bravo"}, Lvw.Items.Cast(Of ListViewItem).Select(Function(Item) Item.Text))
+            Assert.NotEqual("-", Lvw.Items(0).SubItems(3).Text.Trim())
+            Assert.Equal("-", Lvw.Items(2).SubItems(3).Text.Trim())
+            ' The map may delete every point, the last one too.
+            For i = 2 To 0 Step -1
+                f.ModifyWaypointList = Tuple.Create("DEL", i, New Position(0, 0))
+            Next
+            Assert.Equal(0, Lvw.Items.Count)
+        End Using
+        File.Delete(FileName)
+    End Sub
+
+    <Fact>
+    Public Sub EditChangesTheRowThatWasSelectedWhenEditingBegan()
+        Dim FileName = TempFile(".ntwpt")
+        List("Alpha", "Bravo").XmlSerialize(FileName)
+        Using Main = CurrentTests.ProgramMainWindow()
+            Main.Show()
+            Dim f As New WaypointListForm(FileName) With {.MdiParent = Main}
+            f.Show()
+            Dim Lvw = CType(f.Controls("lvwWaypoints"), ListView)
+            Lvw.Items(0).Selected = True
+            CType(f.Controls("btnEdit"), Button).PerformClick()
+            Dim Edit = Main.MdiChildren.OfType(Of WaypointEditForm)().Single()
+            Edit.Controls.Find("txtName", True)(0).Text = "Zulu"
+            ' The list stays usable while editing: a click beside the rows clears the selection.
+            Lvw.SelectedIndices.Clear()
+            CType(Edit.Controls.Find("btnOK", True)(0), Button).PerformClick()
+            Assert.Equal({"Zulu", "Bravo"}, Lvw.Items.Cast(Of ListViewItem).Select(Function(Item) Item.Text))
+        End Using
+        File.Delete(FileName)
+    End Sub
+
+    <Fact>
     Public Sub TwoCharacterNamesAreNumberedToo()
         Dim Waypoints = List("A1", "A1", "Buoy#07")
         Waypoints.RenameDuplicates()
@@ -77,10 +124,13 @@ Public Class WaypointTests
         File.WriteAllText(FileName, "<kml xmlns=""http://www.opengis.net/kml/2.2""><Document>" &
             "<Placemark><name>A</name><LineString><coordinates>8.0,54.0,0 8.5,54.5,0</coordinates></LineString></Placemark>" &
             "<Placemark><name>B</name><LineString><coordinates>" & vbLf & "    9.0,55.0,0" & vbLf & "    9.5,55.5,0" & vbLf & "  </coordinates></LineString></Placemark>" &
+            "<Placemark><name>C</name><Point><coordinates>" & vbLf & "    10.0,56.0,0" & vbLf & "  </coordinates></Point></Placemark>" &
             "</Document></kml>")
         Dim Loaded = WaypointList.XmlDeserialize(FileName)
         File.Delete(FileName)
-        Assert.Equal({54.0, 54.5, 55.0, 55.5}, Loaded.Select(Function(Wpt) Math.Round(Wpt.Position.Lat / Deg, 6)))
+        Assert.Equal({54.0, 54.5, 55.0, 55.5, 56.0}, Loaded.Select(Function(Wpt) Math.Round(Wpt.Position.Lat / Deg, 6)))
+        ' The indented point keeps its longitude.
+        Assert.Equal(10.0, Math.Round(Loaded.Last.Position.Lon / Deg, 6))
     End Sub
 
     <Fact>
