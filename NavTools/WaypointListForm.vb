@@ -1362,12 +1362,17 @@ Public Class WaypointListForm
     ''' </summary>
     Private Sub OpenAndLoadFile(GetFileName As Boolean)
         If GetFileName Then
+            ' The callers release the current file for this pick. When nothing is opened, the list
+            ' keeps its file, so the file is recorded again.
             If Not GetFileNameToOpen(My.Resources.WaypointOpen) Then
+                If Not String.IsNullOrEmpty(m_XmlFileName) Then My.GlobalVariables.OpenWaypointLists.Add(m_XmlFileName)
                 Return
             Else
                 If My.GlobalVariables.OpenWaypointLists.Contains(m_XmlFileName) Then
                     Call New InfoForm(AppMainForm, Nothing, $"NavTools",
                                  $"{My.Resources.WaypointOpenError}{vbCrLf}{vbCrLf}{m_XmlFileName}", True, InfoForm.IconType.InfoIcon).Show()
+                    m_XmlFileName = m_OldXmlFileName
+                    If Not String.IsNullOrEmpty(m_XmlFileName) Then My.GlobalVariables.OpenWaypointLists.Add(m_XmlFileName)
                     Return
                 End If
             End If
@@ -1375,11 +1380,12 @@ Public Class WaypointListForm
 
         ' m_Waypoints is replaced before the result is checked. On an empty result the old points
         ' are rebuilt from the row tags, which are still untouched, and the previous file name is
-        ' put back.
+        ' put back and recorded again.
         m_Waypoints = WaypointList.XmlDeserialize(m_XmlFileName, False)
         If m_Waypoints.Count = 0 Then
             RestoreFromListViewTag()
             m_XmlFileName = m_OldXmlFileName
+            If Not String.IsNullOrEmpty(m_XmlFileName) Then My.GlobalVariables.OpenWaypointLists.Add(m_XmlFileName)
             UpdateFormText(False)
         Else
 
