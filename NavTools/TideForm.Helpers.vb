@@ -311,7 +311,6 @@ Partial Public Class TideForm
                                 Offset = 0
                             End If
                             .AppendSelection(TidesOfDay(k).ToTabbedString() & vbCrLf, TextColor, TextFont)
-                            If TextFont IsNot .Font Then TextFont.Dispose()
                             ' Heights are compared after rounding to one decimal, so 9.96 already
                             ' takes the two-digit tab layout.
                             If MathUtils.RoundApprox(TidesOfDay(k).Height, 1, MidpointRounding.AwayFromZero) >= 10 Then

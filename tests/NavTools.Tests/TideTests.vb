@@ -93,6 +93,18 @@ Public Class TideTests
     End Sub
 
     <Fact>
+    Public Sub PredictionTabListsTheTidesOfTheDay()
+        ' The first day of Sample Harbour A from today: three or four high and low waters, in
+        ' boxes that are drawn with the fonts they were given.
+        NavTools.My.GlobalVariables.DictOfTideStations = HarCons()
+        Using Form As New TideForm()
+            Form.Show()
+            Find(Of TabControl)(Form, "TabControl").SelectedIndex = 2
+            Assert.InRange(Find(Of RichTextBox)(Form, "rtxt3_1").Lines.Count(Function(Line) Line.Length > 0), 3, 4)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WithoutHarConsThePredictionTabIsRemoved()
         NavTools.My.GlobalVariables.DictOfTideStations = New SerializableDictionary(Of String, TideStation)
         Using Form As New TideForm()
