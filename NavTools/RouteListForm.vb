@@ -173,8 +173,10 @@ Public Class RouteListForm
             Dim Location As New Point(Me.Location.X + Me.Width \ 2, Me.Location.Y + Me.Height \ 2)
             Dim frmQuestion As New QuestionForm(AppMainForm, Location, My.Resources.Waypoints, My.Resources.WaypointQuestionSave, True)
             AddHandler frmQuestion.DialogResultValueChanged, New ModalBaseForm.DialogResultValueChangedEventHandler(Sub(s, de)
-                                                                                                                        If de.DialogRes = DialogResult.OK Then btnSave_Click(s, e)
-                                                                                                                        If de.DialogRes = DialogResult.OK AndAlso Not m_XmlFileIsSaved Then Return
+                                                                                                                        If de.DialogRes = DialogResult.OK Then
+                                                                                                                            btnSave_Click(s, e)
+                                                                                                                            If Not m_XmlFileIsSaved Then Return
+                                                                                                                        End If
                                                                                                                         m_XmlFileIsSaved = True
                                                                                                                         Close()
                                                                                                                     End Sub)
